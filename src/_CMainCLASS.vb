@@ -1,0 +1,14 @@
+''' <summary>
+''' Implementers expose one entry point for the whole run plus a details view.
+''' </summary>
+Friend Interface _CMainCLASS
+    '**
+    ' Does the whole work
+    '**
+    Sub StartDoing()
+
+    '**
+    ' Displayes the Detiails Face
+    '**
+    Sub ShowDetails()
+End Interface

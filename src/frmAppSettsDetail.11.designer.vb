@@ -1,0 +1,56 @@
+Partial Class frmAppSettsDetail
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents txtFldAppSyst As System.Windows.Forms.TextBox
+    Public WithEvents cmdFldSystem As System.Windows.Forms.Button
+    Public WithEvents txtFldSystem As System.Windows.Forms.TextBox
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents lblFldVersions As System.Windows.Forms.Label
+    Public WithEvents lblFldInput As System.Windows.Forms.Label
+    Public WithEvents lblFldSystem As System.Windows.Forms.Label
+    Public WithEvents cmdOk As System.Windows.Forms.Button
+    Public WithEvents chkCmpOthDynamicIcons As System.Windows.Forms.CheckBox
+    Public WithEvents txtCusWebURI As System.Windows.Forms.TextBox
+    Public WithEvents lblCusWebURI As System.Windows.Forms.Label
+    Public WithEvents txtCrpChdYesLabel As System.Windows.Forms.TextBox
+    Public WithEvents txtCrpChdNoLabel As System.Windows.Forms.TextBox
+    Public WithEvents lblCrpChdYesLabel As System.Windows.Forms.Label
+    Public WithEvents lblCrpChdNoLabel As System.Windows.Forms.Label
+    Public WithEvents chkCmpStpInheritMissing As System.Windows.Forms.CheckBox
+    Public WithEvents chkCmpStpErrorCumulation As System.Windows.Forms.CheckBox
+    Public WithEvents chkCmpStpNonSandwichSrc As System.Windows.Forms.CheckBox
+    Public WithEvents chkCmpStpDtwChange As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdCusRemoveOtherLang As System.Windows.Forms.Button
+    Friend WithEvents cmdCusAddOtherLang As System.Windows.Forms.Button
+    Friend WithEvents lstCusOtherLangs As System.Windows.Forms.ListBox
+    Public WithEvents lblCusOtherLangs As System.Windows.Forms.Label
+    Public WithEvents txtCusDefaultLang As System.Windows.Forms.TextBox
+    Public WithEvents lblCusDefaultLang As System.Windows.Forms.Label
+    Friend WithEvents lblFldAppSchemas As Label
+    Friend WithEvents cmdFldAppActualizeSrv As Button
+    Friend WithEvents lblFoldersOther02 As Label
+    Friend WithEvents lstFldAppSchemas As ListBox
+    Friend WithEvents lblFoldersOther01 As Label
+    Public WithEvents cmdFldAppSchemasAdd As Button
+    Friend WithEvents lblFldAppServices As Label
+    Friend WithEvents lstFldAppServices As ListBox
+    Public WithEvents cmdFldAppSchemasRemove As Button
+    Friend WithEvents lblFldAppTypes As Label
+    Friend WithEvents lstFldAppApps As ListBox
+    Public WithEvents cmdFldAppAppsRemove As Button
+    Friend WithEvents lblFldAppApps As Label
+    Public WithEvents cmdFldAppAppsAdd As Button
+    Friend WithEvents lstFldAppTypes As ListBox
+    Public WithEvents lblFldAppHelp As Label
+    Public WithEvents cmdFldAppServicesAddWsdl As Button
+    Public WithEvents cmdFldAppServicesRemove As Button
+    Public WithEvents cmdFldAppTypesRemove As Button
+    Public WithEvents pctFoldersOtherApps As Panel
+    Public WithEvents cmdFldAppProtcsAdd As Button
+    Friend WithEvents lstFldAppProtcs As ListBox
+    Friend WithEvents lblFoldersOther03 As Label
+    Friend WithEvents lblFldAppProtcs As Label
+    Public WithEvents cmdFldAppTypesAdd As Button
+    Public WithEvents txtCmpNmsXsdRecsLevel As TextBox
+    Public WithEvents lblCmpNmsXsdRecsLevel As Label
+End Class

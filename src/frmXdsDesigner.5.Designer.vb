@@ -1,0 +1,53 @@
+Partial Class frmXdsDesigner
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tss01 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mniMainFileOpenXds07 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds00 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds01 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds02 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds04 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds05 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainFileOpenXds06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMainIns As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsDef As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsTemp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsSibling As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsChild As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsDefGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsDefDocument As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsDefInterface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsTempElement As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsTempArea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainInsTempDocument As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMainTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMainHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainHelpContext As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMainHelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainToolsSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tstMainTools As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbMainTosuperior As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainBackward As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainForward As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ttxDefName As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents tsbMainUndo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainRedo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainSave As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents tsmMainSaveXds As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainSaveAllXds As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbMainRun As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainErrors As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainAnalyse As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainStandby As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMainOpen As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmXdsDesigner
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents pctHideAll As System.Windows.Forms.Panel
+    Friend WithEvents lblLoading As System.Windows.Forms.Label
+    Friend WithEvents tsmMainOpenXds00 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds01 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds02 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds04 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds05 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMainOpenXds07 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainToolsRun As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainToolsErrors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mniMainToolsAnalyse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnSegments As Global.System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmiSegmentsInsert As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsBookAll As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsBook As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsDuplicate As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsRemove As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsRemoveAll As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnBookmarks As Global.System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmiBookmarksCut As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiBookmarksCopy As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiBookmarksCutAll As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiBookmarksCopyAll As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiBookmarksRemove As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiBookmarksRemoveAll As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As Global.System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mniMainFileStandby As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsMoveTo As Global.System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmiSegmentsMoveToLabel As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents fmrFileChecker As Timer
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents cmiSegmentsCopy As ToolStripMenuItem
+    Friend WithEvents cmiSegmentsCut As ToolStripMenuItem
+    Friend WithEvents cmiSegmentsPaste As ToolStripMenuItem
+    Public WithEvents imgBkmRemoveAll As PictureBox
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents mniMainToolsTransmisMapp As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Public WithEvents lblRedTest As Label
+    Friend WithEvents pctLogo As PictureBox
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents pnlTip As Panel
+    Public WithEvents lblTip As Label
+    Friend WithEvents tsbMainCloned As ToolStripButton
+    Friend WithEvents tsbMainGoToRef As ToolStripButton
+End Class
