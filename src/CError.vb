@@ -86,6 +86,15 @@ Class CError
    mstrErrorXdsReference = Value
   End Set
  End Property
+ ''' <summary>
+ ''' Takes over the error being handled (Err) for the given procedure.
+ ''' </summary>
+ Public Sub SaveErr(ByVal strProcedureName As String)
+  Number = Err.Number
+  Description = Err.Description
+  ClassName = Err.Source
+  ProcedureName = strProcedureName
+ End Sub
  Public Sub SetAdopted()
   Clear()
   mblnAdopted = True

@@ -20,7 +20,7 @@ Friend Class CMainCLASS
     End Sub
     '
     '
-    ReadOnly Property RpError() As CError
+    ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
         Get
             Return Nothing
 
@@ -28,7 +28,7 @@ Friend Class CMainCLASS
     End Property
     '
     '
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
         Get
             Return ""
         End Get

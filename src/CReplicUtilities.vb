@@ -306,8 +306,8 @@ Partial Friend Class CReplicUtilities
         Dim i As Integer
 
         ' Timer counts seconds since midnight. DoEvents keeps the form responsive while waiting.
-        i = CInt(Timer * 1000) + lngMiliseconds
-        Do While i > CInt(Timer * 1000)
+        i = CInt(DateAndTime.Timer * 1000) + lngMiliseconds
+        Do While i > CInt(DateAndTime.Timer * 1000)
             Application.DoEvents()
         Loop
     End Sub

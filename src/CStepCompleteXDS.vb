@@ -351,7 +351,7 @@ Partial Friend Class CStepCompleteXDS
     ''' Going back rebuilds the page for the requested sub-step.
     ''' </summary>
     Private Function _CStepCLASS_GoBack(ByRef pNoOfStep As Short) As Boolean Implements _CStepCLASS.GoBack
-        Return CStepCLASS_PrepareStepFace(pNoOfStep)
+        Return _CStepCLASS_PrepareStepFace(pNoOfStep)
     End Function
 
     Private Sub DoSubStep01()

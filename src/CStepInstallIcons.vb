@@ -178,7 +178,7 @@ Partial Friend Class CStepInstallIcons
 	End Sub
 	
 	Private Function _CStepCLASS_GoBack(ByRef pNoOfStep As Short) As Boolean Implements _CStepCLASS.GoBack
-        _CStepCLASS_GoBack = CStepCLASS_PrepareStepFace(pNoOfStep)
+        _CStepCLASS_GoBack = _CStepCLASS_PrepareStepFace(pNoOfStep)
     End Function
 
     Private Sub DoSubStep01()

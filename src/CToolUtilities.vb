@@ -99,7 +99,7 @@ ErrHand:
 		Dim strSt As String
 		
 		strSt = CStr(Year(DateAdd(Microsoft.VisualBasic.DateInterval.Month, 1, dteOf))) & "-" & CStr(Month(DateAdd(Microsoft.VisualBasic.DateInterval.Month, 1, dteOf))) & "-01"
-		strE = VB.Right("00" & CStr(Day(System.DateTime.FromOADate(ConvStrToDte(strSt).ToOADate - 1))), 2)
+		strE = VB.Right("00" & CStr(DateAndTime.Day(System.DateTime.FromOADate(ConvStrToDte(strSt).ToOADate - 1))), 2)
 		GetMonthRange = "'" & Format(dteOf, "yyyy-MM") & "-01' AND '" & Format(dteOf, "yyyy-MM") & "-" & strE & "'"
 		
 	End Function
@@ -196,8 +196,8 @@ ErrHand:
 		Else
 			
 			For intD = 0 To UBound(strToks)
-				If Day(dteLastDate) < ConvArrItmToInt(strToks, intD) Then
-					GetNextUnitMonth = System.DateTime.FromOADate(dteLastDate.ToOADate + ConvArrItmToInt(strToks, intD) - Day(dteLastDate))
+				If DateAndTime.Day(dteLastDate) < ConvArrItmToInt(strToks, intD) Then
+					GetNextUnitMonth = System.DateTime.FromOADate(dteLastDate.ToOADate + ConvArrItmToInt(strToks, intD) - DateAndTime.Day(dteLastDate))
 					' A candidate that overflows into the next month is skipped. For example, day
 					' 31 from the 10th of a 30-day month lands in the next month.
 					If Month(GetNextUnitMonth) = Month(dteLastDate) Then Exit Function
@@ -208,8 +208,8 @@ ErrHand:
 			' date is then moved back to the first listed day. For example, from the 20th with
 			' "5,20", the result is the 5th of the next month.
 			GetNextUnitMonth = DateAdd(Microsoft.VisualBasic.DateInterval.Month, intPeriod, dteLastDate)
-			If Day(GetNextUnitMonth) > ConvArrItmToInt(strToks, 0) Then
-				GetNextUnitMonth = System.DateTime.FromOADate(GetNextUnitMonth.ToOADate + (ConvArrItmToInt(strToks, 0) - Day(GetNextUnitMonth)))
+			If DateAndTime.Day(GetNextUnitMonth) > ConvArrItmToInt(strToks, 0) Then
+				GetNextUnitMonth = System.DateTime.FromOADate(GetNextUnitMonth.ToOADate + (ConvArrItmToInt(strToks, 0) - DateAndTime.Day(GetNextUnitMonth)))
 			End If
 		End If
 		

@@ -407,7 +407,7 @@ Fail:
 
     End Function
 
-    Private ReadOnly Property _CblvCmpChild_RpError As CError
+    Private ReadOnly Property _CblvCmpChild_RpError As CError Implements _CblvCmpChild.RpError
         Get
             Return mobjError
         End Get

@@ -32,9 +32,9 @@ Friend Class CblvCmpChild
     End Get
   End Property
   ''' <summary>
-  ''' Not part of _CblvCmpChild, so only reachable through a CblvCmpChild reference.
+  ''' Always Nothing.
   ''' </summary>
-  Public ReadOnly Property RpError() As CError
+  Public ReadOnly Property RpError() As CError Implements _CblvCmpChild.RpError
     Get
       Return Nothing
     End Get

@@ -210,7 +210,7 @@ Partial Friend Class CblvCmpDocumentDefs
                 ' The interface definition is flagged, and its name is recorded as a changed
                 ' interface type.
                 RpTransfer.rpU.SetAttribute(mobjDatMergeXDS.SelectSingleNode("/XDS/Interface_Definitions/" & _
-                    "Interface_Defs_Group/InterfaceDef[name='" & arrIntfNames(lngTmpCounter) & "']"), "updating")
+                    "Interface_Defs_Group/InterfaceDef[name='" & arrIntfNames(lngTmpCounter) & "']"), "updating", "")
                 RpTransfer.rpSettings.ConfigVer.AddChangedIntfType(arrIntfNames(lngTmpCounter))
             End If
             If nodAreas Is Nothing Then

@@ -239,7 +239,7 @@ Friend Class CblvCmpInterfaceChild
 				
 				If strAttrName = "secrecy-lev" Then
 					
-					mobjChildElement.setAttribute("secrecy-lev", RpTransfer.rpCompleting.SpecFuns.CreateStrSecrecyLev(RpTransfer.rpU.GetAttribute(objCustomSegment, "secrecy-lev"), RpTransfer.rpU.GetAttribute(mobjChildElement, "secrecy-lev")))
+					mobjChildElement.setAttribute("secrecy-lev", RpTransfer.rpCompleting.SpecFuns.CreateStrSecrecyLev(RpTransfer.rpU.GetAttribute(objCustomSegment, "secrecy-lev"), RpTransfer.rpU.GetAttribute(mobjChildElement, "secrecy-lev"), ""))
 				Else
 					
 					mobjChildElement.setAttribute("section", RpTransfer.rpCompleting.SpecFuns.CreateStrSection(RpTransfer.rpU.GetAttribute(objCustomSegment, "section"), RpTransfer.rpU.GetAttribute(mobjChildElement, "section"), "", RpTransfer.rpU.GetAttribute(mobjChildElement, "secrecy-lev"), "", "", "", False, "", "", "", ""))
@@ -247,7 +247,7 @@ Friend Class CblvCmpInterfaceChild
 				
 			ElseIf strAttrName = "repetition" Then
 				
-				mobjChildElement.setAttribute("repetition", RpTransfer.rpCompleting.SpecFuns.CreateStrRepetition(mobjChildElement))
+				mobjChildElement.setAttribute("repetition", RpTransfer.rpCompleting.SpecFuns.CreateStrRepetition(mobjChildElement, False))
 			End If
 			
 		End If

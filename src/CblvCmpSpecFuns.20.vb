@@ -130,7 +130,7 @@ Partial Friend Class CblvCmpSpecFuns
             End If
             ' The text after "~aa" names the segment, and that segment's repetition type must be
             ' "user".
-            If rpU.GetWordValue(rpU.GetAttribute(rXdU.SelectExternalSegment(Mid(strMultiNodeRef, InStr(3, strMultiNodeRef, "~") + 3), GetExternalAppDocDefNode(mToAppName, mstrCurDocumentName), objJnMappElem.parentNode, Nothing), "repetition"), "type") <> "user" Then
+            If rpU.GetWordValue(rpU.GetAttribute(rXdU.SelectExternalSegment(Mid(strMultiNodeRef, InStr(3, strMultiNodeRef, "~") + 3), GetExternalAppDocDefNode(mToAppName, mstrCurDocumentName, ""), objJnMappElem.parentNode, Nothing), "repetition"), "type") <> "user" Then
                 Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 22, 3, 1))
             End If
             rpU.SetFullAttribute(objJnMappElem, "multi-node-ref", strMultiNodeRef, False, False, 0)

@@ -274,7 +274,7 @@ catch0:
             End If
         Next attrib
     End Sub
-    Private ReadOnly Property _CblvCmpChild_RpError() As CError
+    Private ReadOnly Property _CblvCmpChild_RpError() As CError Implements _CblvCmpChild.RpError
         Get
             _CblvCmpChild_RpError = mobjError
         End Get

@@ -192,7 +192,7 @@ Partial Friend Class CblvCrdMaster
     'Interface properties and methods
     '------------------------------------------------------------------------------
     
-    Public ReadOnly Property RpError() As CError
+    Public ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
 		Get
 			RpError = mobjError
 		End Get
@@ -202,7 +202,7 @@ Partial Friend Class CblvCrdMaster
     ''' No parameters are used: reading always gives an empty string, and assigned values are
     ''' dropped.
     ''' </summary>
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
 		Get
 			Parameters = ""
 		End Get

@@ -11,6 +11,7 @@ Partial Friend Class CblvCrdMaster
     End Sub
 
     Private Sub _CMainCLASS_StartDoing() Implements _CMainCLASS.StartDoing
+        rpCreatingDADs = Me
 
         With rpSettings.AppSettings
             ' The create time is stored before CreateDAD runs, so it is set even when creation

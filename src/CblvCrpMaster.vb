@@ -38,6 +38,7 @@ Friend Class CblvCrpMaster
 
 
     Public Sub New()
+        rpCreatingPgs = Me
         mobjMatchXslDom = New DOMDocument60
         mobjAplications = New CblvCrpApplications
         mobjDatMenuLngSplit = Nothing
@@ -1196,7 +1197,7 @@ MKFLD_FAIL:
     End Property
 
 
-    Public ReadOnly Property RpError() As CError
+    Public ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
         Get
             RpError = mobjError
         End Get
@@ -1264,7 +1265,7 @@ MKFLD_FAIL:
     ''' <summary>
     ''' The getter always returns an empty string and the setter discards its value.
     ''' </summary>
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
         Get
             Parameters = ""
         End Get

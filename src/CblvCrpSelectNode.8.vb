@@ -16,15 +16,6 @@ Partial Friend Class CblvCrpSelectNode
     '''Built destination DAD document
     Private mobjDAD As New CdatDAD
 
-    '''Recursive processing context
-    Private Structure queryProps
-        Dim bDistinct As Boolean
-        Dim nTop As Short
-        Dim sGroupBy As String
-        Dim sOrderBy As String
-        Dim bOrdDesc As Boolean
-    End Structure
-
     ''' <summary>
     ''' Builds one JOIN clause, appends it to mstrJoins and returns the qualified foreign-key
     ''' column. It does not raise: on failure it fills mobjError with number 442 and the failing

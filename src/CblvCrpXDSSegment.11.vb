@@ -134,7 +134,7 @@ Partial Class CblvCrpXDSSegment
                     For intInflNum = 0 To UBound(arrstrOldInfl)
                         arrstrOldInfl(intInflNum) = RpTransfer.rpU.SubstrBefore(arrstrOldInfl(intInflNum), ":")
                         If Left(arrstrOldInfl(intInflNum), Len(strXpath)) <> strXpath Then
-                            arrstrOldInfl(intInflNum) = RpTransfer.rXdU.GetRelRefBetween(mobjSegmElm.parentNode, , , arrstrOldInfl(intInflNum))
+                            arrstrOldInfl(intInflNum) = RpTransfer.rXdU.GetRelRefBetween(mobjSegmElm.parentNode, Nothing, , arrstrOldInfl(intInflNum))
                             ' Duplicates are detected by a case-insensitive substring search over
                             ' the list built so far, so each outside reference is listed once in
                             ' mlt-infl.

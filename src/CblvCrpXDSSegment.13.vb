@@ -228,7 +228,7 @@ Partial Friend Class CblvCrpXDSSegment
                         ' inside the repetition and are skipped. Only references to outside
                         ' segments are made relative to the parent node and collected.
                         If VB.Left(strCheckSegms(intIdx), Len(strSegmDadId)) <> strSegmDadId Then
-                            strCheckSegms(intIdx) = rXdU.GetRelRefBetween(mobjSegmElm.parentNode, , , strCheckSegms(intIdx))
+                            strCheckSegms(intIdx) = rXdU.GetRelRefBetween(mobjSegmElm.parentNode, Nothing, , strCheckSegms(intIdx))
                             ' The duplicate check is a case-insensitive substring test on the
                             ' joined list, so a reference contained in one already listed is not
                             ' added again.

@@ -16,14 +16,13 @@ Partial Friend Class CblvCrpXDSSegment
     Private Function GetInpValueRef(ByRef objParNd As MSXML2.IXMLDOMElement, ByRef blnCenter As Boolean, ByRef blnRight As Boolean, Optional ByRef blnForExtranet_DONT_USE As Boolean = False, Optional ByRef strThisRef As String = "", Optional ByRef blnInsertDrd As Boolean = False, Optional ByRef strTmpName As String = "") As String
         Dim objTmpElm As MSXML2.IXMLDOMElement
         Dim objRadioTemp As MSXML2.IXMLDOMElement
-        With RpTransfer
             GetInpValueRef = ""
             If strThisRef = "" Then strThisRef = "."
             If strTmpName = "" Then strTmpName = XSLTName
             ' For a "count::" pseudo source the reference becomes the translated expression after
             ' "::", whatever strThisRef was passed in.
-            If .rpU.SubstrBefore(PseudoSource, "::") = "count" Then
-                strThisRef = TranslateExpressForXSLT(.rpU.SubstrAfter(PseudoSource, "::"), OwnDocName, "", "", "")
+            If rpU.SubstrBefore(PseudoSource, "::") = "count" Then
+                strThisRef = TranslateExpressForXSLT(rpU.SubstrAfter(PseudoSource, "::"), OwnDocName, "", "", "")
             End If
             If Left(strTmpName, 1) <> "_" Then
                 ' Without blnInsertDrd a user template yields an empty string.
@@ -33,7 +32,7 @@ Partial Friend Class CblvCrpXDSSegment
                     ' stylesheet and call-template can resolve it.
                     objTmpElm = objParNd.selectSingleNode("/*/*[local-name()='template' and @name='" & strTmpName & "']")
                     If objTmpElm Is Nothing Then
-                        objTmpElm = .rpCreatingPgs.WorkTableBodyXSL.SelectSingleNode("/*/*[@name='" & strTmpName & "']")
+                        objTmpElm = rpCreatingPgs.WorkTableBodyXSL.SelectSingleNode("/*/*[@name='" & strTmpName & "']")
                         If objTmpElm Is Nothing Then
                             'log error: control type
                             GetInpValueRef = strThisRef
@@ -42,10 +41,10 @@ Partial Friend Class CblvCrpXDSSegment
                             objParNd.ownerDocument.documentElement.appendChild(objTmpElm.cloneNode(True))
                         End If
                     End If
-                    objRadioTemp = .rpU.InsertXSLVariable(objParNd, "fval")
+                    objRadioTemp = rpU.InsertXSLVariable(objParNd, "fval")
                     ' The call sits inside the variable, so $fval holds the template's output and
                     ' not a node.
-                    .rpU.InsertXSLCallTemplate(objRadioTemp, strTmpName, "value", strThisRef)
+                    rpU.InsertXSLCallTemplate(objRadioTemp, strTmpName, "value", strThisRef)
                     GetInpValueRef = "$fval"
                 End If
             Else
@@ -54,43 +53,42 @@ Partial Friend Class CblvCrpXDSSegment
                         GetInpValueRef = strThisRef
                         ' Short varchar fields (width under 11) are centred; longer ones keep the
                         ' default alignment.
-                        If strTmpName = "_varc" And .rpU.ConvertToInt(FTypePart1) < 11 Then
+                        If strTmpName = "_varc" And rpU.ConvertToInt(FTypePart1) < 11 Then
                             blnCenter = True
                         End If
                     Case "_char", "_time"
                         GetInpValueRef = strThisRef
                         blnCenter = True
                     Case "_date"
-                        objRadioTemp = .rpU.InsertXSLVariable(objParNd, "fval")
+                        objRadioTemp = rpU.InsertXSLVariable(objParNd, "fval")
                         ' The call-template element is appended into the variable, so the call
                         ' ends up inside $fval.
-                        objRadioTemp.appendChild(.rpU.InsertXSLCallTemplate(objParNd, "_date", "value", strThisRef))
+                        objRadioTemp.appendChild(rpU.InsertXSLCallTemplate(objParNd, "_date", "value", strThisRef))
                         GetInpValueRef = "$fval"
                         blnCenter = True
                     Case "_dttm"
-                        objRadioTemp = .rpU.InsertXSLVariable(objParNd, "fval")
-                        objRadioTemp.appendChild(.rpU.InsertXSLCallTemplate(objParNd, "_dttm", "value", strThisRef))
+                        objRadioTemp = rpU.InsertXSLVariable(objParNd, "fval")
+                        objRadioTemp.appendChild(rpU.InsertXSLCallTemplate(objParNd, "_dttm", "value", strThisRef))
                         GetInpValueRef = "$fval"
                         blnCenter = True
                     Case Else
                         'number
-                        objTmpElm = .rpCreatingPgs.WorkTableBodyXSL.SelectSingleNode("/*/*[@name='" & strTmpName & "']/*[contains(@select, 'format-number')]")
+                        objTmpElm = rpCreatingPgs.WorkTableBodyXSL.SelectSingleNode("/*/*[@name='" & strTmpName & "']/*[contains(@select, 'format-number')]")
                         If FTypePart2 = "unders" Then
-                            .rpU.InsertXSLVariable(objParNd, "fv1", Replace(objTmpElm.getAttribute("select"), "$value", strThisRef))
+                            rpU.InsertXSLVariable(objParNd, "fv1", Replace(objTmpElm.getAttribute("select"), "$value", strThisRef))
                             ' Left-pads with underscores to MaxTextLen(False) characters.
                             ' substring(s,0,n) returns n-1 characters, so for width 8 and "1,234"
                             ' it yields 9-5-1 = 3 underscores and "___1,234".
-                            .rpU.InsertXSLVariable(objParNd, "fval", "concat(substring('" & .rpU.GetUnders(MaxTextLen(True), UseThSeparators) & "',0," & (1 + MaxTextLen(False)) & " - string-length($fv1)), $fv1)")
+                            rpU.InsertXSLVariable(objParNd, "fval", "concat(substring('" & rpU.GetUnders(MaxTextLen(True), UseThSeparators) & "',0," & (1 + MaxTextLen(False)) & " - string-length($fv1)), $fv1)")
                         ElseIf objTmpElm Is Nothing Then
-                            .rpU.InsertXSLVariable(objParNd, "fval", strThisRef)
+                            rpU.InsertXSLVariable(objParNd, "fval", strThisRef)
                         Else
-                            .rpU.InsertXSLVariable(objParNd, "fval", Replace(objTmpElm.getAttribute("select"), "$value", strThisRef))
+                            rpU.InsertXSLVariable(objParNd, "fval", Replace(objTmpElm.getAttribute("select"), "$value", strThisRef))
                         End If
                         GetInpValueRef = "$fval"
                         blnRight = True
                 End Select
             End If
-        End With
     End Function
 
 
@@ -121,7 +119,6 @@ Partial Friend Class CblvCrpXDSSegment
         Dim strStartXPath As String
         Dim objRepElm As MSXML2.IXMLDOMElement
         Dim objRepCntElm As MSXML2.IXMLDOMElement
-        With RpTransfer
             strContName = ""
             objOwnDocDefRootElm = OwnDocDefNd
             ' One empty slot per ancestor plus one, so Join gives "/.." per ancestor. For 2
@@ -129,55 +126,55 @@ Partial Friend Class CblvCrpXDSSegment
             ' climbs from the segment to the document root.
             ReDim arrTmpParts(mobjSegmElm.selectNodes("ancestor::*[ancestor::DocumentDef]").length)
             strStartXPath = Mid(Join(arrTmpParts, "/.."), 2)
-            strTmpLnkOffr = (.rpU.GetWordValue(strLnkOffr, "repeat-reference"))
+            strTmpLnkOffr = (rpU.GetWordValue(strLnkOffr, "repeat-reference"))
             If strTmpLnkOffr = "" Then
                 'No reference to repeating segment or table
             Else
                 ' A reference starting with "." is relative to this segment. Any other reference
                 ' is absolute and is prefixed with the climb path.
                 If Left(strTmpLnkOffr, 1) = "." Then
-                    objCntElm = mobjSegmElm.selectSingleNode(.rXdU.ConvertSimpRefToXDSPath(strTmpLnkOffr, False))
-                    strSegmRef = .rXdU.GetSegmentReferenceInDocument(objCntElm)
+                    objCntElm = mobjSegmElm.selectSingleNode(rXdU.ConvertSimpRefToXDSPath(strTmpLnkOffr, False))
+                    strSegmRef = rXdU.GetSegmentReferenceInDocument(objCntElm)
                 Else
                     strContName = strStartXPath & strTmpLnkOffr
-                    objCntElm = objOwnDocDefRootElm.selectSingleNode("content" & .rXdU.ConvertSimpRefToXDSPath(strTmpLnkOffr, False))
+                    objCntElm = objOwnDocDefRootElm.selectSingleNode("content" & rXdU.ConvertSimpRefToXDSPath(strTmpLnkOffr, False))
                     strSegmRef = strTmpLnkOffr
                 End If
                 If objCntElm Is Nothing Then 'malformed reference
 
                 Else
-                    strTmpFltr = .rpU.GetWordValue(strLnkOffr, "items-filter")
+                    strTmpFltr = rpU.GetWordValue(strLnkOffr, "items-filter")
                     If strTmpFltr <> "" Then 'a filter of items
                         arrTmpParts = Split(strTmpFltr, "~")
                         ' Index 0 of the filter is kept as is. Only the parts after a "~" are
                         ' references to rewrite.
                         For i = 1 To UBound(arrTmpParts)
                             If Left(arrTmpParts(i), 1) = "r" Then
-                                objRepElm = mobjSegmElm.selectSingleNode(.rXdU.ConvertReferenceToXDSPath(Mid(arrTmpParts(i), 3)))
+                                objRepElm = mobjSegmElm.selectSingleNode(rXdU.ConvertReferenceToXDSPath(Mid(arrTmpParts(i), 3)))
                                 If objRepElm Is Nothing Then 'malformed reference
                                     GoTo NoItems
                                 Else
                                     ' Bound before the for-each, so an "r" reference is evaluated
                                     ' against the current field and not against each item.
-                                    .rpU.InsertXSLVariable(objSelElm, "e" & objRepElm.getAttribute("id"), Mid(arrTmpParts(i), 3) & "[1]", True)
+                                    rpU.InsertXSLVariable(objSelElm, "e" & objRepElm.getAttribute("id"), Mid(arrTmpParts(i), 3) & "[1]", True)
                                     arrTmpParts(i) = "$e" & objRepElm.getAttribute("id")
                                 End If
                             ElseIf Left(arrTmpParts(i), 1) = "a" Then
-                                objRepCntElm = objOwnDocDefRootElm.selectSingleNode("content" & .rXdU.ConvertReferenceToXDSPath(Mid(arrTmpParts(i), 3)))
+                                objRepCntElm = objOwnDocDefRootElm.selectSingleNode("content" & rXdU.ConvertReferenceToXDSPath(Mid(arrTmpParts(i), 3)))
                                 If objRepCntElm Is Nothing Then 'malformed reference
                                     GoTo NoItems
                                 Else
                                     ' An "a" part becomes an "r" part relative to the linked
                                     ' segment, so it is evaluated per item.
-                                    arrTmpParts(i) = "r" & Mid(arrTmpParts(i), 2, 1) & .rpU.GetRelRefBetweenGnrl(strSegmRef, Mid(arrTmpParts(i), 3))
+                                    arrTmpParts(i) = "r" & Mid(arrTmpParts(i), 2, 1) & rpU.GetRelRefBetweenGnrl(strSegmRef, Mid(arrTmpParts(i), 3))
                                 End If
                             End If
                         Next i
-                        strContName = strContName & "[" & .rpU.TranslateExpressForXSLT(Join(arrTmpParts, "~"), .rpU.GetChildNdText(objOwnDocDefRootElm, "name")) & "]"
+                        strContName = strContName & "[" & rpU.TranslateExpressForXSLT(Join(arrTmpParts, "~"), rpU.GetChildNdText(objOwnDocDefRootElm, "name")) & "]"
                     End If
                     If objCntElm.nodeName = "area" Then
-                        strTmpRef = .rpU.GetWordValue(strLnkOffr, "element-reference")
-                        objForEachLnkItmElm = objOwnDocDefRootElm.selectSingleNode("content" & .rXdU.ConvertSimpRefToXDSPath(strTmpRef, False))
+                        strTmpRef = rpU.GetWordValue(strLnkOffr, "element-reference")
+                        objForEachLnkItmElm = objOwnDocDefRootElm.selectSingleNode("content" & rXdU.ConvertSimpRefToXDSPath(strTmpRef, False))
                         If objForEachLnkItmElm Is Nothing Then 'malformed reference
                             GoTo NoItems
                         End If
@@ -192,63 +189,62 @@ Partial Friend Class CblvCrpXDSSegment
                     End If
 
                     ' Captures the field value before the for-each changes the context node.
-                    .rpU.InsertXSLVariable(objSelElm, "actVal", ".")
+                    rpU.InsertXSLVariable(objSelElm, "actVal", ".")
 
-                    objForEachElm = .rpU.InsertXSLForEach(objSelElm, strContName)
-                    .rpU.InsertXSLVariable(objForEachElm, "d" & Id, strPath)
+                    objForEachElm = rpU.InsertXSLForEach(objSelElm, strContName)
+                    rpU.InsertXSLVariable(objForEachElm, "d" & Id, strPath)
 
                     ' Only the first of equal values among same-named siblings gets an option, so
                     ' duplicates appear once.
-                    objIfElm = .rpU.InsertXSLIf(objForEachElm, "not(preceding-sibling::" & objCntElm.getAttribute("name") + "[" & strPath + " = $d" & Id + "])")
+                    objIfElm = rpU.InsertXSLIf(objForEachElm, "not(preceding-sibling::" & objCntElm.getAttribute("name") + "[" & strPath + " = $d" & Id + "])")
 
-                    objOptElm = .rpU.InsertElm(objIfElm, "option")
+                    objOptElm = rpU.InsertElm(objIfElm, "option")
                     objOptElm.setAttribute("value", "{" & strPath & "}")
-                    .rpU.InsertXSLAttribute(.rpU.InsertXSLIf(objOptElm, strPath & " = $actVal"), "selected")
+                    rpU.InsertXSLAttribute(rpU.InsertXSLIf(objOptElm, strPath & " = $actVal"), "selected")
 
                     ' blnInsertDrd is True so user formatting templates are applied to the option
                     ' text.
                     strCont = GetInpValueRef(objOptElm, blnCenter, blnRight, , strPath, True)
-                    .rpU.InsertXSLValueOf(objOptElm, strCont)
+                    rpU.InsertXSLValueOf(objOptElm, strCont)
 
                     ' Extra elements are shown as " (a; b)" after the item, each formatted with
                     ' its own xslt template.
-                    strTmpLnkOffr = .rpU.GetWordValue(strLnkOffr, "next-element-list")
+                    strTmpLnkOffr = rpU.GetWordValue(strLnkOffr, "next-element-list")
                     If strTmpLnkOffr <> "" Then
-                        .rpU.InsertElm(objOptElm, "xsl:text").text = " ("
+                        rpU.InsertElm(objOptElm, "xsl:text").text = " ("
                         arrTmpParts = Split(strTmpLnkOffr, ",")
                         For i = 0 To UBound(arrTmpParts)
-                            If i > 0 Then .rpU.InsertElm(objOptElm, "xsl:text").text = "; "
-                            strCont = GetInpValueRef(objOptElm, blnCenter, blnRight, , .rpU.GetRelRefBetweenGnrl(strSegmRef, arrTmpParts(i)) & "[1]", True, .rpU.GetAttribute(objOwnDocDefRootElm.selectSingleNode("content" & .rXdU.ConvertSimpRefToXDSPath(arrTmpParts(i), False)), "xslt"))
-                            .rpU.InsertXSLValueOf(objOptElm, strCont)
+                            If i > 0 Then rpU.InsertElm(objOptElm, "xsl:text").text = "; "
+                            strCont = GetInpValueRef(objOptElm, blnCenter, blnRight, , rpU.GetRelRefBetweenGnrl(strSegmRef, arrTmpParts(i)) & "[1]", True, rpU.GetAttribute(objOwnDocDefRootElm.selectSingleNode("content" & rXdU.ConvertSimpRefToXDSPath(arrTmpParts(i), False)), "xslt"))
+                            rpU.InsertXSLValueOf(objOptElm, strCont)
                         Next i
-                        .rpU.InsertElm(objOptElm, "xsl:text").text = ")"
+                        rpU.InsertElm(objOptElm, "xsl:text").text = ")"
                     End If
-                    objOptElm = .rpU.InsertElm(objSelElm, "option")
+                    objOptElm = rpU.InsertElm(objSelElm, "option")
                     ' The Initial option is selected when the stored value is the initial one.
-                    .rpU.InsertXSLAttribute(.rpU.InsertXSLIf(objOptElm, "$actVal='" & Initial & "'"), "selected")
-                    .rpU.ApndTextNd(objOptElm, .rpLang("CblvCrpXDSSegment", 3, 3, 1))
+                    rpU.InsertXSLAttribute(rpU.InsertXSLIf(objOptElm, "$actVal='" & Initial & "'"), "selected")
+                    rpU.ApndTextNd(objOptElm, rpLang("CblvCrpXDSSegment", 3, 3, 1))
                     objOptElm.setAttribute("value", Initial)
 
                     'If this value refers to an element which is missing, put the current value
-                    objIfElm = .rpU.InsertXSLIf(objSelElm, "$actVal!='" & Initial & "' and not(" & strElemIdent & "[.=$actVal])")
-                    objOptElm = .rpU.InsertElm(objIfElm, "option")
+                    objIfElm = rpU.InsertXSLIf(objSelElm, "$actVal!='" & Initial & "' and not(" & strElemIdent & "[.=$actVal])")
+                    objOptElm = rpU.InsertElm(objIfElm, "option")
                     objOptElm.setAttribute("value", "{$actVal}")
                     objOptElm.setAttribute("class", "wrongAlb")
                     ' Marked selected so the unmatched stored value stays the chosen one.
                     objOptElm.setAttribute("selected", "")
-                    objOptElm.text = .rpLang("CblvCrpXDSSegment", 3, 4, 1)
+                    objOptElm.text = rpLang("CblvCrpXDSSegment", 3, 4, 1)
                     ' Skips the NoItems block, which is reached only when a reference failed or is
                     ' absent.
                     Exit Sub
                 End If
             End If
 NoItems:
-            .rpU.InsertXSLAttribute(objSelElm, "disabled", True)
-            objOptElm = .rpU.InsertElm(objSelElm, "option")
-            objOptElm.text = .rpLang("CblvCrpXDSSegment", 3, 5, 1)
+            rpU.InsertXSLAttribute(objSelElm, "disabled", True)
+            objOptElm = rpU.InsertElm(objSelElm, "option")
+            objOptElm.text = rpLang("CblvCrpXDSSegment", 3, 5, 1)
             objOptElm.setAttribute("selected", "")
             objOptElm.setAttribute("value", "")
-        End With
     End Sub
 
     ''' <summary>
@@ -264,24 +260,23 @@ NoItems:
         Dim objChooseElm As MSXML2.IXMLDOMElement
         Dim objWhnElm As MSXML2.IXMLDOMElement
         Dim objVarElm As MSXML2.IXMLDOMElement
-        With RpTransfer
-            .rpU.InsertElm(objParElm, "br")
-            objGrpElm = .rpU.InsertElm(objParElm, "table", False, , "", False)
+            rpU.InsertElm(objParElm, "br")
+            objGrpElm = rpU.InsertElm(objParElm, "table", False, , "", False)
             objGrpElm.setAttribute("class", "imgtab")
             objGrpElm.setAttribute("onclick", "udoc.driv.imgChng(this, event.srcElement.name)")
-            objGrpElm = .rpU.InsertElm(objGrpElm, "tbody")
-            objTRElm = .rpU.InsertElm(objGrpElm, "tr")
-            objTDElm = .rpU.InsertElm(objTRElm, "td")
+            objGrpElm = rpU.InsertElm(objGrpElm, "tbody")
+            objTRElm = rpU.InsertElm(objGrpElm, "tr")
+            objTDElm = rpU.InsertElm(objTRElm, "td")
             ' An empty value shows a placeholder div named "load", so a click on it starts loading
             ' an image.
-            objChooseElm = .rpU.InsertXSLChooseAndWhen(objTDElm, ".=''", True)
+            objChooseElm = rpU.InsertXSLChooseAndWhen(objTDElm, ".=''", True)
             objChooseElm = objChooseElm.parentNode
-            objDivElm = .rpU.InsertElm(CType(objChooseElm.firstChild, MSXML2.IXMLDOMElement), "div")
-            objDivElm.text = .rpLang("CblvCrpXDSSegment", 3, 6, 1)
+            objDivElm = rpU.InsertElm(CType(objChooseElm.firstChild, MSXML2.IXMLDOMElement), "div")
+            objDivElm.text = rpLang("CblvCrpXDSSegment", 3, 6, 1)
             objDivElm.setAttribute("class", "noimag")
             objDivElm.setAttribute("name", "load")
-            objWhnElm = .rpU.InsertXSLWhen(objChooseElm, "@source[.!='']")
-            objImgElm = .rpU.InsertElm(objWhnElm, "img")
+            objWhnElm = rpU.InsertXSLWhen(objChooseElm, "@source[.!='']")
+            objImgElm = rpU.InsertElm(objWhnElm, "img")
             objImgElm.setAttribute("src", "/{.}?{@source}~session={$sessionId}")
             objImgElm.setAttribute("name", "prew")
             objImgElm.setAttribute("alt", "{.}")
@@ -290,22 +285,21 @@ NoItems:
             If FTypePart2 <> "0" Then objImgElm.setAttribute("height", FTypePart2)
             ' The last branch of the choose serves values with no @source. The image is fetched by
             ' document key, array id plus dadKey, and field id.
-            objVarElm = .rpU.InsertXSLVariable(objChooseElm.lastChild, "dadKey")
-            .rpU.InsertXSLCallTemplate(objVarElm, "getDadKey")
-            objImgElm = .rpU.InsertElm(objChooseElm.lastChild, "img")
+            objVarElm = rpU.InsertXSLVariable(objChooseElm.lastChild, "dadKey")
+            rpU.InsertXSLCallTemplate(objVarElm, "getDadKey")
+            objImgElm = rpU.InsertElm(objChooseElm.lastChild, "img")
             objImgElm.setAttribute("src", "/{.}?type=" & OwnDbDocName & "~key={$dKeyNo}~arrayid=" & DADId & "{$dadKey}~fieldid=" & DADFieldId & "~session={$sessionId}")
             objImgElm.setAttribute("name", "prew")
             objImgElm.setAttribute("alt", "{.}")
             If FTypePart1 <> "0" Then objImgElm.setAttribute("width", FTypePart1)
             If FTypePart2 <> "0" Then objImgElm.setAttribute("height", FTypePart2)
-            objTDElm = .rpU.InsertElm(objTRElm, "TD")
+            objTDElm = rpU.InsertElm(objTRElm, "TD")
             objTDElm.setAttribute("style", "vertical-align: top")
-            AddOneImgTool(objTDElm, "load", True, "filesystem.png", .rpLang("CblvCrpXDSSegment", 3, 7, 1), False)
-            AddOneImgTool(objTDElm, "book", , "img-book.png", .rpLang("CblvCrpXDSSegment", 3, 8, 1))
-            AddOneImgTool(objTDElm, "getb", , "book-img.png", .rpLang("CblvCrpXDSSegment", 3, 9, 1))
-            AddOneImgTool(objTDElm, "prew", , "preview.png", .rpLang("CblvCrpXDSSegment", 3, 10, 1))
-            AddOneImgTool(objTDElm, "cler", True, "clear.png", .rpLang("CblvCrpXDSSegment", 3, 11, 1))
-        End With
+            AddOneImgTool(objTDElm, "load", True, "filesystem.png", rpLang("CblvCrpXDSSegment", 3, 7, 1), False)
+            AddOneImgTool(objTDElm, "book", False, "img-book.png", rpLang("CblvCrpXDSSegment", 3, 8, 1))
+            AddOneImgTool(objTDElm, "getb", False, "book-img.png", rpLang("CblvCrpXDSSegment", 3, 9, 1))
+            AddOneImgTool(objTDElm, "prew", False, "preview.png", rpLang("CblvCrpXDSSegment", 3, 10, 1))
+            AddOneImgTool(objTDElm, "cler", True, "clear.png", rpLang("CblvCrpXDSSegment", 3, 11, 1))
     End Sub
 
 End Class

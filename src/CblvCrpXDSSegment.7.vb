@@ -128,7 +128,7 @@ Partial Friend Class CblvCrpXDSSegment
                     ' A new header line starts only when Me(objAPElm) holds and at least one
                     ' column has already been laid out. intColSpanFromLeft keeps the widest
                     ' finished line.
-                    If Me(objAPElm) And intSeqNo > 0 Then
+                    If HasSegmLeftBreak(objAPElm) And intSeqNo > 0 Then
                         If RpTransfer.rpU.GetAttribute(objAPElm, "appear-if") <> "" Then
                             ' A column with an appear-if adds 24 to the finished line.
                             intAppCol = intAppCol + 24

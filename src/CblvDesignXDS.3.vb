@@ -82,7 +82,7 @@ Partial Friend Class CblvDesignXDS
 
     Public ReadOnly Property XdsNoDestinationNdLst(Optional ByVal blnOnlyChanged As Boolean = False) As MSXML2.IXMLDOMNodeList
         Get
-            Return mobjDat.XdsNoDestinationNdLst(blnOnlyChanged)
+            Return mobjDat.NoDestinationXdsNdLst(blnOnlyChanged)
         End Get
     End Property
 

@@ -546,13 +546,13 @@ ErrHandl:
 
     End Sub
 
-    Public ReadOnly Property RpError() As CError
+    Public ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
         Get
             RpError = mobjError
         End Get
     End Property
 
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
         Get
             Parameters = ""
         End Get

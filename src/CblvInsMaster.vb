@@ -468,13 +468,13 @@ Friend Class CblvInsMaster
 
 #Region "_CMainCLASS"
 
-    Public ReadOnly Property RpError() As CError
+    Public ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
         Get
             Return mobjError
         End Get
     End Property
 
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
         Get
             Return mstrParams
         End Get
@@ -835,7 +835,7 @@ Friend Class CblvInsMaster
                                     rpLang("CblvInsMaster", 3, 9, 1) & _
                                     " [" & strName & "]" & vbNewLine + vbNewLine + _
                                     rpLang("CblvInsMaster", 3, 11, 1), _
-                                "InstallCustomUpdates", "CblvInsMaster", "")
+                                "CblvInsMaster", "InstallCustomUpdates", "")
                             Exit Function
                         Else
 

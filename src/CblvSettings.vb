@@ -1151,6 +1151,11 @@ L0:
             System = mobjSystem
         End Get
     End Property
+    ReadOnly Property System_Renamed() As CdatRpSystemNames
+        Get
+            System_Renamed = System
+        End Get
+    End Property
     ReadOnly Property AppSettings() As CdatAppSets
         Get
             AppSettings = mobjAppSettings

@@ -556,7 +556,7 @@ Friend Class CblvToolBrimeriaCreator
 
             ' The transform uses the make-cxd.xsl copy patched with the user parameters at 281.
             ' makePageForNode receives true() only when page definitions were requested.
-            objBranchDom = Uts.ApplyTemplate(objOwnerElm, , "makePageForNode:" & IIf(mblnMakePgCxDefs, "true", "false") & "()", True, , , , , , mobjMkTmp.DOM)
+            objBranchDom = Uts.ApplyTemplate(objOwnerElm, "", "makePageForNode:" & IIf(mblnMakePgCxDefs, "true", "false") & "()", True, , , , , , mobjMkTmp.DOM)
 
             If mblnDebugPreview Then
 

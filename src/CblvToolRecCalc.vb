@@ -524,7 +524,7 @@ Friend Class CblvToolRecCalc
 
                 NameArguments("date", objFnXProtElm)
 
-                varValue.longVal = Day(avarArgsValue(0).dateVal)
+                varValue.longVal = DateAndTime.Day(avarArgsValue(0).dateVal)
                 varValue.valType = "long"
 
             Case "round" 'number,nRoundTo

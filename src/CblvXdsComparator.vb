@@ -107,7 +107,7 @@ Friend Class CblvXdsComparator
 
         ' The result is set before saving; it is False when any error was kept as a stop reason
         ' during cumulation.
-        Me.MarkChangesInMergeXds = Not mblnAnyHidenError
+        MarkChangesInMergeXds = Not mblnAnyHidenError
 
         With objDatNewXds
             If .Save("complete") = False Then
@@ -169,7 +169,7 @@ Friend Class CblvXdsComparator
 
         Next
 
-        Me.MarkChangesInInterfaces = True
+        MarkChangesInInterfaces = True
 
     End Function
 

@@ -637,9 +637,9 @@ L0:
         For lngBranchIndex As Long = 0 To BranchHistoryNodeList.length - 1
             objBranchElem = _
                 BranchHistoryNodeList(lngBranchIndex)
-            BranchHistoryStrings(lngBranchIndex) = _
+            BranchHistoryStrings.SetValue( _
               objBranchElem.getAttribute("code") & _
-                IIf(blnAddDescr, ":" & objBranchElem.getAttribute("descr"), "")
+                IIf(blnAddDescr, ":" & objBranchElem.getAttribute("descr"), ""), lngBranchIndex)
         Next
     End Function
 
@@ -651,9 +651,9 @@ L0:
         For lngBranchIndex As Long = 0 To BranchNodeList.length - 1
             objBranchElem = _
                 BranchNodeList(lngBranchIndex)
-            BranchStrings(lngBranchIndex) = _
+            BranchStrings.SetValue( _
               objBranchElem.getAttribute("code") & _
-                IIf(blnAddDescr, ":" & objBranchElem.getAttribute("descr"), "")
+                IIf(blnAddDescr, ":" & objBranchElem.getAttribute("descr"), ""), lngBranchIndex)
         Next
     End Function
 
@@ -670,8 +670,8 @@ L0:
             ' history entry yet.
             If BranchHistoryGet(strBranchStrings(lngBranchIndex)) Is Nothing Then
                 ReDim Preserve BranchInstanceStrings(UBound(BranchInstanceStrings) + 1)
-                BranchInstanceStrings(UBound(BranchInstanceStrings)) = _
-                    strBranchStrings(lngBranchIndex)
+                BranchInstanceStrings.SetValue( _
+                    strBranchStrings(lngBranchIndex), UBound(BranchInstanceStrings))
             End If
         Next
     End Function

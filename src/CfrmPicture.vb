@@ -107,7 +107,7 @@ Friend Class CfrmPicture
         '
         Get
             '
-            Return RpTransfer.rpFrmLdr.Wizard.Image2.Image
+            Return RpTransfer.rpFrmLdr.Wizard.Image2.ImageLocation
         End Get
         '
         Set(ByVal Value As String)

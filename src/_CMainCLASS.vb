@@ -11,4 +11,6 @@ Friend Interface _CMainCLASS
     ' Displayes the Detiails Face
     '**
     Sub ShowDetails()
+    ReadOnly Property RpError As CError
+    Property Parameters As String
 End Interface

@@ -17,4 +17,5 @@ Friend Interface _CblvCmpChild
     ReadOnly Property WasAnythingCompleted As Boolean
     Sub SetEl(ByRef objElement As IXMLDOMElement)
     ReadOnly Property Node As IXMLDOMNode
+    ReadOnly Property RpError As CError
 End Interface

@@ -54,11 +54,6 @@ Friend Class CblvCmpDocumentDefs
         End Get
     End Property
 
-    Public ReadOnly Property RpError() As CError
-        Get
-            RpError = mobjError
-        End Get
-    End Property
     Private Sub Class_Initialize_Renamed()
         mobjSpecFuns = rpCompleting.SpecFuns
         mobjNotCompleted = New CblvCmpNotCompleted

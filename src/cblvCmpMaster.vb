@@ -1689,7 +1689,7 @@ L0:
             Return mobjMappsTDat.DOM
         End Get
     End Property
-    Public ReadOnly Property RpError() As CError
+    Public ReadOnly Property RpError() As CError Implements _CMainCLASS.RpError
         Get
             Return mobjError
         End Get
@@ -1699,7 +1699,7 @@ L0:
             Return mobjError
         End Get
     End Property
-    Public Property Parameters() As String
+    Public Property Parameters() As String Implements _CMainCLASS.Parameters
         'Use for start only in special compile mode. 
         Get
             Parameters = ""
@@ -2121,6 +2121,7 @@ ExitPoint:
     End Sub
     Public Sub New()
         MyBase.New()
+        rpCompleting = Me
         Class_Initialize_Renamed()
     End Sub
 

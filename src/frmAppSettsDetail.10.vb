@@ -153,7 +153,7 @@ Partial Friend Class frmAppSettsDetail
                 End If
             Case "folder"
                 ' A non-empty folder must end with a backslash.
-                If txtSrvCfgValue.Text <> "" And Right(txtSrvCfgValue.Text, 1) <> "\" Then : strOut = rpLang("frmAppSettsDetail", 53, 2)
+                If txtSrvCfgValue.Text <> "" And Strings.Right(txtSrvCfgValue.Text, 1) <> "\" Then : strOut = rpLang("frmAppSettsDetail", 53, 2)
                 Else 'OK
                 End If
             Case "boolean"

@@ -259,10 +259,6 @@ Partial Friend Class frmAppSettsDetail
         Call BrowseFolder(txtFldSrvWebRoot, RpTransfer.rpLang("frmAppSettsDetail", 2, 3, 1, False, "", False))
     End Sub
 
-    Private Sub cmdFldAppAppsRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFldAppAppsRemove.Click
-
-    End Sub
-
     Private Sub cmdActionAreas_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdActionAreas.Click
         dlgActionsSorting.ShowDialog()
     End Sub

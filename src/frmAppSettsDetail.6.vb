@@ -147,7 +147,7 @@ Partial Friend Class frmAppSettsDetail
         SolveQuavarelStructFileName = strStructFile
     End Function
 
-    Private Sub cmdFldSrvSystem_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdFldSystem.Click
+    Private Sub cmdFldSrvSystem_Click(eventSender As System.Object, eventArgs As System.EventArgs)
         Call BrowseFolder(txtFldSrvWebRoot, RpTransfer.rpLang("frmAppSettsDetail", 2, 2, 1, False, "", False))
     End Sub
 

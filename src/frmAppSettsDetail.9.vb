@@ -128,10 +128,6 @@ Partial Friend Class frmAppSettsDetail
         rpSettings.AppSettings.StopDtwChange = IIf(chkCmpStpDtwChange.CheckState = CheckState.Checked, True, False)
     End Sub
 
-    Private Sub btnCusAddOtherLang_Click(sender As Object, e As EventArgs) Handles cmdCusAddOtherLang.Click
-
-    End Sub
-
 #End Region
 #Region "Folders Applications"
     Private Sub cmdFldAppServicesAddWsdl_Click(sender As Object, e As EventArgs) Handles cmdFldAppServicesAddWsdl.Click

@@ -261,7 +261,7 @@ Partial Friend Class frmAppSettsDetail
 		
 	End Sub
 	
-	Private Sub txtCusDivision_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCusDivision.TextChanged, txtCusWebURI.TextChanged
+	Private Sub txtCusDivision_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCusDivision.TextChanged
 		
 		If mblnStopWriteChange Then Exit Sub
 		

@@ -365,7 +365,7 @@ Partial Friend Class frmMain
     Function RemoveLastAppSettings(ByRef intPosition As Short) As Boolean
         ' The position is 1-based, while RemoveAt takes position minus 1, so position 1 removes
         ' entry 0. The view is refreshed even when removal fails.
-        RemoveLastAppSettings = rpData.RemoveAt(intPosition - 1)
+        RemoveLastAppSettings = rpData.RemoveLastAppListItem(intPosition - 1)
         RefreshView()
     End Function
     

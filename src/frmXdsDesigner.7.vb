@@ -6,6 +6,7 @@ Imports MSXML2
 
 Partial Friend Class frmXdsDesigner
 	Inherits System.Windows.Forms.Form
+	Private Const msClassName As String = "frmXdsDesigner"
 	
 	
 	Private Sub ChangeDefPageContent(Optional ByRef intKind As Short = 0)

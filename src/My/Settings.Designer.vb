@@ -53,9 +53,9 @@ Namespace My
     Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.sellaVan.My.MySettings
+        Friend ReadOnly Property Settings() As Global.sellaVan.MySettings
             Get
-                Return Global.sellaVan.My.MySettings.Default
+                Return Global.sellaVan.MySettings.Default
             End Get
         End Property
     End Module
