@@ -3,6 +3,7 @@ Public Class StartTests
     <Fact>
     Public Sub StartShowsShippedWorkFolderAndItsVersion()
         Dim strWork As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../work-folder"))
+        RpTransfer.rpSettings.AppSettings.Loaded = False   ' as at a start: no application open (other tests open one)
         RpTransfer.rpData.WorkFolder = strWork
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
         Dim frm As New frmMain
