@@ -53,6 +53,7 @@ Friend Class CdatConfigVer
         If strFileName = "" Then strFileName = mstrFileName
         If strFileName = "" Then strFileName = rpSettings.System.FlDevlConfigVer
         Try
+            If rpU.MyDir(strFolder, FileAttribute.Directory) = "" Then rpU.MakeFolderWay(strFolder, True, False)
             mobjXMLConfigVer.save(strFolder & "\" & strFileName)
         Catch ex As Exception
             mobjError.AdoptContent(bdGenerateError006(rpLang("CdatConfigVer", 1, 2, 1) & strFolder & "\" & strFileName))

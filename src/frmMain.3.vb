@@ -201,12 +201,9 @@ Partial Friend Class frmMain
                     Me.Text = rpTransfer.rpU.GetFileNmAndWay(.FolderAndFile)(1) & " - " & rpTransfer.rpData.Caption
                 End If
                 Me.Text = rpTransfer.rpData.CaptionSmall & " - " & .BasicCustomerName
-                If .VersionsCount > 0 Then
-                    ' Requires the combo to hold at least one item whenever VersionsCount is above
-                    ' zero, because Items(Count - 1) with an empty list throws
-                    ' ArgumentOutOfRangeException. The last combo entry is rewritten to describe
-                    ' the last version, and the "T" between date and time in create-time becomes a
-                    ' space.
+                If cmbAppVersions.Items.Count > 0 Then
+                    ' The last combo entry is rewritten to describe the last version, and the "T"
+                    ' between date and time in create-time becomes a space.
                     Me.cmbAppVersions.Items(cmbAppVersions.Items.Count - 1) = .VersionsLastVersionPropertyValue("subfolder") & " [" & .VersionsLastVersionPropertyValue("status") & "]  (" & Replace(.VersionsLastVersionPropertyValue("create-time"), "T", " ") & ") " & .VersionsLastVersionPropertyValue("caption")
                 End If
             Else

@@ -306,7 +306,6 @@ Partial Class frmWizard
         Me.Controls.Add(Me.Check2)
         Me.Controls.Add(Me.Check3)
         Me.Controls.Add(Me.Text1)
-        Me.Controls.Add(Me.Combo1)
         Me.Controls.Add(Me.List1)
         Me.Controls.Add(Me.List3)
         Me.Controls.Add(Me.List4Courier)
@@ -322,10 +321,11 @@ Partial Class frmWizard
         Me.Controls.Add(Me.cmdClose)
         Me.Controls.Add(Me.Image2)
         Me.Controls.Add(Me.lblList4Caption)
-        Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Combo1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.lblMainCaption)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False

@@ -1,4 +1,3 @@
-Option Compare Text
 ''' <summary>
 ''' The shared wizard window (rpFrmLdr.Wizard). The page objects (CfrmInfo, CfrmDoing, ...) borrow
 ''' its controls and lay them out; TypeOfForm names the page built last, and every control event
@@ -181,13 +180,13 @@ Friend Class frmWizard
         End Try
     End Sub
 
-    Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check1.CheckStateChanged
+    Private Sub Check1_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check1.CheckedChanged
         DriverOn("Check1", "Click")
     End Sub
-    Private Sub Check2_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check2.CheckStateChanged
+    Private Sub Check2_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check2.CheckedChanged
         DriverOn("Check2", "Click")
     End Sub
-    Private Sub Check3_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check3.CheckStateChanged
+    Private Sub Check3_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check3.CheckedChanged
         DriverOn("Check3", "Click")
     End Sub
     Private Sub Text1_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Text1.TextChanged

@@ -6,7 +6,6 @@ Imports System.Net
 Imports System.Runtime.CompilerServices
 Imports System.Text
 Imports System.Xml
-Imports System.Xml.XPath
 Imports System.Xml.Xsl
 
 Namespace Global.MSXML2
@@ -87,7 +86,7 @@ Namespace Global.MSXML2
             End Get
         End Property
 
-        Public Overridable ReadOnly Property nodeName() As String
+        Public ReadOnly Property nodeName() As String
             Get
                 Return mobjNode.Name
             End Get
@@ -142,24 +141,18 @@ Namespace Global.MSXML2
         End Property
 
         ' Null for elements and documents, as in MSXML
-        Public Property nodeValue() As Object
+        Public ReadOnly Property nodeValue() As Object
             Get
                 If mobjNode.Value Is Nothing Then Return DBNull.Value
                 Return mobjNode.Value
             End Get
-            Set(ByVal value As Object)
-                mobjNode.Value = CStr(value)
-            End Set
         End Property
 
         ' no schema data types are used: the text
-        Public Property nodeTypedValue() As Object
+        Public ReadOnly Property nodeTypedValue() As Object
             Get
                 Return mobjNode.InnerText
             End Get
-            Set(ByVal value As Object)
-                mobjNode.InnerText = CStr(value)
-            End Set
         End Property
 
         Public ReadOnly Property parentNode() As IXMLDOMNode
@@ -228,7 +221,7 @@ Namespace Global.MSXML2
             Return Wrap(mobjNode.AppendChild(Adopt(newChild)))
         End Function
 
-        Public Function insertBefore(ByVal newChild As IXMLDOMNode, Optional ByVal refChild As Object = Nothing) As IXMLDOMNode
+        Public Function insertBefore(ByVal newChild As IXMLDOMNode, ByVal refChild As Object) As IXMLDOMNode
             If TypeOf refChild Is IXMLDOMNode Then
                 Return Wrap(mobjNode.InsertBefore(Adopt(newChild), Unwrap(refChild)))
             End If
@@ -237,10 +230,6 @@ Namespace Global.MSXML2
 
         Public Function removeChild(ByVal childNode As IXMLDOMNode) As IXMLDOMNode
             Return Wrap(mobjNode.RemoveChild(childNode.mobjNode))
-        End Function
-
-        Public Function replaceChild(ByVal newChild As IXMLDOMNode, ByVal oldChild As IXMLDOMNode) As IXMLDOMNode
-            Return Wrap(mobjNode.ReplaceChild(Adopt(newChild), oldChild.mobjNode))
         End Function
 
         Public Overridable Function cloneNode(ByVal deep As Boolean) As IXMLDOMNode
@@ -261,10 +250,31 @@ Namespace Global.MSXML2
             Return New IXMLDOMNodeList(lstNodes)
         End Function
 
+        ' MSXML names the encoding of its string output "UTF-16" (in the declaration and the html meta element)
+        Private Class Utf16Writer
+            Inherits StringWriter
+
+            Private Class Utf16Encoding
+                Inherits UnicodeEncoding
+
+                Public Overrides ReadOnly Property WebName() As String
+                    Get
+                        Return "UTF-16"
+                    End Get
+                End Property
+            End Class
+
+            Public Overrides ReadOnly Property Encoding() As Encoding
+                Get
+                    Return New Utf16Encoding
+                End Get
+            End Property
+        End Class
+
         ' XSLT 1.0 on this node; the output text
         Public Function transformNode(ByVal stylesheet As IXMLDOMNode) As String
             Dim objXslt As XslCompiledTransform = IXMLDOMDocument.CompileXslt(stylesheet)
-            Using objWriter As New StringWriter
+            Using objWriter As New Utf16Writer
                 objXslt.Transform(mobjNode.CreateNavigator(), Nothing, objWriter)
                 Return objWriter.ToString()
             End Using
@@ -453,7 +463,6 @@ Namespace Global.MSXML2
         Public srcText As String = ""
         Public line As Integer
         Public linepos As Integer
-        Public url As String = ""
     End Class
 
     Public Class IXMLDOMDocument
@@ -520,10 +529,6 @@ Namespace Global.MSXML2
             Return Wrap(Doc.CreateNode(CType(CInt(Type), XmlNodeType), name, namespaceURI))
         End Function
 
-        Public Function getElementsByTagName(ByVal tagName As String) As IXMLDOMNodeList
-            Return New IXMLDOMNodeList(Doc.GetElementsByTagName(tagName))
-        End Function
-
         Public ReadOnly Property parseError() As IXMLDOMParseError
             Get
                 Return mobjParseError
@@ -550,22 +555,6 @@ Namespace Global.MSXML2
             End Select
         End Sub
 
-        Public Function getProperty(ByVal name As String) As Object
-            Select Case name
-                Case "SelectionLanguage"
-                    Return "XPath"
-                Case "SelectionNamespaces"
-                    Return mstrSelNamespaces
-                Case "AllowDocumentFunction"
-                    Return mblnAllowDocumentFunction
-                Case "AllowXsltScript"
-                    Return mblnAllowXsltScript
-                Case "ResolveExternals"
-                    Return resolveExternals
-            End Select
-            Return Nothing
-        End Function
-
         ' the prefixes of SelectionNamespaces ("xmlns:p='uri' xmlns:q='uri2'")
         Friend ReadOnly Property NamespaceManager() As XmlNamespaceManager
             Get
@@ -589,6 +578,7 @@ Namespace Global.MSXML2
 
         Private Function ReaderSettings() As XmlReaderSettings
             Dim objSettings As New XmlReaderSettings
+            objSettings.CloseInput = True
             objSettings.DtdProcessing = DtdProcessing.Parse
             If resolveExternals Then objSettings.XmlResolver = New XmlUrlResolver Else objSettings.XmlResolver = Nothing
             Return objSettings
@@ -606,7 +596,6 @@ Namespace Global.MSXML2
                 mobjParseError.errorCode = ex.HResult
                 If mobjParseError.errorCode = 0 Then mobjParseError.errorCode = -1
                 mobjParseError.reason = ex.Message
-                mobjParseError.url = strUrl
                 If TypeOf ex Is XmlException Then
                     mobjParseError.line = CType(ex, XmlException).LineNumber
                     mobjParseError.linepos = CType(ex, XmlException).LinePosition
@@ -639,7 +628,6 @@ Namespace Global.MSXML2
                 mobjParseError = New IXMLDOMParseError
                 mobjParseError.errorCode = If(ex.HResult = 0, -1, ex.HResult)
                 mobjParseError.reason = ex.Message
-                mobjParseError.url = strSource
                 ReplaceXmlDoc(New XmlDocument, "")
                 Return False
             End Try

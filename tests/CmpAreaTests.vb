@@ -14,6 +14,7 @@ Public Class CmpAreaTests
         Assert.True(RpTransfer.rpSettings.System_Renamed.Load(mstrApp))
         Assert.True(RpTransfer.rpSettings.NewClientApp(True))
         RpTransfer.rpSettings.AppSettings.BasicReplicFoldersSystem = mstrApp & "\sys"
+        RpTransfer.rpSettings.AppSettings.Changed = False
         Assert.True(RpTransfer.rpSettings.ConfigVer.Load(mstrApp & "\dev"))
         Return mstrApp
     End Function
