@@ -113,14 +113,15 @@ Friend Class CblvTlsMaster
       If Not CloseChangedTaskCheck() Then Exit Sub
       frmTools.ClearAllLists()
       If Not SetToolMasterByToolName(strToolName) Then Exit Sub
+      ' The empty name clears the old tool's task first, so the new tool's own task is set.
+      mobjData.Settings.ActualToolName = ""
       mobjData.Settings.ActualToolName = strToolName
       If mobjData.Settings.ActualToolName = "" Then Exit Sub
       If Not mobjToolMaster.OpenToolDriver Then
         mobjData.Settings.ActualToolName = ""
         Exit Sub
       End If
-      ' The task subfolder is not reset on a tool switch, so the new tool opens the same
-      ' subfolder; if that fails, the tool name is cleared.
+      ' If the new tool's task fails to open, the tool name is cleared.
       If mobjData.Settings.ActualToolTaskSubfolder <> "" Then
         If Not mobjToolMaster.OpenTaskDriver Then
           mobjData.Settings.ActualToolName = ""

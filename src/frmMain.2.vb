@@ -86,8 +86,8 @@ Partial Friend Class frmMain
             rpFrmLdr.Wizard.SetStepReference(objNewApp)
             objNewApp.StartWizard(False)
             ReadPossibleError(objNewApp.RpError)
-            ' The view is refreshed with True only after any wizard error has been shown.
-            RefreshView(True)
+            ' The view is refreshed only after any wizard error has been shown.
+            RefreshView(False)
         End If
     End Sub
     

@@ -28,7 +28,7 @@ Friend Class frmToolTaskNm
         ' survive reactivation.
         If Not blnOK Then Exit Sub
         mblnOpened = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub frmTaskName_Activated(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Me.Activated

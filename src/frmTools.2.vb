@@ -82,6 +82,8 @@ Partial Friend Class frmTools
         lblOptionTxt10.Visible = False
         lblOptionTxt11.Visible = False
         lblOptionTxt12.Visible = False
+        lblOptionTxt13.Visible = False
+        lblOptionTxt14.Visible = False
         lblOptionTxa01.Visible = False
         lblOptionTxa02.Visible = False
         lblOptionTxa03.Visible = False

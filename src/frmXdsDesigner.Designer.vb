@@ -580,7 +580,7 @@ Partial Class frmXdsDesigner
         'lblRedTest
         '
         Me.lblRedTest.BackColor = System.Drawing.Color.Red
-        Me.lblRedTest.Location = New System.Drawing.Point(0, 751)
+        Me.lblRedTest.Location = New System.Drawing.Point(0, 690)
         Me.lblRedTest.Name = "lblRedTest"
         Me.lblRedTest.Size = New System.Drawing.Size(10, 10)
         Me.lblRedTest.TabIndex = 9
@@ -2014,7 +2014,7 @@ Partial Class frmXdsDesigner
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1184, 761)
+        Me.ClientSize = New System.Drawing.Size(1024, 700)
         Me.Controls.Add(Me.pctHideAll)
         Me.Controls.Add(Me.pctAlert)
         Me.Controls.Add(Me.pctAddItem)

@@ -59,6 +59,7 @@ Public Class ConfigVerTests
         RpTransfer.rpData.WorkFolder = strWf
         With RpTransfer.rpSettings
             Assert.True(.LoadSystemAndLanguage())
+            .AppSettings.Changed = False   ' nothing unsaved from other tests, as at a start
             Assert.True(.OpenClientApp(strApp & "\app.xml"))
             ' the main window's "add version" button, saved in the new-version window
             WhenShown(Sub()
