@@ -7,6 +7,7 @@ Imports Xunit
 Public Class CmpAreaTests
 
     Private Shared mstrApp As String
+    Private Shared mstrWorkFolder As String
 
     ''' <summary>Makes the folders once; sets the global settings on every call, as other test classes change them.</summary>
     Private Shared Function OpenTestApp() As String
@@ -24,6 +25,7 @@ Public Class CmpAreaTests
         Do Until Directory.Exists(Path.Combine(strWf, "work-folder"))
             strWf = Path.GetDirectoryName(strWf.TrimEnd("/"c, "\"c))
         Loop
+        mstrWorkFolder = Path.Combine(strWf, "work-folder")
         mstrApp = Path.Combine(Path.GetTempPath(), "sv-cmp-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(mstrApp & "/dev")
         File.Copy(Path.Combine(strWf, "work-folder", "system.xcf"), mstrApp & "/system.xcf")
@@ -137,6 +139,45 @@ Public Class CmpAreaTests
         Assert.Equal(1, objAnalyse.GetMergeDocList().length)
         Assert.Equal("addr", objAnalyse.GetArTmpDefElm("addr").selectSingleNode("name").text)
         Assert.NotNull(objAnalyse.GetDocDefElm("order"))
+    End Sub
+
+    <Fact>
+    Public Sub WizardCompletionStepCompletesTheAreasAndTheAnalysisCountsThem()
+        Dim strWf As String = OpenTestApp() & "-wf"
+        For Each strFile As String In Directory.GetFiles(mstrWorkFolder, "*", SearchOption.AllDirectories)
+            Directory.CreateDirectory(Path.GetDirectoryName(strWf & strFile.Substring(mstrWorkFolder.Length)))
+            File.Copy(strFile, strWf & strFile.Substring(mstrWorkFolder.Length))
+        Next
+        Directory.CreateDirectory(strWf & "/app/vers")
+        File.WriteAllText(strWf & "/app/shop.xds", "<XDS><Group_Definitions><DocGroup name='shop'/></Group_Definitions><Final_Definitions><Definition_Group><DocumentDef><name>users</name><group>shop</group><users-register>true</users-register><content>" &
+                          "<area name='login'><element name='userid' data='type:varchar' mapp-to-user='userid'/><element name='password' data='type:varchar' mapp-to-user='password'/><element name='role' data='type:number' mapp-to-user='role'/></area>" &
+                          "<area name='person'><element name='displayname' data='type:varchar' mapp-to-user='displayname'/><element name='email' data='type:varchar' mapp-to-user='email'/><element name='lang' data='type:varchar' mapp-to-user='lang'/>" &
+                          "<element name='mail_profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/></area></content></DocumentDef></Definition_Group></Final_Definitions></XDS>")
+        RpTransfer.rpData.WorkFolder = strWf
+        With RpTransfer.rpSettings
+            Assert.True(.LoadSystemAndLanguage())
+            Assert.True(.NewClientApp(True))
+            .AppSettings.BasicReplicFoldersAppSyst = strWf & "\app"
+            .AppSettings.BasicReplicFoldersVersions = strWf & "\app\vers"
+            .AppSettings.BasicCustomerDefaultLang = "cs"
+            .AppSettings.VersionsAddVersion("first", "01", "00", "00", "", "0", "ver01-00-00")
+            .AppSettings.Save(strWf & "\app\app.xcf")
+            .ConfigVer.SetAsNew()
+            Assert.True(.IsPossibleToStartCreation(False), .RpError.Description)
+            .ConfigVer.CreationInputsXDSMain = strWf & "\app\shop.xds"
+            .ConfigVer.CreationInputsXDSOnlyMain = True
+        End With
+        RpTransfer.rpFrmLdr.Wizard.FormDoing.Create()
+        Dim objMaster As New CblvCmpMaster
+        objMaster.CompleteXDS()
+        Assert.True(objMaster.RpError.Number = 0, objMaster.RpError.Description)
+        Assert.Equal("1", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+        ' the complete XDS: both areas and the x_common area the completion inserts, completed as own areas
+        Dim objXds As New CdatXDS
+        Assert.True(objXds.Load("complete"))
+        Assert.Equal(3, objXds.DOM.selectNodes("//DocumentDef[name='users']/content/area[@source='own::' and @xsource-way='none' and @short and @icon]").length)
+        ' the analysis window's counts for the version
+        Assert.Contains(RpTransfer.rpLang("CblvCmpAnalyse", 1, 1, 2) & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 1) & "3" & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 2) & "3" & vbCrLf, New CblvCmpAnalyse().CountCompleteSegments(False, "users"))
     End Sub
 
 End Class
