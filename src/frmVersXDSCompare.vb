@@ -70,7 +70,11 @@ Public Class frmVersXDSCompare
         If IO.File.Exists(strSavedXds) Then bytSavedXds = IO.File.ReadAllBytes(strSavedXds)
         Me.Cursor = Cursors.WaitCursor
         blnMarked = objComparator.MarkChangesInMergeXds(objNewXds, objOrigXds)
-        If Not bytSavedXds Is Nothing Then IO.File.WriteAllBytes(strSavedXds, bytSavedXds)
+        If Not bytSavedXds Is Nothing Then
+            IO.File.WriteAllBytes(strSavedXds, bytSavedXds)
+        ElseIf IO.File.Exists(strSavedXds) Then
+            IO.File.Delete(strSavedXds)
+        End If
         Me.Cursor = Cursors.Default
         If Not blnMarked Then
             MsgBox(rpLang("frmVersXDSCompare", 1, 2, 1, False, "", False) & vbNewLine & vbNewLine & objComparator.RpError.Description, vbOKOnly, rpData.Caption)
