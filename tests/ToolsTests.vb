@@ -22,6 +22,7 @@ Public Class ToolsTests
     <Fact>
     Public Sub EveryFormIsCreatedWithoutResourceError()
         Dim strFailed As New List(Of String)
+        Assert.True(RpTransfer.rpSettings.NewClientApp(True))   ' an application with no server yet: no form asks for one
         For Each typForm As Type In GetType(frmTools).Assembly.GetTypes()
             If Not GetType(Form).IsAssignableFrom(typForm) OrElse typForm.IsAbstract OrElse typForm.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
             Try
@@ -30,6 +31,7 @@ Public Class ToolsTests
                 strFailed.Add(typForm.Name & ": " & ex.GetBaseException().Message)
             End Try
         Next
+        RpTransfer.rpSettings.AppSettings.Changed = False
         Assert.Empty(strFailed)
     End Sub
 
