@@ -7,7 +7,6 @@ Imports Xunit
 Public Class CmpAreaTests
 
     Private Shared mstrApp As String
-    Private Shared mstrWorkFolder As String
 
     ''' <summary>Makes the folders once; sets the global settings on every call, as other test classes change them.</summary>
     Private Shared Function OpenTestApp() As String
@@ -21,14 +20,9 @@ Public Class CmpAreaTests
     End Function
 
     Private Shared Sub MakeTestApp()
-        Dim strWf As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strWf, "work-folder"))
-            strWf = Path.GetDirectoryName(strWf.TrimEnd("/"c, "\"c))
-        Loop
-        mstrWorkFolder = Path.Combine(strWf, "work-folder")
         mstrApp = Path.Combine(Path.GetTempPath(), "sv-cmp-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(mstrApp & "/dev")
-        File.Copy(Path.Combine(strWf, "work-folder", "system.xcf"), mstrApp & "/system.xcf")
+        File.Copy(Path.Combine(ShippedWorkFolder(), "system.xcf"), mstrApp & "/system.xcf")
         Directory.CreateDirectory(mstrApp & "/sys/temps")
         File.WriteAllText(mstrApp & "/sys/temps/system-xds.xml", "<Definition_Group/>")
         File.WriteAllText(mstrApp & "/sys/temps/x-common.xml", "<area name='x_common'/>")
@@ -143,11 +137,7 @@ Public Class CmpAreaTests
 
     <Fact>
     Public Sub WizardCompletionStepCompletesTheAreasAndTheAnalysisCountsThem()
-        Dim strWf As String = OpenTestApp() & "-wf"
-        For Each strFile As String In Directory.GetFiles(mstrWorkFolder, "*", SearchOption.AllDirectories)
-            Directory.CreateDirectory(Path.GetDirectoryName(strWf & strFile.Substring(mstrWorkFolder.Length)))
-            File.Copy(strFile, strWf & strFile.Substring(mstrWorkFolder.Length))
-        Next
+        Dim strWf As String = CopyOfWorkFolder(OpenTestApp() & "-wf")
         Directory.CreateDirectory(strWf & "/app/vers")
         File.WriteAllText(strWf & "/app/shop.xds", "<XDS><Group_Definitions><DocGroup name='shop'/></Group_Definitions><Final_Definitions><Definition_Group><DocumentDef><name>users</name><group>shop</group><users-register>true</users-register><content>" &
                           "<area name='login'><element name='userid' data='type:varchar' mapp-to-user='userid'/><element name='password' data='type:varchar' mapp-to-user='password'/><element name='role' data='type:number' mapp-to-user='role'/></area>" &

@@ -7,31 +7,6 @@ Imports Xunit
 ''' </summary>
 Public Class ConfigVerTests
 
-    ''' <summary>A copy of the shipped work-folder/ in a new temporary folder.</summary>
-    Private Shared Function CopyOfWorkFolder() As String
-        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strRoot, "work-folder"))
-            strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
-        Loop
-        Dim strWf As String = Path.Combine(Path.GetTempPath(), "sv-wf-" & Guid.NewGuid().ToString("N"))
-        For Each strFile As String In Directory.GetFiles(Path.Combine(strRoot, "work-folder"), "*", SearchOption.AllDirectories)
-            Dim strTo As String = strWf & strFile.Substring(Path.Combine(strRoot, "work-folder").Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(strTo))
-            File.Copy(strFile, strTo)
-        Next
-        Return strWf
-    End Function
-
-    ''' <summary>Runs objAct in the message loop of the next modal window.</summary>
-    Private Shared Sub WhenShown(ByVal objAct As Action)
-        Dim tmr As New Timer With {.Interval = 300}
-        AddHandler tmr.Tick, Sub(s, e)
-                                 tmr.Stop()
-                                 objAct()
-                             End Sub
-        tmr.Start()
-    End Sub
-
     <Fact>
     Public Sub StartReadsTheShippedWorkFolder()
         RpTransfer.rpData.WorkFolder = CopyOfWorkFolder()

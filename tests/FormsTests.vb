@@ -8,16 +8,6 @@ Public Class FormsTests
 
     Private Shared mstrApp As String
 
-    ''' <summary>Runs objAct in the message loop of the next modal window.</summary>
-    Private Shared Sub WhenShown(ByVal objAct As Action)
-        Dim tmr As New Timer With {.Interval = 300}
-        AddHandler tmr.Tick, Sub(s, e)
-                                 tmr.Stop()
-                                 objAct()
-                             End Sub
-        tmr.Start()
-    End Sub
-
     ''' <summary>
     ''' Opens an application with two versions (made once): the shipped system.xcf, an XDS per
     ''' version and a small XDS schema (label is a deep-change parameter).
@@ -33,13 +23,9 @@ Public Class FormsTests
     End Function
 
     Private Shared Sub MakeTestApp()
-        Dim strWf As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strWf, "work-folder"))
-            strWf = Path.GetDirectoryName(strWf.TrimEnd("/"c, "\"c))
-        Loop
         mstrApp = Path.Combine(Path.GetTempPath(), "sv-forms-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(mstrApp & "/xds-designer")
-        File.Copy(Path.Combine(strWf, "work-folder", "system.xcf"), mstrApp & "/system.xcf")
+        File.Copy(Path.Combine(ShippedWorkFolder(), "system.xcf"), mstrApp & "/system.xcf")
         File.WriteAllText(mstrApp & "/xds-designer/xds-design-schema.xml", "<xds-schema><properties><name><child-of as='element'/></name><label deep-chng='true'><child-of as='element'/></label></properties></xds-schema>")
         File.WriteAllText(mstrApp & "/app.xml", "<application_settings><basic><replicator-folders><app-syst>" & mstrApp & "\app</app-syst><versions>" & mstrApp & "\vers</versions><system/></replicator-folders><server-folders><srv-name>" & mstrApp & "\srv</srv-name></server-folders></basic>" &
                           "<syntax><names><min-length>3</min-length><max-length>64</max-length><capital-letters>false</capital-letters><underscore-valid>true</underscore-valid></names></syntax></application_settings>")

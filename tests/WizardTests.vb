@@ -7,21 +7,6 @@ Imports Xunit
 ''' </summary>
 Public Class WizardTests
 
-    ''' <summary>A copy of the shipped work-folder/ in a new temporary folder.</summary>
-    Private Shared Function CopyOfWorkFolder() As String
-        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strRoot, "work-folder"))
-            strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
-        Loop
-        Dim strWf As String = Path.Combine(Path.GetTempPath(), "sv-wz-" & Guid.NewGuid().ToString("N"))
-        For Each strFile As String In Directory.GetFiles(Path.Combine(strRoot, "work-folder"), "*", SearchOption.AllDirectories)
-            Dim strTo As String = strWf & strFile.Substring(Path.Combine(strRoot, "work-folder").Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(strTo))
-            File.Copy(strFile, strTo)
-        Next
-        Return strWf
-    End Function
-
     ''' <summary>
     ''' Starts the new-application wizard as frmMain.StartNewAppWizard does. While it is open, one
     ''' timer answers message boxes (Yes, else OK) and closes the settings window shown at the

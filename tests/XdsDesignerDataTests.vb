@@ -4,7 +4,7 @@ Public Class XdsDesignerDataTests
     ''' <summary>The designer's start (InitWork: schema, settings, new set) on the shipped work folder.</summary>
     <Fact>
     Public Sub DesignerStartsOnShippedFolder()
-        RpTransfer.rpData.WorkFolder = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../work-folder"))
+        RpTransfer.rpData.WorkFolder = ShippedWorkFolder()
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
         Assert.True(RpTransfer.rpSettings.NewClientApp(True))
         Dim objDsg As New CblvDesignXDS
