@@ -228,28 +228,13 @@ Friend Class frmWizard
     End Sub
 
     Private Sub cmdNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNext.Click
-        mintStepsAtWork += 1
-        Try
-            mobjSteps.DoNext()
-        Finally
-            mintStepsAtWork -= 1
-        End Try
+        DoStepWork(Sub() mobjSteps.DoNext())
     End Sub
     Private Sub cmdPrevious_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrevious.Click
-        mintStepsAtWork += 1
-        Try
-            mobjSteps.GoBack()
-        Finally
-            mintStepsAtWork -= 1
-        End Try
+        DoStepWork(Sub() mobjSteps.GoBack())
     End Sub
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
-        mintStepsAtWork += 1
-        Try
-            mobjSteps.CloseWiz(False)
-        Finally
-            mintStepsAtWork -= 1
-        End Try
+        DoStepWork(Sub() mobjSteps.CloseWiz(False))
     End Sub
 
     ''' <summary>
@@ -257,9 +242,16 @@ Friend Class frmWizard
     ''' </summary>
     Private Sub frmWizard_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If mintStepsAtWork > 0 Then Exit Sub
+        DoStepWork(Sub() mobjSteps.CloseWiz(False))
+    End Sub
+
+    ''' <summary>
+    ''' Runs a piece of the steps' work; while it runs, closing the window leaves the ending to the steps.
+    ''' </summary>
+    Private Sub DoStepWork(ByVal objWork As Action)
         mintStepsAtWork += 1
         Try
-            mobjSteps.CloseWiz(False)
+            objWork()
         Finally
             mintStepsAtWork -= 1
         End Try
