@@ -16,7 +16,7 @@ Friend Class CdatUpdater
   Private mstrUpdMapError As String = ""
   Private mstrError As String = ""
 
-  Private ALVARO_DOWNLOAD_REF As String = "https://www.alvaro.example/download"
+  Private ALVARO_DOWNLOAD_REF As String = My.Settings.DownloadServerRef
   Private ALVARO_BT_FILE_LIST As String = "file-list.xml"
   Private ALVARO_UPDATES_FILE As String = "updates.xml"
   Private ALVARO_DEFAULT_NAME As String = "default"

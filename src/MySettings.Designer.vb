@@ -137,4 +137,40 @@ Partial Friend NotInheritable Class MySettings
             Me("zoomSize") = value
         End Set
     End Property
+    
+    <Global.System.Configuration.UserScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("https://www.alvaro.example/download")>  _
+    Public Property DownloadServerRef() As String
+        Get
+            Return CType(Me("DownloadServerRef"),String)
+        End Get
+        Set
+            Me("DownloadServerRef") = value
+        End Set
+    End Property
+    
+    <Global.System.Configuration.UserScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("https://www.portal-one.example")>  _
+    Public Property FxnExtrasServerAddress() As String
+        Get
+            Return CType(Me("FxnExtrasServerAddress"),String)
+        End Get
+        Set
+            Me("FxnExtrasServerAddress") = value
+        End Set
+    End Property
+    
+    <Global.System.Configuration.UserScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("https://prod.portal-two.example")>  _
+    Public Property FxnExtrasLoginAddress() As String
+        Get
+            Return CType(Me("FxnExtrasLoginAddress"),String)
+        End Get
+        Set
+            Me("FxnExtrasLoginAddress") = value
+        End Set
+    End Property
 End Class

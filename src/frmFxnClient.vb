@@ -103,7 +103,7 @@ Friend Class frmFxnClient
         lblServerVer.Visible = true
         ' The extra buttons show only for this one address. Under Option Compare Text the
         ' comparison ignores case.
-        If mobjClient.FxnServerAddress = "https://www.portal-one.example" Then
+        If mobjClient.FxnServerAddress = My.Settings.FxnExtrasServerAddress Then
             lblObvetroLog.Visible = True
             cmdOBVETROSet.Visible = True
             cmdOBVETRO.Visible = True
@@ -373,7 +373,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         blRes = False
         lblObvetroLog.Text = "OBVETRO log:"
         MsgBox("Nyní se zalotujte jako admin do PROD systému...")
-        mobjClientHPr.FxnServerAddress = "https://prod.portal-two.example"
+        mobjClientHPr.FxnServerAddress = My.Settings.FxnExtrasLoginAddress
         mobjClientHPr.FxnCombinatedAuth = False
         If mobjClientHPr.LoginToServer(False) = False Then
             Exit Function
@@ -494,7 +494,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         blRes = False
         lblObvetroLog.Text = "HWXbo log:"
         MsgBox("Nyní se zalotujte jako BACK-OFFICE do PROD systému...")
-        mobjClientHPr.FxnServerAddress = "https://prod.portal-two.example"
+        mobjClientHPr.FxnServerAddress = My.Settings.FxnExtrasLoginAddress
         mobjClientHPr.FxnCombinatedAuth = False
         If mobjClientHPr.LoginToServer(False) = False Then
             Exit Function
