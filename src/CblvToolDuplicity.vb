@@ -204,6 +204,7 @@ Friend Class CblvToolDuplicity
 
       mlngCaseCounter = 0
       mlngCaseCount = 0
+      mstrPdkLst = ""
       If ftTransfer.fTools.data.GetTaskInpValue("cases-max") <> "" Then
          mlngCaseCount = rpU.ConvStrToLngLng(ftTransfer.fTools.data.GetTaskInpValue("cases-max"))
          If CStr(mlngCaseCount) <> ftTransfer.fTools.data.GetTaskInpValue("cases-max") Or mlngCaseCount <= 0 Then
