@@ -578,10 +578,10 @@ Friend Class CdatUpdater
 
   Private Function IsPathInFolder(ByVal strFolder As String, ByVal strPath As String) As Boolean
     Try
-      ' The trailing backslash stops a sibling with a longer name from matching. For example,
-      ' "C:\data" must not accept "C:\data2\x".
+      ' The trailing separator stops a sibling with a longer name from matching. For example,
+      ' "C:\data" must not accept "C:\data2\x". Under Mono GetFullPath gives "/" separators.
       Dim strBase As String = System.IO.Path.GetFullPath(strFolder & "\")
-      If Not strBase.EndsWith("\") Then strBase = strBase & "\"
+      If Not strBase.EndsWith("\") AndAlso Not strBase.EndsWith("/") Then strBase = strBase & "\"
       ' Any path that GetFullPath rejects counts as outside, so that entry is skipped.
       Return System.IO.Path.GetFullPath(strPath).StartsWith(strBase, StringComparison.OrdinalIgnoreCase)
     Catch ex As Exception

@@ -99,7 +99,7 @@ Public Class frmDownloading
         Next
         prgStatus.Visible = False
         mblnDownloadedAll = True
-        DoDownloadAndRemove = (UBound(mstrFileList) > intNumberOfErrors)
+        DoDownloadAndRemove = (UBound(mstrFileList) + 1 > intNumberOfErrors)
 end_download:
     End Function
 

@@ -1,0 +1,1 @@
+// Stand-in download server: a shop-extras script that update 2 removes.
