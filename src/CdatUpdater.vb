@@ -633,10 +633,11 @@ Friend Class CdatUpdater
       ' downloaded from.
       If strSourceFolder <> "" And objJoinLevelElm.baseName = "file" Then objDefLevelElm.setAttribute("update-source", strSourceFolder)
 
-      ' An entry whose remove-in is not later than this update is dropped from the merged map.
+      ' An entry whose remove-in is not later than this update stays in the merged map marked
+      ' remove-in, so it is not downloaded and goes on the remove list.
       If rpU.ConvAttrToLngLng(objJoinLevelElm, "remove-in") > 0 Then
         If Not (rpU.ConvAttrToLngLng(objJoinLevelElm, "remove-in") > lngUpdateNo) Then
-          objDefLevelElm = objDefaultMapElm.removeChild(objDefLevelElm)
+          objDefLevelElm.setAttribute("remove-in", rpU.GetAttribute(objJoinLevelElm, "remove-in"))
         End If
       End If
       ' An entry whose add-in is later than this update is not yet part of the map. Otherwise the

@@ -1,0 +1,224 @@
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports Xunit
+
+''' <summary>
+''' The download server stand-in, stubs/download, served by python3's http.server on a free port of
+''' this machine for the test class and stopped after it.
+''' </summary>
+Public Class DownloadServer
+    Implements IDisposable
+
+    Public ReadOnly Url As String
+    Private ReadOnly mprcServer As Process
+
+    Public Sub New()
+        Dim lsnFree As New TcpListener(IPAddress.Loopback, 0)
+        lsnFree.Start()
+        Dim intPort As Integer = CType(lsnFree.LocalEndpoint, IPEndPoint).Port
+        lsnFree.Stop()
+        Dim strTree As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
+        mprcServer = Process.Start(New ProcessStartInfo("python3", "-m http.server " & intPort & " --bind 127.0.0.1 --directory """ & strTree & """") With {
+                                   .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
+        ' its request log is read and dropped, so a full pipe never stops it
+        AddHandler mprcServer.ErrorDataReceived, Sub(s, e)
+                                                 End Sub
+        mprcServer.BeginErrorReadLine()
+        Url = "http://localhost:" & intPort
+        For intTry As Integer = 1 To 100
+            Try
+                Using objClient As New TcpClient("127.0.0.1", intPort)
+                End Using
+                Exit For
+            Catch ex As SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not mprcServer.HasExited Then mprcServer.Kill()
+        mprcServer.WaitForExit()
+        mprcServer.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' The updates, installs and downloads that come from the download server, run through the
+''' program's own classes against the served stand-in. Each test is a new start: the download
+''' address (My.Settings.DownloadServerRef) names the stand-in when the start's updater is made, and
+''' nothing has been installed in this run. While a test runs, one timer answers message boxes (Yes,
+''' else OK) and keeps their texts; another raises the downloading window's Activated event, which a
+''' window manager raises when it is shown (the tests' display has none).
+''' </summary>
+Public Class DownloadTests
+    Implements IClassFixture(Of DownloadServer), IDisposable
+
+    Private Const SHIPPED_FUS As Long = 1213121
+    Private Const UPDATED_FUS As Long = 1213122
+
+    Private ReadOnly mobjSrv As DownloadServer
+    Private ReadOnly mobjOldData As CBlvData = RpTransfer.rpData
+    Private ReadOnly mobjOldUpdater As CdatUpdater = RpTransfer.rpUpdater
+    Private ReadOnly mstrOldRef As String = MySettings.Default.DownloadServerRef
+    Private ReadOnly mlstMessages As New List(Of String)
+    Private ReadOnly mtmrAnswer As New Timer With {.Interval = 150}
+    Private ReadOnly mtmrActivate As New Timer With {.Interval = 150}
+    Private ReadOnly mlstActivated As New List(Of Form)
+
+    Public Sub New(ByVal objSrv As DownloadServer)
+        mobjSrv = objSrv
+        MySettings.Default.DownloadServerRef = objSrv.Url
+        RpTransfer.rpUpdater = New CdatUpdater
+        RpTransfer.rpData = New CBlvData
+        AddHandler mtmrAnswer.Tick, Sub(s, e) AnswerMessageBox()
+        AddHandler mtmrActivate.Tick, Sub(s, e) ActivateDownloading()
+        mtmrAnswer.Start()
+        mtmrActivate.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrAnswer.Stop()
+        mtmrActivate.Stop()
+        For Each frm As Form In Application.OpenForms.OfType(Of frmMain)().ToList()
+            frm.Visible = False
+        Next
+        RpTransfer.rpSettings.AppSettings.Changed = False
+        RpTransfer.rpData = mobjOldData
+        RpTransfer.rpUpdater = mobjOldUpdater
+        MySettings.Default.DownloadServerRef = mstrOldRef
+        RpTransfer.rpSettings.FusInfoReload()
+    End Sub
+
+    Private Sub AnswerMessageBox()
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                mlstMessages.Add(String.Join(" ", frm.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                             Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))))
+                Dim lstBtns As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
+                Dim btn As Button = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
+                btn.PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    Private Sub ActivateDownloading()
+        For Each frm As frmDownloading In Application.OpenForms.OfType(Of frmDownloading)().ToList()
+            If Not frm.Visible Then
+                mlstActivated.Remove(frm)
+            ElseIf Not mlstActivated.Contains(frm) Then
+                mlstActivated.Add(frm)
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {EventArgs.Empty})
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Starts on the work folder strWork as frmMain's first activation does. A start that asks
+    ''' again to install the folder loops until the folder holds system.xcf: the shipped one is put
+    ''' there then, so that the start ends and the test fails on its checks.
+    ''' </summary>
+    Private Sub StartOn(ByVal strWork As String)
+        AddHandler mtmrAnswer.Tick, Sub(s, e)
+                                        If mlstMessages.Count > 1 AndAlso Not File.Exists(strWork & "/system.xcf") Then File.Copy(ShippedWorkFolder() & "/system.xcf", strWork & "/system.xcf")
+                                    End Sub
+        RpTransfer.rpData.WorkFolder = strWork
+        RpTransfer.rpSettings.FusInfoReload()
+        RpTransfer.rpData.InitOpenFile()
+        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
+    End Sub
+
+    Private Shared Function Served(ByVal strArea As String, ByVal strPath As String) As String
+        Return File.ReadAllText(Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download", strArea, strPath))
+    End Function
+
+    ''' <summary>
+    ''' The start's update check with the stand-in reachable asks nothing; the replicator update
+    ''' newer than the folder's fus.xcf brings its language file, general files are fetched again,
+    ''' a file the user's work writes (establish) is kept, and fus.xcf records the new version.
+    ''' </summary>
+    <Fact>
+    Public Sub StartUpdateCheckBringsTheNewerReplicatorUpdateIntoTheWorkFolder()
+        Dim strWork As String = CopyOfWorkFolder()
+        File.WriteAllText(strWork & "/temps/x-common.xml", "<area name='changed here'/>")
+        File.WriteAllText(strWork & "/xds-designer/xds-design-setts.xml", "<xds-design-setts mine='true'/>")
+        StartOn(strWork)
+        Assert.Empty(mlstMessages)
+        Assert.Equal(Served("replicator", "updates/U1213122/lang/cs-repl.xml"), File.ReadAllText(strWork & "/lang/cs-repl.xml"))
+        Assert.Equal(File.ReadAllText(ShippedWorkFolder() & "/temps/x-common.xml"), File.ReadAllText(strWork & "/temps/x-common.xml"))
+        Assert.Equal("<xds-design-setts mine='true'/>", File.ReadAllText(strWork & "/xds-designer/xds-design-setts.xml"))
+        RpTransfer.rpSettings.FusInfoReload()
+        Assert.Equal(UPDATED_FUS, RpTransfer.rpSettings.FusReplicatorVersion)
+    End Sub
+
+    ''' <summary>A folder whose fus.xcf already records the newest version is not updated.</summary>
+    <Fact>
+    Public Sub StartUpdateCheckLeavesAFolderAtTheNewestVersion()
+        Dim strWork As String = CopyOfWorkFolder()
+        File.WriteAllText(strWork & "/fus.xcf", File.ReadAllText(strWork & "/fus.xcf").Replace("'" & SHIPPED_FUS & "'", "'" & UPDATED_FUS & "'"))
+        File.WriteAllText(strWork & "/temps/x-common.xml", "<area name='changed here'/>")
+        StartOn(strWork)
+        Assert.Empty(mlstMessages)
+        Assert.Equal("<area name='changed here'/>", File.ReadAllText(strWork & "/temps/x-common.xml"))
+        Assert.Equal(UPDATED_FUS, RpTransfer.rpSettings.FusReplicatorVersion)
+    End Sub
+
+    ''' <summary>
+    ''' The first start on an empty folder asks whether to install it; Yes installs every shipped
+    ''' file (the language file at its updated version) and the main window shows the folder.
+    ''' </summary>
+    <Fact>
+    Public Sub FirstStartOnAnEmptyFolderInstallsTheWorkFolder()
+        Dim strWork As String = Path.Combine(Path.GetTempPath(), "sv-wf-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strWork)
+        StartOn(strWork)
+        Assert.Single(mlstMessages)
+        Assert.Contains("install it", mlstMessages(0))
+        Dim strShipped As String = ShippedWorkFolder()
+        For Each strFile As String In Directory.GetFiles(strShipped, "*", SearchOption.AllDirectories)
+            Dim strRel As String = strFile.Substring(strShipped.Length + 1)
+            If strRel = "app-meta-info.xml" OrElse strRel = "fus.xcf" Then Continue For
+            Dim strExpected As String = If(strRel = "lang/cs-repl.xml", Served("replicator", "updates/U1213122/lang/cs-repl.xml"), File.ReadAllText(strFile))
+            Assert.True(File.Exists(Path.Combine(strWork, strRel)), strRel & " not installed")
+            Assert.Equal(strExpected, File.ReadAllText(Path.Combine(strWork, strRel)))
+        Next
+        Assert.Equal(UPDATED_FUS, RpTransfer.rpSettings.FusReplicatorVersion)
+        Using frm As New frmMain
+            frm.RefreshView()
+            Assert.Contains(strWork, frm.lblIntQuavarelFolder.Text)
+            Assert.Contains("[fus: " & UPDATED_FUS & "]", frm.lblIntQuavarelFolder.Text)
+        End Using
+    End Sub
+
+    ''' <summary>One file downloaded well is no error (the count of files, not UBound, is compared).</summary>
+    <Fact>
+    Public Sub OneGoodDownloadShowsNoError()
+        Dim strTo As String = Path.Combine(Path.GetTempPath(), "sv-dl-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strTo)
+        With sellaVan.My.MyProject.Forms.frmDownloading
+            .FileList = New String() {mobjSrv.Url & "/intranet/default/index.htm|" & strTo & "\web\index.htm|general"}
+            .FileRemoveList = New String() {}
+            .FolderRemoveList = New String() {}
+            .ShowDialog()
+            Assert.True(.DownloadedAll, String.Join("; ", mlstMessages))
+        End With
+        Assert.Empty(mlstMessages)
+        Assert.Equal(Served("intranet", "default/index.htm"), File.ReadAllText(strTo & "/web/index.htm"))
+    End Sub
+
+    ''' <summary>A file an update removes (remove-in) is deleted from the folder it was installed in.</summary>
+    <Fact>
+    Public Sub UpdateDeletesTheFileItRemoves()
+        Dim strTo As String = Path.Combine(Path.GetTempPath(), "sv-dl-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strTo)
+        File.WriteAllText(strTo & "/old.js", Served("shop-extras", "default/old.js"))
+        Dim objUpd As New CdatUpdater With {.DownloadUrl = mobjSrv.Url}
+        Assert.True(objUpd.UpdateFolder("shop-extras", strTo, 2, True, "no"), objUpd.sError)
+        Assert.False(File.Exists(strTo & "/old.js"))
+        Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strTo & "/extras.js"))
+        Assert.Empty(mlstMessages)
+    End Sub
+
+End Class
