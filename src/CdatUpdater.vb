@@ -150,7 +150,7 @@ Friend Class CdatUpdater
 
     ' The version recorded is the newest one available for the area, not lngFromVersion. It is
     ' written only after every copy has succeeded.
-    lngCurrVersion = rpUpdater.GetAvailableAreaVersionNo(strFolderType, strBeta:=strBeta)
+    lngCurrVersion = GetAvailableAreaVersionNo(strFolderType, strBeta:=strBeta)
     If Not SetFusFile(strFolderType, lngCurrVersion, strToFolder) Then Exit Function
     If strWebDir <> "" Then
       If Not rpU.CheckServerLogin(False, "", strWebDir, "", False) Then

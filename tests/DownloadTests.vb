@@ -66,6 +66,7 @@ Public Class DownloadTests
     Private ReadOnly mtmrAnswer As New Timer With {.Interval = 150}
     Private ReadOnly mtmrActivate As New Timer With {.Interval = 150}
     Private ReadOnly mlstActivated As New List(Of Form)
+    Private ReadOnly mlstHooked As New List(Of Form)
 
     Public Sub New(ByVal objSrv As DownloadServer)
         mobjSrv = objSrv
@@ -93,6 +94,11 @@ Public Class DownloadTests
 
     Private Sub AnswerMessageBox()
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If TypeOf frm Is frmErrorView AndAlso frm.Visible Then
+                mlstMessages.Add(CType(frm, frmErrorView).txtError.Text)
+                frm.Close()
+                Exit Sub
+            End If
             If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
                 mlstMessages.Add(String.Join(" ", frm.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                                              Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))))
@@ -106,9 +112,10 @@ Public Class DownloadTests
 
     Private Sub ActivateDownloading()
         For Each frm As frmDownloading In Application.OpenForms.OfType(Of frmDownloading)().ToList()
-            If Not frm.Visible Then
-                mlstActivated.Remove(frm)
-            ElseIf Not mlstActivated.Contains(frm) Then
+            If frm.Visible AndAlso Not mlstActivated.Contains(frm) Then
+                ' shown again at once for the next list: activated again
+                If Not mlstHooked.Contains(frm) Then AddHandler frm.VisibleChanged, Sub(s, e) If Not frm.Visible Then mlstActivated.Remove(frm)
+                mlstHooked.Add(frm)
                 mlstActivated.Add(frm)
                 GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {EventArgs.Empty})
             End If
@@ -124,6 +131,7 @@ Public Class DownloadTests
         AddHandler mtmrAnswer.Tick, Sub(s, e)
                                         If mlstMessages.Count > 1 AndAlso Not File.Exists(strWork & "/system.xcf") Then File.Copy(ShippedWorkFolder() & "/system.xcf", strWork & "/system.xcf")
                                     End Sub
+        RpTransfer.rpSettings.AppSettings.Loaded = False   ' as at a start: no application open (other tests open one)
         RpTransfer.rpData.WorkFolder = strWork
         RpTransfer.rpSettings.FusInfoReload()
         RpTransfer.rpData.InitOpenFile()
@@ -190,6 +198,110 @@ Public Class DownloadTests
             Assert.Contains(strWork, frm.lblIntQuavarelFolder.Text)
             Assert.Contains("[fus: " & UPDATED_FUS & "]", frm.lblIntQuavarelFolder.Text)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Opens an application on a copy of the work folder: its intranet and brimeria at version 1,
+    ''' offline (updates go to its replicate update folder), and the custom updater "extras" of the
+    ''' area shop-extras at version 1 on strCustomServer, installing into the web folder's \extras.
+    ''' </summary>
+    Private Shared Function OpenUpdatingApp(ByVal strCustomServer As String, Optional ByVal blnBasicOff As Boolean = False) As String
+        Dim strWork As String = CopyOfWorkFolder()
+        RpTransfer.rpData.WorkFolder = strWork
+        RpTransfer.rpSettings.FusInfoReload()
+        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
+        Dim strApp As String = Path.Combine(Path.GetTempPath(), "sv-upd-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strApp & "/app")
+        Directory.CreateDirectory(strApp & "/vers")
+        Directory.CreateDirectory(strApp & "/update")
+        File.WriteAllText(strApp & "/vers/updates-list.xml", "<updates-list><versions/></updates-list>")
+        File.WriteAllText(strApp & "/shop.xcf", "<application_settings><basic version-of-intranet='1' version-of-brimeria='1'>" &
+                          "<actualize-off>" & blnBasicOff.ToString().ToLower() & "</actualize-off><replicator-folders><app-syst>" & strApp & "\app</app-syst><versions>" & strApp & "\vers</versions>" &
+                          "<system>" & strWork & "</system><updates>" & strApp & "\update</updates></replicator-folders><server-folders on-line='false'><srv-name/></server-folders></basic>" &
+                          "<custom-updaters><updater name='extras' area='shop-extras' server='" & strCustomServer & "' target='\extras' version='1'/></custom-updaters></application_settings>")
+        RpTransfer.rpSettings.AppSettings.Changed = False
+        Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"), RpTransfer.rpSettings.RpError.Description)
+        Return strApp
+    End Function
+
+    ''' <summary>
+    ''' Runs the install-updates wizard as cmdAppUpdate does for updates of the "normal" range
+    ''' (frmMain.UpdateWeb): Next on each page, then Start on the last one. Returns the pages' types.
+    ''' </summary>
+    Private Shared Function RunUpdateWizard() As List(Of String)
+        Dim lstPages As New List(Of String)
+        Dim tmrAct As New Timer With {.Interval = 150}
+        AddHandler tmrAct.Tick,
+            Sub(s, e)
+                Dim frmWiz As frmWizard = RpTransfer.rpFrmLdr.Wizard
+                If Not frmWiz.Visible Then Exit Sub
+                lstPages.Add(frmWiz.TypeOfForm)
+                If frmWiz.TypeOfForm = "doing" Then
+                    tmrAct.Stop()
+                    frmWiz.cmdStartDoing.PerformClick()
+                    frmWiz.cmdClose.PerformClick()
+                ElseIf lstPages.Count > 10 Then
+                    frmWiz.Close()
+                Else
+                    frmWiz.cmdNext.PerformClick()
+                End If
+            End Sub
+        Dim objUpdate As _CStepsCLASS = New CStepsUpdateInstall
+        tmrAct.Start()
+        RpTransfer.rpFrmLdr.Wizard.SetStepReference(objUpdate)
+        objUpdate.StartWizard(False)
+        tmrAct.Stop()
+        RpTransfer.rpFrmLdr.WizardStopEvent = False
+        Assert.Equal(-1, objUpdate.RpError.Number)   ' closed by the user after the job, as its Close button does
+        Return lstPages
+    End Function
+
+    ''' <summary>
+    ''' Install updates: intranet and brimeria come from the download address into the work
+    ''' folder's updater folder and on into the web folder; the custom updater's area comes from its
+    ''' own server into the application's updater folder and on into web\extras, where the
+    ''' application's own settings.xml (establish) is kept. The new versions are recorded.
+    ''' </summary>
+    <Fact>
+    Public Sub InstallUpdatesBringsTheBasicAndCustomAreasIntoTheWebFolder()
+        Dim strApp As String = OpenUpdatingApp(mobjSrv.Url)
+        Directory.CreateDirectory(strApp & "/update/web/extras")
+        File.WriteAllText(strApp & "/update/web/extras/settings.xml", "<extras-settings mine='true'/>")
+        Assert.Equal("normal", RpTransfer.rpSettings.UpdateStatus)
+        Assert.Equal({"info", "findfolder", "doing"}, RunUpdateWizard())
+        Assert.Empty(mlstMessages)
+        Dim strWork As String = RpTransfer.rpData.WorkFolder
+        Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strWork & "/updater/intranet/index.htm"))
+        Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strApp & "/update/web/index.htm"))
+        Assert.Equal(Served("brimeria", "updates/U0000002/index.htm"), File.ReadAllText(strApp & "/update/web/brimeria/index.htm"))
+        Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strApp & "/app/updater/extras/extras.js"))
+        Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strApp & "/update/web/extras/extras.js"))
+        Assert.Equal("<extras-settings mine='true'/>", File.ReadAllText(strApp & "/update/web/extras/settings.xml"))
+        With RpTransfer.rpSettings
+            Assert.Equal(2, .GetFusAreaVersion("intranet"))
+            Assert.Equal(2, .GetFusAreaVersion("brimeria"))
+            Assert.Equal(2, .AppSettings.BasicVersionOfIntranet)
+            Assert.Equal(2, .AppSettings.BasicVersionOfBrimeria)
+            Assert.Equal("2", .AppSettings.CustUpdaterGetProperty(0, "version"))
+            Assert.Equal("none", .UpdateStatus)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' A custom updater on a server of its own: the version its area is installed at is recorded in
+    ''' the target's fus.xcf from that server, not from the download address (which here has no
+    ''' update list).
+    ''' </summary>
+    <Fact>
+    Public Sub CustomUpdaterRecordsTheVersionOfItsOwnServer()
+        MySettings.Default.DownloadServerRef = mobjSrv.Url & "/no-list-here"
+        RpTransfer.rpUpdater = New CdatUpdater
+        Dim strApp As String = OpenUpdatingApp(mobjSrv.Url, blnBasicOff:=True)
+        RunUpdateWizard()
+        Assert.Empty(mlstMessages)
+        Dim objFus As New MSXML2.DOMDocument60
+        Assert.True(objFus.load(strApp & "\update\web\extras\fus.xcf"))
+        Assert.Equal("2", objFus.documentElement.selectSingleNode("*[@name='shop-extras']/@version").text)
     End Sub
 
     ''' <summary>One file downloaded well is no error (the count of files, not UBound, is compared).</summary>
