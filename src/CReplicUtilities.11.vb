@@ -89,13 +89,19 @@ Partial Class CReplicUtilities
                 Exit Function
             End If
         Else
-            astrFoldr = Split(strFolderWay, "\")
+            ' Folders are separated by "\" or "/", the latter as file dialogs give them under Mono.
+            astrFoldr = Split(Replace(strFolderWay, "/", "\"), "\")
+            intStartPoint = 1
+            ' A path from the root, "/tmp/a", starts at its first folder, "/tmp".
+            If astrFoldr(0) = "" And UBound(astrFoldr) >= 1 Then
+                astrFoldr(0) = Left(strFolderWay, 1) & astrFoldr(1)
+                intStartPoint = 2
+            End If
             ' For a local path the first segment, such as the drive, must already exist.
             If MyDir(astrFoldr(0), FileAttribute.Directory) = "" Then
                 Exit Function
             End If
             strFldrWay = astrFoldr(0)
-            intStartPoint = 1
         End If
 
         For i = intStartPoint To UBound(astrFoldr)

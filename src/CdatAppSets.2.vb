@@ -109,6 +109,9 @@ Partial Friend Class CdatAppSets
         Dim objXMLVersions As MSXML2.IXMLDOMElement
         Dim strString As String = ""
 
+        ' Each save starts with no error, so one from an earlier save or upload is not reported
+        ' again.
+        mobjError = New CError
 
         If mobjXMLAppSets.documentElement Is Nothing Then
             mobjError.AdoptContent(bdGenerateError006(rpLang("RpTransfer", 1, 4) & " application-settings."))

@@ -796,14 +796,14 @@ ErrorHandler:
         mstrAlterFld = ""
         mstrType = ""
         ' http and ftp destinations are split on "/" after converting any "\"; local ones are
-        ' split on "\".
+        ' split on the last "\" or "/".
         If RpTransfer.rpU.IsItHttpPath(mstrDestin) Or LCase(Left(mstrDestin, 4)) = "ftp:" Then
             If InStr(mstrDestin, "\") > 0 Then mstrDestin = mstrDestin.Replace("\", "/")
             mstrFolder = RpTransfer.rpU.SubstrBeforeLast(mstrDestin, "/")
             mstrFileName = RpTransfer.rpU.SubstrAfterLast(mstrDestin, "/")
         Else
-            mstrFolder = RpTransfer.rpU.SubstrBeforeLast(mstrDestin, "\")
-            mstrFileName = RpTransfer.rpU.SubstrAfterLast(mstrDestin, "\")
+            mstrFolder = RpTransfer.rpU.SubstrBeforeLast(mstrDestin.Replace("/", "\"), "\")
+            mstrFileName = RpTransfer.rpU.SubstrAfterLast(mstrDestin.Replace("/", "\"), "\")
         End If
         blnSaved = Save()
 

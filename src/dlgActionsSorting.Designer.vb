@@ -95,7 +95,6 @@ Partial Class dlgActionsSorting
         '
         Me.cmdEditCode.BackColor = System.Drawing.Color.White
         Me.cmdEditCode.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdEditCode.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdEditCode.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdEditCode.FlatAppearance.BorderSize = 0
         Me.cmdEditCode.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))
@@ -116,7 +115,6 @@ Partial Class dlgActionsSorting
         '
         Me.cmdRemoveItem.BackColor = System.Drawing.Color.White
         Me.cmdRemoveItem.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdRemoveItem.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdRemoveItem.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdRemoveItem.FlatAppearance.BorderSize = 0
         Me.cmdRemoveItem.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))
@@ -137,7 +135,6 @@ Partial Class dlgActionsSorting
         '
         Me.cmdAddItem.BackColor = System.Drawing.Color.White
         Me.cmdAddItem.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdAddItem.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdAddItem.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdAddItem.FlatAppearance.BorderSize = 0
         Me.cmdAddItem.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))

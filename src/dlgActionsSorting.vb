@@ -8,27 +8,18 @@ Public Class dlgActionsSorting
     ''' load.
     ''' </summary>
     Private mblnDrivs As Boolean = False
-    ''' <summary>
-    ''' The add, edit and remove buttons carry DialogResult.Cancel, so clicking them starts closing
-    ''' the form. Their handlers set this flag so that FormClosing cancels the close and the dialog
-    ''' stays open.
-    ''' </summary>
-    Private mblnSkipClosing As Boolean = False
     Private mblnLoaded As Boolean = False
     Private mstrMode As String = "a"
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' OK_Button also carries DialogResult.Cancel and is the CancelButton. Set OK here, and
-        ' clear the skip flag so this close goes through.
+        ' OK_Button carries DialogResult.Cancel and is the CancelButton. Set OK here.
         DialogResult = Windows.Forms.DialogResult.OK
-        mblnSkipClosing = False
         mblnLoaded = False
         Me.Close()
     End Sub
 
     Private Sub dlgActionsSorting_FormClosing(ByVal sender As Object, _
                     ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If mblnSkipClosing Then e.Cancel = True
         ' Cleared so the next Activated reloads the list.
         mblnLoaded = False
     End Sub
@@ -209,21 +200,17 @@ Public Class dlgActionsSorting
         Dim xelNewItem As MSXML2.IXMLDOMElement
 
         If strNewCode = "" Then
-            mblnSkipClosing = True
             Exit Sub
         End If
         xelNewItem = rpSettings.AppSettings.ActSortsAdd(strNewCode, mstrMode, "", "")
         RefreshItemList()
         SelectItemByCode(strNewCode)
-        ' Set last, because reading SelectedCode clears this flag.
-        mblnSkipClosing = True
 
     End Sub
 
     Private Sub cmdEdit_Click(sender As Object, e As EventArgs) Handles cmdEditCode.Click
 
         EditCode()
-        mblnSkipClosing = True
 
     End Sub
 
@@ -234,7 +221,6 @@ Public Class dlgActionsSorting
         If Not mblnDrivs Then Exit Sub
         If SelectedCode() = "" Then Exit Sub
         If MsgBox(rpLang("dlgActionsSorting", 1, 4, 1, False, "", False), vbOKCancel, rpData.Caption) <> vbOK Then
-            mblnSkipClosing = True
             Exit Sub
         End If
         ' The neighbour is taken before deleting: the next item, otherwise the previous one,
@@ -243,7 +229,6 @@ Public Class dlgActionsSorting
         rpSettings.AppSettings.ActSortsRemoveByCode(SelectedCode(), mstrMode)
         RefreshItemList()
         SelectItemByCode(strDest)
-        mblnSkipClosing = True
 
     End Sub
 
@@ -291,10 +276,8 @@ Public Class dlgActionsSorting
             Dim strCode As String
 
             Try
-                ' With no selection, Items(-1) throws and the code is "". A successful read also
-                ' clears mblnSkipClosing.
+                ' With no selection, Items(-1) throws and the code is "".
                 strCode = rpU.SubstrBefore(lstItems.Items(lstItems.SelectedIndex), "  ")
-                mblnSkipClosing = False
             Catch ex As Exception
                 strCode = ""
             End Try

@@ -85,7 +85,6 @@ Partial Class dlgSegmStyles
         '
         Me.cmdEdit.BackColor = System.Drawing.Color.White
         Me.cmdEdit.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdEdit.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdEdit.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdEdit.FlatAppearance.BorderSize = 0
         Me.cmdEdit.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))
@@ -106,7 +105,6 @@ Partial Class dlgSegmStyles
         '
         Me.cmdRemove.BackColor = System.Drawing.Color.White
         Me.cmdRemove.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdRemove.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdRemove.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdRemove.FlatAppearance.BorderSize = 0
         Me.cmdRemove.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))
@@ -127,7 +125,6 @@ Partial Class dlgSegmStyles
         '
         Me.cmdAdd.BackColor = System.Drawing.Color.White
         Me.cmdAdd.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdAdd.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdAdd.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(80, Byte), Integer), CType(CType(80, Byte), Integer))
         Me.cmdAdd.FlatAppearance.BorderSize = 0
         Me.cmdAdd.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(122, Byte), Integer))

@@ -6,25 +6,12 @@ Public Class dlgSegmStyles
     ''' mid-update.
     ''' </summary>
     Dim mblnDrivs As Boolean = False
-    ''' <summary>
-    ''' The Add, Edit and Remove buttons carry DialogResult.Cancel, so a click would also close the
-    ''' form; their handlers set this flag so FormClosing cancels that close.
-    ''' </summary>
-    Dim mblnSkipClosing As Boolean = False
 
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' The designer gives this button DialogResult.Cancel too; OK is set here and the flag
-        ' cleared so the close goes through.
+        ' The designer gives this button DialogResult.Cancel; OK is set here.
         Me.DialogResult = Windows.Forms.DialogResult.OK
-        mblnSkipClosing = False
         Me.Close()
-    End Sub
-
-    Private Sub dlgSegmStyles_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If mblnSkipClosing = True Then
-            e.Cancel = True
-        End If
     End Sub
 
 
@@ -60,9 +47,6 @@ Public Class dlgSegmStyles
 
         ReadStyleList()
         SelectItemByName(strNewName)
-        ' Set last, because SelectItemByName raises SelectedIndexChanged and TextChanged, and both
-        ' reading SelectedName and TextChanged clear the flag.
-        mblnSkipClosing = True
     End Sub
 
     Private Sub ReadStyleList(Optional blnRemeberSelection As Boolean = False)
@@ -90,7 +74,6 @@ Public Class dlgSegmStyles
 
     Private Sub cmdEdit_Click(sender As Object, e As EventArgs) Handles cmdEdit.Click
         EditName()
-        mblnSkipClosing = True
     End Sub
 
     Private Sub EditName(Optional strInit As String = "")
@@ -128,7 +111,6 @@ Public Class dlgSegmStyles
         rpSettings.AppSettings.StylesRemoveByName(SelectedName)
         ReadStyleList()
         SelectItemByName(strX)
-        mblnSkipClosing = True
     End Sub
 
     Private Function GetStyleName(Optional ByVal strInit As String = "") As String
@@ -159,14 +141,12 @@ Public Class dlgSegmStyles
     Private Sub txtValue_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtValue.TextChanged
         ' Each edit is written straight to the settings under the selected name.
         rpSettings.AppSettings.StylesSetByName(SelectedName, txtValue.Text)
-        mblnSkipClosing = False
     End Sub
 
     Private ReadOnly Property SelectedName() As String
         Get
             Try
                 SelectedName = lstNames.Items(lstNames.SelectedIndex)
-                mblnSkipClosing = False
             Catch ex As Exception
                 SelectedName = ""
             End Try

@@ -94,7 +94,7 @@ Partial Friend Class frmAppSettsDetail
 		
 		If mblnStopWriteChange Then Exit Sub
 		
-		rpSettings.AppSettings.PagesMaxDropdownSize = rpU.ConvStrToInt(txtCrpAutoTxaCharLen.Text)
+		rpSettings.AppSettings.PagesAutoTxaCharLen = rpU.ConvStrToInt(txtCrpAutoTxaCharLen.Text)
 		
 	End Sub
 	
