@@ -57,9 +57,7 @@ Friend Class frmDocAndRoles
 		
 		strPrevXds = rpTransfer.rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & rpTransfer.rpSettings.System_Renamed.SfViewer
 		
-		' strPrevXds always holds at least the backslash, so this test always exits and nothing
-		' below runs. A double-click on a document ends here too.
-		If strPrevXds <> "" Then Exit Sub
+		If strPrevXds = "" Then Exit Sub
 		
 		'vyžadovat označení dokumentu:
 		blnSelected = False
@@ -173,7 +171,6 @@ ErrorHandler:
 	
 	Private Sub lstDocInRole_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstDocInRole.DoubleClick
 		
-		' A double-click goes through the form-view handler and so stops at its early exit.
 		Call cmdViewForm_Click(cmdViewForm, New System.EventArgs())
 		
 	End Sub

@@ -13,9 +13,13 @@ Public Class frmHelp
         If rpU.IsItHttpPath(strPathOrUrl) Then
             webHelp.Navigate(strPathOrUrl)
         Else
-            ' A local file keeps its query only when given as a file URL.
-            webHelp.Navigate(New Uri(rpU.SubstrBefore(strPathOrUrl, "?")).AbsoluteUri & IIf(strQuery = "", "", "?" & strQuery))
+            ' A local file keeps its query only when given as a file URL. Uri takes a full path
+            ' in the system's own separators, so "\a\b.htm" is made one first.
+            strPathOrUrl = New Uri(IO.Path.GetFullPath(rpU.SubstrBefore(strPathOrUrl, "?").Replace("\"c, IO.Path.DirectorySeparatorChar))).AbsoluteUri & IIf(strQuery = "", "", "?" & strQuery)
+            webHelp.Navigate(strPathOrUrl)
         End If
+        ' The page's title replaces this once it is loaded.
+        Me.Text = strPathOrUrl
         Me.ShowDialog()
     End Sub
 
