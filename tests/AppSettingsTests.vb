@@ -88,8 +88,11 @@ Public Class AppSettingsTests
                 intStep += 1
                 If intStep <= aobjSteps.Length Then
                     aobjSteps(intStep - 1)(frmSetts)
-                Else
+                ElseIf intStep <= aobjSteps.Length + 20 Then
                     frmSetts.cmdOk.PerformClick()
+                Else
+                    lstSaid.Add("(not closed by OK)")
+                    frmSetts.Hide()
                 End If
             End Sub
         tmrAnswer.Start()
@@ -103,7 +106,7 @@ Public Class AppSettingsTests
     End Function
 
     ''' <summary>Selects the application of the given name in the settings window's list.</summary>
-    Private Shared Function Select_(ByVal strApp As String) As Action(Of frmAppSettsDetail)
+    Private Shared Function SelectApp(ByVal strApp As String) As Action(Of frmAppSettsDetail)
         Return Sub(f) f.lstFldAppApps.SelectedItem = strApp
     End Function
 
@@ -147,17 +150,15 @@ Public Class AppSettingsTests
         Return True
     End Function
 
-    ''' <summary>Answers the main window's open or save file dialog with the given path, typed into its name box.</summary>
+    ''' <summary>Answers an open or save file dialog with the given path, typed into its name box.</summary>
     Private Shared Function FileNamed(ByVal strPath As String) As Func(Of Form, Boolean)
         Return Function(frm)
-                   For Each dlg As FileDialog In {sellaVan.My.MyProject.Forms.frmMain.cmnDialog1Open, sellaVan.My.MyProject.Forms.frmMain.cmnDialog1Save}
-                       If GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg) Is frm Then
-                           CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox).Text = strPath
-                           CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
-                           Return True
-                       End If
-                   Next
-                   Return False
+                   If frm.GetType().Name <> "DialogForm" Then Return False
+                   Dim dlg As Object = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+                   If TypeOf dlg IsNot FileDialog Then Return False
+                   CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox).Text = strPath
+                   CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
+                   Return True
                End Function
     End Function
 
@@ -170,6 +171,7 @@ Public Class AppSettingsTests
                End Function
     End Function
 
+    ''' <summary>An attribute of a protocol node.</summary>
     Private Shared Function Att(ByVal objNode As MSXML2.IXMLDOMNode, ByVal strName As String) As String
         Return RpTransfer.rpU.GetAttribute(objNode, strName)
     End Function
@@ -230,7 +232,7 @@ Public Class AppSettingsTests
     Public Sub JsonSampleBecomesASchemaWhoseProtocolIsNamedByTheTypeName()
         Dim strApp As String = OpenNewApp()
         Dim lstSaid As List(Of String) = InSettings(
-            {Page(Function(f) f.lblCaptionB3), Select_(APP),
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP),
              Sub(f) f.cmdFldAppSchemasAdd.PerformClick(),
              Sub(f) f.cmdFldAppProtcsAdd.PerformClick()},
             Chosen("JSON"), FileNamed(InputFile("parcel.json", JSON_SAMPLE)), Typed("consignment"), Typed("parcel"),
@@ -254,7 +256,7 @@ Public Class AppSettingsTests
     Public Sub JsonThatIsNoObjectIsRefusedAndNothingRegistered()
         OpenNewApp()
         Dim lstSaid As List(Of String) = InSettings(
-            {Page(Function(f) f.lblCaptionB3), Select_(APP), Sub(f) f.cmdFldAppSchemasAdd.PerformClick()},
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP), Sub(f) f.cmdFldAppSchemasAdd.PerformClick()},
             Chosen("JSON"), FileNamed(InputFile("parcel.json", """just text""")), Typed("consignment"), Pressed("OK"))
         Assert.Equal({RpTransfer.rpLang("frmAppSettsDetail", 1, 15, 1) & " " & RpTransfer.rpLang("CblvJsonParser", 1, 1, 1)}, lstSaid)
         Assert.Empty(RpTransfer.rpSettings.AppSettings.GetAppSchemaFileList(APP))
@@ -264,7 +266,7 @@ Public Class AppSettingsTests
     Public Sub XsdAndFxsSchemasGiveProtocols()
         Dim strApp As String = OpenNewApp()
         Dim lstSaid As List(Of String) = InSettings(
-            {Page(Function(f) f.lblCaptionB3), Select_(APP),
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP),
              Sub(f) f.cmdFldAppSchemasAdd.PerformClick(), Sub(f) f.cmdFldAppProtcsAdd.PerformClick(),
              Sub(f) f.cmdFldAppSchemasAdd.PerformClick(), Sub(f) f.cmdFldAppProtcsAdd.PerformClick()},
             Chosen("XSD"), FileNamed(InputFile("shipment.xsd", XSD_SHIPMENT)), Typed("shipment"), Chosen("shipment"),
@@ -294,7 +296,7 @@ Public Class AppSettingsTests
         Dim strApp As String = OpenNewApp()
         Dim strXsd As String = XSD_SHIPMENT.Replace("type='xs:decimal'", "type='xs:nosuch'")
         Dim lstSaid As List(Of String) = InSettings(
-            {Page(Function(f) f.lblCaptionB3), Select_(APP),
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP),
              Sub(f) f.cmdFldAppSchemasAdd.PerformClick(), Sub(f) f.cmdFldAppProtcsAdd.PerformClick()},
             Chosen("XSD"), FileNamed(InputFile("shipment.xsd", strXsd)), Typed("shipment"), Chosen("shipment"),
             Pressed("OK"), Pressed("Yes"))
@@ -310,7 +312,7 @@ Public Class AppSettingsTests
         Dim strApp As String = OpenNewApp()
         Dim lstServices As New List(Of String)
         Dim lstSaid As List(Of String) = InSettings(
-            {Page(Function(f) f.lblCaptionB3), Select_(APP),
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP),
              Sub(f) f.cmdFldAppServicesAddWsdl.PerformClick(), Sub(f) f.cmdFldAppServicesAddWsdl.PerformClick(),
              Sub(f) lstServices.AddRange(f.lstFldAppServices.Items.Cast(Of String)())},
             Chosen("WSDL"), FileNamed(InputFile("track.wsdl", WSDL_TRACK)), Typed("track.xsd"), Pressed("OK"),
@@ -359,7 +361,7 @@ Public Class AppSettingsTests
         End With
         Dim lstSaid As List(Of String) = InSettings(
             {Page(Function(f) f.lblCaptionB2), Sub(f) f.txtFldSrvWebRoot.Text = strWebRoot,
-             Page(Function(f) f.lblCaptionB3), Select_(APP), Sub(f) f.cmdFldAppActualizeSrv.PerformClick()},
+             Page(Function(f) f.lblCaptionB3), SelectApp(APP), Sub(f) f.cmdFldAppActualizeSrv.PerformClick()},
             Pressed("Yes"), Pressed("OK"))
         Assert.Equal(2, lstSaid.Count)
         Assert.Equal(RpTransfer.rpLang("frmAppSettsDetail", 5, 4, 1), lstSaid(1))
