@@ -14,10 +14,7 @@ Public Class DownloadServer
     Private ReadOnly mprcServer As Process
 
     Public Sub New()
-        Dim lsnFree As New TcpListener(IPAddress.Loopback, 0)
-        lsnFree.Start()
-        Dim intPort As Integer = CType(lsnFree.LocalEndpoint, IPEndPoint).Port
-        lsnFree.Stop()
+        Dim intPort As Integer = DownloadTests.FreePort()
         Dim strTree As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
         mprcServer = Process.Start(New ProcessStartInfo("python3", "-m http.server " & intPort & " --bind 127.0.0.1 --directory """ & strTree & """") With {
                                    .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
@@ -100,8 +97,7 @@ Public Class DownloadTests
                 Exit Sub
             End If
             If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                mlstMessages.Add(String.Join(" ", frm.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                                             Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))))
+                mlstMessages.Add(CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
                 Dim lstBtns As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
                 Dim btn As Button = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
                 btn.PerformClick()
@@ -137,6 +133,13 @@ Public Class DownloadTests
         RpTransfer.rpData.InitOpenFile()
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
     End Sub
+
+    Friend Shared Function FreePort() As Integer
+        Dim lsnFree As New TcpListener(IPAddress.Loopback, 0)
+        lsnFree.Start()
+        FreePort = CType(lsnFree.LocalEndpoint, IPEndPoint).Port
+        lsnFree.Stop()
+    End Function
 
     Private Shared Function Served(ByVal strArea As String, ByVal strPath As String) As String
         Return File.ReadAllText(Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download", strArea, strPath))
@@ -201,23 +204,30 @@ Public Class DownloadTests
     End Sub
 
     ''' <summary>
-    ''' Opens an application on a copy of the work folder: its intranet and brimeria at version 1,
-    ''' offline (updates go to its replicate update folder), and the custom updater "extras" of the
-    ''' area shop-extras at version 1 on strCustomServer, installing into the web folder's \extras.
+    ''' Opens an application on a copy of the work folder: its intranet and brimeria at version 1 and
+    ''' the custom updater "extras" of the area shop-extras at version 1 on strCustomServer, which
+    ''' installs into the web folder's \extras. Offline, updates go to its replicate update folder;
+    ''' with objServer it is online on that server: updates go to its web root, the folder upload,
+    ''' which the server is asked to take up (web-dir). strAdminRef goes into the work folder's
+    ''' system.xcf as the admin server's address.
     ''' </summary>
-    Private Shared Function OpenUpdatingApp(ByVal strCustomServer As String, Optional ByVal blnBasicOff As Boolean = False) As String
+    Private Shared Function OpenUpdatingApp(ByVal strCustomServer As String, Optional ByVal blnBasicOff As Boolean = False,
+                                            Optional ByVal objServer As AppServerStandIn = Nothing, Optional ByVal strAdminRef As String = "") As String
         Dim strWork As String = CopyOfWorkFolder()
+        If strAdminRef <> "" Then File.WriteAllText(strWork & "/system.xcf", Text.RegularExpressions.Regex.Replace(File.ReadAllText(strWork & "/system.xcf"), "<admin-app-ref>[^<]*</admin-app-ref>", "<admin-app-ref>" & strAdminRef & "</admin-app-ref>"))
         RpTransfer.rpData.WorkFolder = strWork
         RpTransfer.rpSettings.FusInfoReload()
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage(), RpTransfer.rpSettings.RpError.Description)
         Dim strApp As String = Path.Combine(Path.GetTempPath(), "sv-upd-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strApp & "/app")
-        Directory.CreateDirectory(strApp & "/vers")
-        Directory.CreateDirectory(strApp & "/update")
+        For Each strSub As String In {"app", "vers", "update", "upload"}
+            Directory.CreateDirectory(strApp & "/" & strSub)
+        Next
         File.WriteAllText(strApp & "/vers/updates-list.xml", "<updates-list><versions/></updates-list>")
+        Dim strServer As String = "<server-folders on-line='false'><srv-name/></server-folders>"
+        If objServer IsNot Nothing Then strServer = "<server-folders on-line='true'><srv-name>" & objServer.Address & "</srv-name><web-root web-dir-bln='true' web-dir-val='" & strApp & "\upload'>" & strApp & "\upload</web-root></server-folders>"
         File.WriteAllText(strApp & "/shop.xcf", "<application_settings><basic version-of-intranet='1' version-of-brimeria='1'>" &
                           "<actualize-off>" & blnBasicOff.ToString().ToLower() & "</actualize-off><replicator-folders><app-syst>" & strApp & "\app</app-syst><versions>" & strApp & "\vers</versions>" &
-                          "<system>" & strWork & "</system><updates>" & strApp & "\update</updates></replicator-folders><server-folders on-line='false'><srv-name/></server-folders></basic>" &
+                          "<system>" & strWork & "</system><updates>" & strApp & "\update</updates></replicator-folders>" & strServer & "</basic>" &
                           "<custom-updaters><updater name='extras' area='shop-extras' server='" & strCustomServer & "' target='\extras' version='1'/></custom-updaters></application_settings>")
         RpTransfer.rpSettings.AppSettings.Changed = False
         Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"), RpTransfer.rpSettings.RpError.Description)
@@ -257,34 +267,39 @@ Public Class DownloadTests
     End Function
 
     ''' <summary>
-    ''' Install updates: intranet and brimeria come from the download address into the work
-    ''' folder's updater folder and on into the web folder; the custom updater's area comes from its
-    ''' own server into the application's updater folder and on into web\extras, where the
-    ''' application's own settings.xml (establish) is kept. The new versions are recorded.
+    ''' Install updates, online: the application logs in to its server; intranet and brimeria come
+    ''' from the download address into the work folder's updater folder and on into the web root,
+    ''' the custom updater's area comes from its own server into the application's updater folder
+    ''' and on into web root\extras, where the application's own settings.xml (establish) is kept;
+    ''' the server takes the web root up into its site. The new versions are recorded.
     ''' </summary>
     <Fact>
-    Public Sub InstallUpdatesBringsTheBasicAndCustomAreasIntoTheWebFolder()
-        Dim strApp As String = OpenUpdatingApp(mobjSrv.Url)
-        Directory.CreateDirectory(strApp & "/update/web/extras")
-        File.WriteAllText(strApp & "/update/web/extras/settings.xml", "<extras-settings mine='true'/>")
-        Assert.Equal("normal", RpTransfer.rpSettings.UpdateStatus)
-        Assert.Equal({"info", "findfolder", "doing"}, RunUpdateWizard())
-        Assert.Empty(mlstMessages)
-        Dim strWork As String = RpTransfer.rpData.WorkFolder
-        Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strWork & "/updater/intranet/index.htm"))
-        Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strApp & "/update/web/index.htm"))
-        Assert.Equal(Served("brimeria", "updates/U0000002/index.htm"), File.ReadAllText(strApp & "/update/web/brimeria/index.htm"))
-        Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strApp & "/app/updater/extras/extras.js"))
-        Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strApp & "/update/web/extras/extras.js"))
-        Assert.Equal("<extras-settings mine='true'/>", File.ReadAllText(strApp & "/update/web/extras/settings.xml"))
-        With RpTransfer.rpSettings
-            Assert.Equal(2, .GetFusAreaVersion("intranet"))
-            Assert.Equal(2, .GetFusAreaVersion("brimeria"))
-            Assert.Equal(2, .AppSettings.BasicVersionOfIntranet)
-            Assert.Equal(2, .AppSettings.BasicVersionOfBrimeria)
-            Assert.Equal("2", .AppSettings.CustUpdaterGetProperty(0, "version"))
-            Assert.Equal("none", .UpdateStatus)
-        End With
+    Public Sub InstallUpdatesBringsTheBasicAndCustomAreasThroughTheServer()
+        Using objServer As New AppServerStandIn(FreePort())
+            Dim strApp As String = OpenUpdatingApp(mobjSrv.Url, objServer:=objServer)
+            Directory.CreateDirectory(strApp & "/upload/extras")
+            File.WriteAllText(strApp & "/upload/extras/settings.xml", "<extras-settings mine='true'/>")
+            Assert.Equal("normal", RpTransfer.rpSettings.UpdateStatus)
+            Assert.Equal({"info", "findfolder", "doing"}, RunUpdateWizard())
+            Assert.Empty(mlstMessages)
+            Assert.Contains("POST /solve", objServer.Log)
+            Dim strWork As String = RpTransfer.rpData.WorkFolder
+            Dim strSite As String = objServer.DataFolder & "/site"
+            Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strWork & "/updater/intranet/index.htm"))
+            Assert.Equal(Served("intranet", "updates/U0000002/index.htm"), File.ReadAllText(strSite & "/index.htm"))
+            Assert.Equal(Served("brimeria", "updates/U0000002/index.htm"), File.ReadAllText(strSite & "/brimeria/index.htm"))
+            Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strApp & "/app/updater/extras/extras.js"))
+            Assert.Equal(Served("shop-extras", "updates/U0000002/extras.js"), File.ReadAllText(strSite & "/extras/extras.js"))
+            Assert.Equal("<extras-settings mine='true'/>", File.ReadAllText(strSite & "/extras/settings.xml"))
+            With RpTransfer.rpSettings
+                Assert.Equal(2, .GetFusAreaVersion("intranet"))
+                Assert.Equal(2, .GetFusAreaVersion("brimeria"))
+                Assert.Equal(2, .AppSettings.BasicVersionOfIntranet)
+                Assert.Equal(2, .AppSettings.BasicVersionOfBrimeria)
+                Assert.Equal("2", .AppSettings.CustUpdaterGetProperty(0, "version"))
+                Assert.Equal("none", .UpdateStatus)
+            End With
+        End Using
     End Sub
 
     ''' <summary>
