@@ -236,9 +236,22 @@ Public Class DownloadTests
 
     ''' <summary>
     ''' Runs the install-updates wizard as cmdAppUpdate does for updates of the "normal" range
-    ''' (frmMain.UpdateWeb): Next on each page, then Start on the last one. Returns the pages' types.
+    ''' (frmMain.UpdateWeb). Returns the pages' types.
     ''' </summary>
     Private Shared Function RunUpdateWizard() As List(Of String)
+        Dim objUpdate As _CStepsCLASS = New CStepsUpdateInstall
+        RunUpdateWizard = RunWizard(Sub()
+                                        RpTransfer.rpFrmLdr.Wizard.SetStepReference(objUpdate)
+                                        objUpdate.StartWizard(False)
+                                    End Sub)
+        Assert.Equal(-1, objUpdate.RpError.Number)   ' closed by the user after the job, as its Close button does
+    End Function
+
+    ''' <summary>
+    ''' While objStart runs, acts in the wizard it shows: Next on each page, Start on the last one,
+    ''' then Close. Returns the pages' types.
+    ''' </summary>
+    Private Shared Function RunWizard(ByVal objStart As Action) As List(Of String)
         Dim lstPages As New List(Of String)
         Dim tmrAct As New Timer With {.Interval = 150}
         AddHandler tmrAct.Tick,
@@ -256,13 +269,10 @@ Public Class DownloadTests
                     frmWiz.cmdNext.PerformClick()
                 End If
             End Sub
-        Dim objUpdate As _CStepsCLASS = New CStepsUpdateInstall
         tmrAct.Start()
-        RpTransfer.rpFrmLdr.Wizard.SetStepReference(objUpdate)
-        objUpdate.StartWizard(False)
+        objStart()
         tmrAct.Stop()
         RpTransfer.rpFrmLdr.WizardStopEvent = False
-        Assert.Equal(-1, objUpdate.RpError.Number)   ' closed by the user after the job, as its Close button does
         Return lstPages
     End Function
 
@@ -317,6 +327,52 @@ Public Class DownloadTests
         Dim objFus As New MSXML2.DOMDocument60
         Assert.True(objFus.load(strApp & "\update\web\extras\fus.xcf"))
         Assert.Equal("2", objFus.documentElement.selectSingleNode("*[@name='shop-extras']/@version").text)
+    End Sub
+
+    ''' <summary>
+    ''' Install an icon pack: frmMain's icon download logs in to the admin server that system.xcf's
+    ''' admin-app-ref names (the application-server stand-in on stubs/admin-app) and opens its pack
+    ''' selector there. The page is blank under Mono; here it hands back the pack "basic" as its
+    ''' choice does (the window's result, then closing). The icon wizard fetches the pack's icons,
+    ''' named by the admin server's register, into the system folder's updater\icons\basic, writes
+    ''' the custom register and copies png and svg into the web folder.
+    ''' </summary>
+    <Fact>
+    Public Sub IconPackComesFromTheAdminServerIntoTheWebFolder()
+        Using objAdmin As New AppServerStandIn(FreePort(), Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "admin-app"))
+            Dim strApp As String = OpenUpdatingApp(mobjSrv.Url, strAdminRef:=objAdmin.Address)
+            Dim strWork As String = RpTransfer.rpData.WorkFolder
+            Dim strWeb As String = strApp & "/update/web"
+            Directory.CreateDirectory(strWeb & "/icons/g-01")   ' the site's icon folder, which its install made
+            Dim frmMainWnd As frmMain = sellaVan.My.MyProject.Forms.frmMain
+            Dim strPage As String = ""
+            Dim tmrPage As New Timer With {.Interval = 150}
+            AddHandler tmrPage.Tick, Sub(s, e)
+                                         Dim frmPage As frmHelp = Application.OpenForms.OfType(Of frmHelp)().FirstOrDefault(Function(f) f.Visible)
+                                         If frmPage Is Nothing Then Exit Sub
+                                         tmrPage.Stop()
+                                         strPage = frmPage.Text
+                                         frmMainWnd.HelpRestVal = "icons|basic-g-88"
+                                         frmPage.Close()
+                                     End Sub
+            tmrPage.Start()
+            Dim lstPages As List(Of String) = RunWizard(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMainWnd.cmdAppIconDownload, New Object() {EventArgs.Empty}))
+            tmrPage.Stop()
+            Assert.Equal(objAdmin.Address & "/icon-selector-g-88.htm", strPage)
+            Assert.Equal("doing", lstPages.Last())
+            Assert.Empty(mlstMessages)
+            Assert.Contains("POST /solve", objAdmin.Log)
+            Dim strIcon As String = File.ReadAllText(objAdmin.DataFolder & "/site/icons-down/basic/png/save.png")
+            Assert.Equal(strIcon, File.ReadAllText(strWork & "/updater/icons/basic/png/save.png"))
+            Assert.True(File.Exists(strWork & "/updater/icons/basic/svg/save.svg"))
+            Assert.True(File.Exists(strWork & "/updater/icons/basic/png/print.png"))
+            Assert.Equal(strIcon, File.ReadAllText(strWeb & "/icons/g-01/save.png"))
+            Assert.True(File.Exists(strWeb & "/icons/g-01/print.png"))
+            Assert.True(File.Exists(strWeb & "/brimeria/images/ico/svg/save.svg"))
+            Dim objReg As New MSXML2.DOMDocument60
+            Assert.True(objReg.load(strWeb & "/icons/g-01/icons-custom-register.xml"))
+            Assert.Equal(2, objReg.selectNodes("/icons-register/group[@name='basic']/icon").length)
+        End Using
     End Sub
 
     ''' <summary>One file downloaded well is no error (the count of files, not UBound, is compared).</summary>
