@@ -273,7 +273,7 @@ Friend Class CDatDesignedXDS
 	End Property
 	Public ReadOnly Property LastXdsElem() As IXMLDOMElement
 		Get
-			LastXdsElem = mobjXdsSetDom.selectSingleNode("/*/XDS[position()=last()]")
+			LastXdsElem = mobjXdsSetDom.selectSingleNode("/*/*[name()='XDS' or name()='action'][position()=last()]")
 		End Get
 	End Property
 	'-----------------------------------------------------------

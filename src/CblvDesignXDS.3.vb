@@ -363,8 +363,8 @@ Partial Friend Class CblvDesignXDS
                 End If
             Next objCloneSchmElm
         End If
-        ' When this check fails, nothing is inserted and no message is shown.
-        If SchmNotExternalDefinition(objIntoElm, True) Then
+        ' The element inserted into (or, with none found, the displayed one) must not be external.
+        If SchmNotExternalDefinition(If(objParElm, Me.mobjDisplElm), True) Then
             If objParElm Is Nothing Then
                 MsgBox(rpLang("CblvDesignXDS", 2, 11, 1, False, "", False) & strName & _
                         rpLang("CblvDesignXDS", 2, 11, 2, False, "", False), , rpData.Caption)

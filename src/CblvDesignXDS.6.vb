@@ -75,7 +75,8 @@ Partial Friend Class CblvDesignXDS
                         ' This reads back the 1-based number written before ")" in the list text
                         ' and turns it into an index into objChildList. It works only while the
                         ' list text keeps that prefix and objChildList is not reselected.
-                        intCpNum = CShort(rpU.SubstrBefore(dlgSelectDefs.lstCheckDefList.CheckedItems.Item(intUpNum), ")")) - 1
+                        Dim strChecked As String = dlgSelectDefs.lstCheckDefList.CheckedItems.Item(intUpNum)
+                        intCpNum = CShort(rpU.SubstrBefore(strChecked, ")")) - 1
                         Dim strRep As String = rpU.GetAttribute(objChildList.Item(intCpNum), "update-ref")
                         Dim strVal As String = rpU.GetAttribute(objChildList.Item(intCpNum), "update")
                         rpU.AddElementToArray(tmpXdsDomSources, objChildList.Item(intCpNum), False, False)
