@@ -31,9 +31,9 @@ Public Class XdsDesignerSaveTests
     End Function
 
     ''' <summary>An application XDS as the new-application wizard writes it (its template), with sContent in Element_Templates.</summary>
-    Private Function AppXds(Optional ByVal strTemplates As String = "<Element_Defs_Group/>") As String
+    Private Function AppXds(Optional ByVal strTemplates As String = "<Element_Defs_Group/>", Optional ByVal strFinal As String = "") As String
         Dim strXds As String = mstrWf & "\shop.xds"
-        File.WriteAllText(strXds, File.ReadAllText(Path.Combine(mstrWf, "temps", "new-app", "xds.xml")).Replace("<Element_Templates/>", "<Element_Templates>" & strTemplates & "</Element_Templates>"))
+        File.WriteAllText(strXds, File.ReadAllText(Path.Combine(mstrWf, "temps", "new-app", "xds.xml")).Replace("<Element_Templates/>", "<Element_Templates>" & strTemplates & "</Element_Templates>").Replace("<Final_Definitions/>", "<Final_Definitions>" & strFinal & "</Final_Definitions>"))
         Return strXds
     End Function
 
@@ -90,6 +90,61 @@ Public Class XdsDesignerSaveTests
         Assert.True(objAgain.XdsLoadSingle(strXds), objAgain.RpError)
         Assert.NotNull(objAgain.DisplElm.selectSingleNode("Element_Templates/Element_Defs_Group/ElementDef[name='price']/data"))
         Assert.NotNull(objAgain.DisplElm.selectSingleNode("Final_Definitions/Definition_Group/DocumentDef[users-register='true']/content/area/element[@mapp-to-user='userid']"))
+    End Sub
+
+    <Fact>
+    Public Sub DesignedPartedPropertiesAreTheOnesTheCompletionReads()
+        Dim objDsg As CblvDesignXDS = StartDesigner()
+        ' the users register every version needs
+        Dim strXds As String = AppXds("", "<Definition_Group><DocumentDef><name>users</name><group>shop</group><users-register>true</users-register><content><area name='login'>" &
+            "<element name='userid' data='type:varchar' mapp-to-user='userid'/><element name='password' data='type:varchar' mapp-to-user='password'/><element name='role' data='type:number' mapp-to-user='role'/>" &
+            "<element name='displayname' data='type:varchar' mapp-to-user='displayname'/><element name='email' data='type:varchar' mapp-to-user='email'/><element name='lang' data='type:varchar' mapp-to-user='lang'/>" &
+            "<element name='mail_profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/></area></content></DocumentDef></Definition_Group>")
+        Assert.True(objDsg.XdsLoadSingle(strXds), objDsg.RpError)
+        Dim objDoc = objDsg.EdtInsertTag("DocumentDef", False, objDsg.EdtInsertTag("Definition_Group", False, objDsg.DisplElm.selectSingleNode("Final_Definitions"), 0, False, Nothing, False), 0, False, Nothing, False)
+        Assert.True(objDsg.EdtRecordProperty("name", "orders", objDoc), objDsg.RpError)
+        Assert.True(objDsg.EdtRecordProperty("group", "shop", objDoc), objDsg.RpError)
+        Assert.True(objDsg.EdtRecordProperty("name", "shop", objDsg.EdtInsertTag("DocGroup", False, objDsg.DisplElm.selectSingleNode("/*/XDS/Group_Definitions"), 0, False, Nothing, False)), objDsg.RpError)
+        Dim objArea = objDsg.EdtInsertTag("area", False, objDsg.EdtInsertTag("content", False, objDoc, 0, False, Nothing, False), 0, False, Nothing, False)
+        Assert.True(objDsg.EdtRecordProperty("name", "items", objArea), objDsg.RpError)
+        Assert.True(objDsg.EdtRecordProperty("repetition", "type:user; visible:5", objArea), objDsg.RpError)
+        For Each astrProps As String() In {
+                New String() {"number", "data", "type:key", "autoidentity", "start-at:100; step-size:1", "character", "main:id"},
+                New String() {"paid", "data", "type:boolean", "input", "type:checkbox"},
+                New String() {"note", "data", "type:varchar; max-length:200", "input", "type:textarea; lines:4"}}
+            Dim objElm = objDsg.EdtInsertTag("element", False, objArea, 0, False, Nothing, False)
+            Assert.True(objDsg.EdtRecordProperty("name", astrProps(0), objElm), objDsg.RpError)
+            For i As Integer = 1 To astrProps.Length - 1 Step 2
+                Assert.True(objDsg.EdtRecordProperty(astrProps(i), astrProps(i + 1), objElm), objDsg.RpError)
+            Next
+        Next
+        Assert.True(objDsg.XdsSaveActual(), objDsg.RpError)
+
+        ' the version's completion (create-version wizard, first step) on the saved XDS
+        With RpTransfer.rpSettings
+            Directory.CreateDirectory(mstrWf & "/vers")
+            .AppSettings.BasicReplicFoldersAppSyst = mstrWf
+            .AppSettings.BasicReplicFoldersVersions = mstrWf & "\vers"
+            .AppSettings.BasicCustomerDefaultLang = "cs"
+            .AppSettings.VersionsAddVersion("first", "01", "00", "00", "", "0", "ver01-00-00")
+            .AppSettings.Save(mstrWf & "\shop.xcf")
+            .ConfigVer.SetAsNew()
+            Assert.True(.IsPossibleToStartCreation(False), .RpError.Description)
+            .ConfigVer.CreationInputsXDSMain = strXds
+            .ConfigVer.CreationInputsXDSOnlyMain = True
+        End With
+        RpTransfer.rpFrmLdr.Wizard.FormDoing.Create()
+        Dim objMaster As New CblvCmpMaster
+        objMaster.CompleteXDS()
+        Assert.True(objMaster.RpError.Number = 0, objMaster.RpError.Description & objMaster.RpError.Reference)
+        Dim objComplete As New CdatXDS
+        Assert.True(objComplete.Load("complete"))
+        Dim objItems As MSXML2.IXMLDOMElement = objComplete.DOM.selectSingleNode("//DocumentDef[name='orders']/content/area[@name='items']")
+        Assert.Equal("user(5)", objItems.getAttribute("repeat"))
+        Assert.Equal("nkey", objItems.selectSingleNode("element[@name='number']/@d-type").text)
+        Assert.StartsWith("start-at:100;step-size:1", objItems.selectSingleNode("element[@name='number']/@autoidentity").text)
+        Assert.Equal("chb", objItems.selectSingleNode("element[@name='paid']/@f-type").text)
+        Assert.Equal("txa(50,4)", objItems.selectSingleNode("element[@name='note']/@f-type").text)
     End Sub
 
     <Fact>
