@@ -642,7 +642,7 @@ ExitError:
 		End If
 		If strDestin = "" Then strDestin = rpU.GetAttribute(objDefElm, "destination")
 		If strDestin = "" Then
-			If blnAskForPathIfNeed Then strDestin = frmMain.ChooseFile("definitions (*.xds)|*.xds|XML files (*.xml)|*.xml|all files (*.*)|*.*", rpSettings.AppSettings.BasicReplicFoldersAppSyst, "", rpLang("CDatDesignedXDS", 2, 6, 2, False, "", False), True)
+			If blnAskForPathIfNeed Then strDestin = frmMain.ChooseFile(rpLang("CDatDesignedXDS", 2, 6, 2, False, "", False), rpSettings.AppSettings.BasicReplicFoldersAppSyst, "", "definitions (*.xds)|*.xds|XML files (*.xml)|*.xml|all files (*.*)|*.*", True)
 		End If
 		If strDestin = "" Then
 			mstrErr = rpLang("CDatDesignedXDS", 2, 7, 1, False, "", False)
