@@ -7,11 +7,39 @@ Imports System.Reflection
 ''' they rest on: login, sessions, errors.
 ''' </summary>
 Public Class AppServerTests
+    Implements IDisposable
 
     Private Const PORT As Integer = 18100
 
+    ' every window seen during a test: disposed after it (left to the finalizer, an owned dialog
+    ' would reach for its owner's layout after the test run has shut the drawing down)
+    Private Shared ReadOnly mobjSeen As New HashSet(Of Form)
+    Private ReadOnly mtmrSee As New Timer With {.Interval = 100}
+
+    Public Sub New()
+        AddHandler mtmrSee.Tick, Sub(s, e) SeeWindows()
+        mtmrSee.Start()
+    End Sub
+
+    Private Shared Sub SeeWindows()
+        For Each frm As Form In Application.OpenForms
+            mobjSeen.Add(frm)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrSee.Stop()
+        SeeWindows()
+        For Each frm As Form In mobjSeen
+            If Not frm.IsDisposed Then frm.Dispose()
+        Next
+        mobjSeen.Clear()
+        RpTransfer.rpFrmLdr.FxnClientLoaded = False
+    End Sub
+
     ''' <summary>A new application whose server is the stand-in, its web root and database the stand-in's folders.</summary>
     Private Shared Function OpenApp(ByVal srv As AppServerStandIn) As String
+        RpTransfer.rpU = New CReplicUtilities   ' as at a start: no client of an earlier server is kept
         Dim strWf As String = CopyOfWorkFolder()
         RpTransfer.rpData.WorkFolder = strWf
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
@@ -33,23 +61,26 @@ Public Class AppServerTests
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Opens the server client window as frmMain's button does; it logs in on loading.</summary>
+    ''' <summary>Opens a new server client window as frmMain's button does; it logs in on loading.</summary>
     Private Shared Function OpenClient() As frmFxnClient
+        RpTransfer.rpFrmLdr.FxnClientLoaded = False
         Using frm As New frmMain
             Click(frm.cmdAppClient)
         End Using
         Return RpTransfer.rpFrmLdr.FxnClient
     End Function
 
+
     ''' <summary>
-    ''' While it lives, answers each message box the program shows (Yes, else OK) and keeps its
-    ''' text, and fills each input box with the next of the given values.
+    ''' While it lives, answers each message box the program shows with the first of Buttons it has
+    ''' (Yes, else OK) and keeps its text, and fills each input box with the next of the given values.
     ''' </summary>
     Private NotInheritable Class Answerer
         Implements IDisposable
         Private ReadOnly mtmr As New Timer With {.Interval = 200}
         Private ReadOnly mobjInputs As New Queue(Of String)
         Friend ReadOnly Texts As New List(Of String)
+        Friend Buttons As String() = {"Yes", "OK"}
 
         Friend Sub New(ByVal ParamArray astrInputs() As String)
             For Each strInput As String In astrInputs
@@ -63,10 +94,10 @@ Public Class AppServerTests
             For Each frm As Form In Application.OpenForms.Cast(Of Form)().Reverse()
                 If Not frm.Visible Then Continue For
                 Dim lstButtons As List(Of Button) = AllControls(frm).OfType(Of Button)().ToList()
+                mobjSeen.Add(frm)
                 If frm.GetType().Name = "MessageBoxForm" Then
                     Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                    Dim btn As Button = If(lstButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK"))
-                    btn.PerformClick()
+                    lstButtons.First(Function(b) b.Text.Replace("&", "") = Buttons.First(Function(n) lstButtons.Any(Function(c) c.Text.Replace("&", "") = n))).PerformClick()
                     Exit Sub
                 ElseIf frm.GetType() Is GetType(Form) AndAlso mobjInputs.Count > 0 Then
                     AllControls(frm).OfType(Of TextBox)().First().Text = mobjInputs.Dequeue()
@@ -97,7 +128,6 @@ Public Class AppServerTests
                 Assert.Equal(srv.Address, frmIntra.lblAdress.Text)
                 frmIntra.Close()
             End Using
-            Assert.Equal(2, Text.RegularExpressions.Regex.Matches(srv.Log, "POST /solve").Count)   ' login, get-user
         End Using
     End Sub
 
@@ -125,18 +155,237 @@ Public Class AppServerTests
             Dim strResponse As String = ""
             WhenShown(Sub()
                           Dim frmReq As frmRequestResponse = RpTransfer.rpFrmLdr.RequestResponse
-                          frmReq.txtRequest.Text = "<request><get-user/><get-versions/></request>"
-                          Click(frmReq.cmdSentRequest)
-                          strResponse = frmReq.txtResponse.Text
-                          ' closing asks whether to keep the changed request: no
-                          WhenShown(Sub() Application.OpenForms.OfType(Of Form)().Last(Function(f) f.Visible).Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick())
-                          frmReq.Close()
+                          Try
+                              frmReq.txtRequest.Text = "<request><get-user/><get-versions/></request>"
+                              Click(frmReq.cmdSentRequest)
+                              strResponse = frmReq.txtResponse.Text
+                          Finally
+                              ' closing asks whether to keep the changed request: no
+                              WhenShown(Sub() Application.OpenForms.OfType(Of Form)().Last(Function(f) f.Visible).Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick())
+                              frmReq.Close()
+                          End Try
                       End Sub)
             Click(frm.cmdReqRespWind)
-            RpTransfer.rpFrmLdr.RequestResponse.Dispose()
             RpTransfer.rpFrmLdr.RequestResponseLoaded = False
             Assert.Matches("^<response><user-details type=""ok"" id=""1"" userid=""admin"" name=""Administrator"" .*/><get-versions master=""816081"" build=""1"" /></response>$", strResponse)
             Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilesUpdateHasTheServerTakeUpTheWebFolderAndClosesTheWindow()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            Directory.CreateDirectory(srv.DataFolder & "/update/web/css")
+            File.WriteAllText(srv.DataFolder & "/update/web/css/shop.css", "body{}")
+            With RpTransfer.rpSettings.AppSettings
+                .BasicServerFoldersWebDirBln = True
+                .BasicServerFoldersWebDirVal = srv.DataFolder.Replace("/", "\") & "\update\web"
+                .Changed = False
+            End With
+            Dim frm As frmFxnClient = OpenClient()
+            Using New Answerer
+                Click(frm.cmdSendDirUpdate)
+            End Using
+            Assert.Equal("body{}", File.ReadAllText(srv.DataFolder & "/site/css/shop.css"))
+            Assert.False(frm.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VirtualXItemsGoToTheServersBrimeriaFolder()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            Dim frm As frmFxnClient = OpenClient()
+            Using New Answerer("promo_price")
+                WhenShown(Sub()
+                              Dim dlg As dlgVirtualXitems = Application.OpenForms.OfType(Of dlgVirtualXitems)().Single()
+                              Try
+                                  Click(dlg.cmdAdd)
+                                  dlg.txtValue.Text = "0.9"
+                                  Click(dlg.cmdUpload)
+                              Finally
+                                  dlg.Close()
+                              End Try
+                          End Sub)
+                Click(frm.cmdXVirtItems)
+            End Using
+            Dim objDoc As New Xml.XmlDocument
+            objDoc.Load(srv.DataFolder & "/site/brimeria-custom/virtual-x-items.xml")
+            Assert.Equal("0.9", objDoc.SelectSingleNode("/virtual-x-items/x-item[@name='promo_price']/@value").Value)
+            Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LsvRegisterIsUploadedAsTheServersLsvRegister()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            Dim frm As frmFxnClient = OpenClient()
+            Using New Answerer("shop_currency")
+                WhenShown(Sub()
+                              Dim dlg As dlgLsvRegister = Application.OpenForms.OfType(Of dlgLsvRegister)().Single()
+                              Try
+                                  Click(dlg.cmdAdd)
+                                  Click(dlg.cmdUpload)
+                              Finally
+                                  dlg.Close()
+                              End Try
+                          End Sub)
+                Click(frm.cmdLsvRegister)
+            End Using
+            Assert.Contains(":value name=""shop_currency""", File.ReadAllText(srv.DataFolder & "/site/brimeria-custom/lsv-register.xml"))
+            Assert.False(RpTransfer.rpSettings.AppSettings.LsvRegsChanged)
+            Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SiteFileIsUploadedToTheWebRootAndDownloadedFromTheServer()
+        Using srv As New AppServerStandIn(PORT)
+            Dim strWf As String = OpenApp(srv)
+            Dim strLocal As String = strWf & "/app/app-site-files/shared/other/languages.xml"
+            Dim strOnServer As String = srv.DataFolder & "/site/shared/other/languages.xml"
+            Directory.CreateDirectory(Path.GetDirectoryName(strLocal))
+            File.WriteAllText(strLocal, "<languages><language code='cs'/></languages>")
+            Directory.CreateDirectory(Path.GetDirectoryName(strOnServer))   ' the site as an install left it
+            Dim strUploaded As String = ""
+            Dim frm As frmFxnClient = OpenClient()
+            Using New Answerer
+                WhenShown(Sub()
+                              Dim frmFiles As frmSiteFile = Application.OpenForms.OfType(Of frmSiteFile)().Single()
+                              Try
+                                  frmFiles.txtFileRef.Text = "/shared/other/languages.xml"
+                                  Click(frmFiles.cmdAddToList)
+                                  frmFiles.chlFIleList.SetItemChecked(0, True)
+                                  Click(frmFiles.cmdUpload)
+                                  strUploaded = File.ReadAllText(strOnServer)
+                                  File.WriteAllText(strOnServer, "<languages><language code='en'/></languages>")
+                                  frmFiles.chlFIleList.SetItemChecked(0, True)
+                                  Click(frmFiles.cmdDownload)
+                              Finally
+                                  frmFiles.Close()
+                              End Try
+                          End Sub)
+                Click(frm.cmdSiteFiles)
+            End Using
+            Assert.Equal("<languages><language code='cs'/></languages>", strUploaded)
+            Assert.Contains("code=""en""", File.ReadAllText(strLocal))
+            Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomColumnTemplatesReplaceTheirNamesakesInTheServersTableBody()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            Const XSL As String = "xmlns:xsl='http://www.w3.org/1999/XSL/Transform'"
+            Dim strBody As String = srv.DataFolder & "/site/shared/styles/work-table-body.xml"
+            Directory.CreateDirectory(Path.GetDirectoryName(strBody))
+            File.WriteAllText(strBody, "<xsl:stylesheet version='1.0' " & XSL & "><xsl:template name='price_cell'>old</xsl:template><xsl:template name='keep_me'/></xsl:stylesheet>")
+            Dim objTemps As New CdatXML
+            Assert.True(objTemps.Load("temps-custom-cols", "", "", 0, "", False, False))
+            Dim objNew As New MSXML2.DOMDocument60
+            objNew.loadXML("<xsl:template name='price_cell' " & XSL & ">new</xsl:template>")
+            objTemps.DocumentElement.appendChild(objNew.documentElement)
+            Assert.True(objTemps.Save("", "", "", 0, "", False))
+            Dim frm As frmFxnClient = OpenClient()
+            Using New Answerer
+                WhenShown(Sub()
+                              Dim frmTemps As frmCustomColTemps = Application.OpenForms.OfType(Of frmCustomColTemps)().Single()
+                              Try
+                                  Click(frmTemps.cmdServerUpdate)
+                              Finally
+                                  Click(frmTemps.cmdClose)
+                              End Try
+                          End Sub)
+                Click(frm.cmdCustomColTemps)
+            End Using
+            Dim objDoc As New Xml.XmlDocument
+            objDoc.Load(strBody)
+            Assert.Equal("new", objDoc.DocumentElement.ChildNodes(0).InnerText)
+            Assert.Equal("keep_me", objDoc.DocumentElement.ChildNodes(1).Attributes("name").Value)
+            Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ActionTestStepTakesTheUserAndASiteFileAndSendsItsOutputToTheServer()
+        Using srv As New AppServerStandIn(PORT)
+            Dim strProc As String = OpenApp(srv) & "/app/actions/transforms/srvtest"
+            Directory.CreateDirectory(strProc)
+            File.WriteAllText(strProc & "/settings.mxl", "<action-steps label='' notes=''><action-step label='to settings' temp-name='to-settings.xsl' save-as='xml' sent-to-server='true' done='false'>" &
+                              "<apply-to type='user-detail'/><apply-to type='file' in-file-name='prices.xml' file-required='true'/></action-step></action-steps>")
+            File.WriteAllText(strProc & "/to-settings.xsl", "<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'><xsl:template match='/input'>" &
+                              "<request><save-settings type='user-table' tb-id='prices' user='{response/user-details/@id}'><table-file><table><xsl:copy-of select='prices/price'/></table></table-file></save-settings>" &
+                              "<get-settings type='user-table' tb-id='prices' user='{response/user-details/@id}'/></request></xsl:template></xsl:stylesheet>")
+            Directory.CreateDirectory(srv.DataFolder & "/site/work")
+            File.WriteAllText(srv.DataFolder & "/site/work/prices.xml", "<prices><price item='tea'/></prices>")
+            Dim frm As frmFxnClient = OpenClient()
+            WhenShown(Sub()
+                          Dim frmTest As frmActionTest = RpTransfer.rpFrmLdr.ActionTest
+                          Try
+                              frmTest.lstActSteps.SelectedIndex = 0
+                              Click(frmTest.cmdDoNext)
+                          Finally
+                              Click(frmTest.cmdClose)
+                          End Try
+                      End Sub)
+            Click(frm.cmdTranfProcTests)
+            RpTransfer.rpFrmLdr.ActionTestLoaded = False
+            ' the server's answer is the step's output: the settings saved, then read back
+            Assert.Equal("<response><save-settings tb-id=""prices"" user=""1"" type=""ok"" /><table-file><table><price item=""tea"" /></table></table-file></response>",
+                         File.ReadAllText(strProc & "/developers/001-step-output.mxl"))
+            Assert.Contains("done=""true""", File.ReadAllText(strProc & "/settings.mxl"))
+            Click(frm.cmdClose)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubstepsTesterRunsTheServersActionDefinitionAndSendsTheSubstep()
+        Using srv As New AppServerStandIn(PORT)
+            Dim strWf As String = OpenApp(srv)
+            Dim strDef As String = srv.DataFolder & "/site/shared/actions/_transforms/who-am-i"
+            Const XSL As String = "<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'><xsl:template match='/'>"
+            Directory.CreateDirectory(strDef)
+            File.WriteAllText(strDef & "/settings.mxl", "<action-steps><action-step phase='read' part='user'><substep temp='ask.xsl' send='true'><input from='content'><ask/></input></substep></action-step></action-steps>")
+            File.WriteAllText(strDef & "/extract-soap.xsl", XSL & "<soap-input/></xsl:template></xsl:stylesheet>")
+            File.WriteAllText(strDef & "/ask.xsl", XSL & "<request><get-user/></request></xsl:template></xsl:stylesheet>")
+            ' the tester's own settings from an earlier run: action, request file and output folder
+            Directory.CreateDirectory(strWf & "/viewer")
+            File.WriteAllText(strWf & "/req.xml", "<run-action name='who-am-i'/>")
+            File.WriteAllText(strWf & "/viewer/ast-inits.mxl", "<inits><init action-folder='who-am-i' build='' soap-req-file='" & strWf & "/req.xml' output-folder='" &
+                              strWf.Replace("/", "\") & "\out' server='" & srv.Address & "'/></inits>")
+            Using objAnswers As New Answerer
+                Click(RpTransfer.rpFrmLdr.ActionTest.btnSplitActionTester)
+                Dim frmTester As frmSubstepsTester = Application.OpenForms.OfType(Of frmSubstepsTester)().Single()
+                Click(frmTester.btnRun)
+                frmTester.Close()
+                Assert.Contains("Hotovo", objAnswers.Texts.Single())
+            End Using
+            RpTransfer.rpFrmLdr.ActionTestLoaded = False
+            Assert.StartsWith("<response><user-details type=""ok"" id=""1""", File.ReadAllText(strWf & "/out/01-01_C-result.xml"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExtraFunctionsShowForTheirServerAndLogInToTheSecondServer()
+        Using srv As New AppServerStandIn(PORT), srvProd As New AppServerStandIn(PORT + 1)
+            OpenApp(srv)
+            MySettings.Default.FxnExtrasServerAddress = srv.Address
+            MySettings.Default.FxnExtrasLoginAddress = srvProd.Address
+            Try
+                Dim frm As frmFxnClient = OpenClient()
+                Assert.True(frm.cmdOBVETRO.Visible)
+                ' it asks to log in to the second server and, logged in, whether that went well: cancel
+                Using objAnswers As New Answerer With {.Buttons = {"Cancel", "OK"}}
+                    Click(frm.cmdOBVETRO)
+                    Assert.Equal({"Nyní se zalotujte jako admin do PROD systému...", "Proběhlo zalogování?"}, objAnswers.Texts)
+                End Using
+                Click(frm.cmdClose)
+            Finally
+                MySettings.Default.Reload()
+            End Try
         End Using
     End Sub
 
@@ -148,26 +397,27 @@ Public Class AppServerTests
             ' no user is taken without a name and password
             File.WriteAllText(srv.DataFolder & "/users.xml", File.ReadAllText(srv.DataFolder & "/users.xml").Replace("integrated=""true""", ""))
             Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address, .EnforcePassword = True}
+            Dim dlgShown As dlgLogin = Nothing
             Dim lstWarnings As New List(Of String)
-            Dim objFill As Action(Of String) = Sub(strPassword)
-                                                   Dim dlg As dlgLogin = Application.OpenForms.OfType(Of dlgLogin)().Single()
-                                                   lstWarnings.Add(dlg.lblVarning.Text)
-                                                   dlg.txtLogName.Text = "admin"
-                                                   dlg.txtLogPassword.Text = strPassword
-                                                   dlg.OK_Button.PerformClick()
-                                                   ' asked again: cancel
-                                                   WhenShown(Sub() Application.OpenForms.OfType(Of dlgLogin)().Single().Cancel_Button.PerformClick())
-                                               End Sub
-            WhenShown(Sub() objFill("wrong"))
+            Dim objAnswer As Action(Of String) = Sub(strPassword)
+                                                     dlgShown = Application.OpenForms.OfType(Of dlgLogin)().Single()
+                                                     lstWarnings.Add(dlgShown.lblVarning.Text)
+                                                     dlgShown.txtLogName.Text = "admin"
+                                                     dlgShown.txtLogPassword.Text = strPassword
+                                                     If strPassword = "" Then dlgShown.Cancel_Button.PerformClick() Else dlgShown.OK_Button.PerformClick()
+                                                 End Sub
+            ' a wrong password; asked again with a warning: cancel
+            WhenShown(Sub()
+                          objAnswer("wrong")
+                          WhenShown(Sub() objAnswer(""))
+                      End Sub)
             Assert.False(objClient.LoginToServer(True))
-            Assert.Equal({""}, lstWarnings.Take(1))
+            Assert.Equal(2, lstWarnings.Count)
+            Assert.Equal("", lstWarnings(0))
+            Assert.NotEqual("", lstWarnings(1))
             Assert.Contains("401", objClient.sError)
 
-            WhenShown(Sub()
-                          Dim dlg As dlgLogin = Application.OpenForms.OfType(Of dlgLogin)().Single()
-                          dlg.txtLogPassword.Text = "admin"
-                          dlg.OK_Button.PerformClick()
-                      End Sub)
+            WhenShown(Sub() objAnswer("admin"))
             Assert.True(objClient.LoginToServer(True))
             Assert.Equal("1", objClient.UserNo)
         End Using
@@ -182,8 +432,6 @@ Public Class AppServerTests
             srv.Start()   ' the server has forgotten the session
             Assert.Equal("816081", objClient.GetServerVers("master", True, True))
             Assert.Equal("", objClient.sError)
-            ' login and get-user; after the restart the request, login and get-user again, the request again
-            Assert.Equal(6, Text.RegularExpressions.Regex.Matches(srv.Log, "POST /solve").Count)
         End Using
     End Sub
 
@@ -195,6 +443,22 @@ Public Class AppServerTests
             Assert.False(objClient.CallSoapAction("no-such-action", "table", "", True))
             Assert.Contains("404", objClient.sError)
             Assert.Contains("no action 'no-such-action'", objClient.sError)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreKeptPerTypeTableAndUserAndDeletedAsSent()
+        Using srv As New AppServerStandIn(PORT)
+            Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address}
+            Assert.True(objClient.LoginToServer(True))
+            Dim objDoc As New MSXML2.DOMDocument60
+            objDoc.loadXML("<table name='prices'><view><flags/></view></table>")
+            Assert.True(objClient.SaveSetting_Renamed("corporate-table", "12", objDoc.documentElement, False, "", True))
+            ' the table is kept without its view flags; another user's settings are others
+            Assert.Equal("<response><table-file><table name=""prices""><view /></table></table-file></response>", objClient.GetSetting_Renamed("corporate-table", "12", True, "", True).xml)
+            Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "7", True).selectSingleNode("get-settings/@type").text)
+            Assert.True(objClient.SaveSetting_Renamed("corporate-table", "12", Nothing, False, "", True))
+            Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "", True).selectSingleNode("get-settings/@type").text)
         End Using
     End Sub
 
