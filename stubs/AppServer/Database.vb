@@ -187,7 +187,7 @@ Public Module Database
         For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bAS\s+N?VARCHAR\s*\)", RX)
             objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "AS CHAR)")
         Next
-        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bSELECT(\s+DISTINCT)?(\s+TOP\s*(\(\s*(\d+)\s*\)|(\d+)))", RX)
+        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bSELECT(\s+DISTINCT)?(\s+TOP(\s*\(\s*(\d+)\s*\)|\s+(\d+)\b))", RX)
             objEdits(objMatch.Groups(2).Index) = New KeyValuePair(Of Integer, String)(objMatch.Groups(2).Length, "")
             ' The select ends at the bracket that closes the one it stands in, or at the end.
             intDepth = 0
