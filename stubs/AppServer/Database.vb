@@ -820,6 +820,26 @@ Public Module Database
             End If
         Next
 
+        ' The server stamps each save of a document with its date and time of change (x_common's
+        ' xc_chdt and xc_chtm, which the lists of changed items read).
+        If objArr Is objDoc.Main Then
+            For Each objFld In objArr.Fields
+                strAttr = ColumnType(objFld.DType)
+                If (LCase(objFld.Name) = "xc_chdt" Or LCase(objFld.Name) = "xc_chtm") And (strAttr = "DATE" Or strAttr = "DATETIME" Or strAttr = "TIME") Then
+                    intI = objCols.IndexOf(objFld.Name)
+                    If intI >= 0 Then objCols.RemoveAt(intI) : objVals.RemoveAt(intI)
+                    objCols.Add(objFld.Name)
+                    If strAttr = "TIME" Then
+                        objVals.Add(DateTime.Now.TimeOfDay)
+                    ElseIf LCase(objFld.Name) = "xc_chdt" Then
+                        objVals.Add(DateTime.Now.Date)
+                    Else
+                        objVals.Add(DateTime.Now)
+                    End If
+                End If
+            Next
+        End If
+
         If blnNew Then
             If objArr.KeyName = "psk" Then
                 objCols.Insert(0, "tdk") : objVals.Insert(0, lngDocKey)
