@@ -2,7 +2,7 @@
 ' data in MS SQL Server and is not to be had here). It keeps the data in MariaDB through the
 ' MySqlConnector package and answers the requests the program sends about it:
 '   sql-query      runs each select as sent, after turning the few MS SQL Server forms into MariaDB's
-'                  (TOP n, GETDATE(), dbo., CAST(... AS varchar) and the table-name marker -!-);
+'                  (TOP n, GETDATE(), DATEADD, dbo., CAST(... AS varchar) and the table-name marker -!-);
 '   get-document   reads documents as rows of the tables of their DAD document;
 '   save-document  writes them back (new documents and rows on '#' keys, changed fields, deleted rows);
 '   update-dad     creates or alters the tables and columns of the DAD files in <data>\database\.
@@ -165,8 +165,9 @@ Public Module Database
     End Function
 
     ''' The select as MariaDB takes it. Only MS SQL Server forms outside of quoted text change:
-    ''' "dbo." and the table-name marker "-!-" go, GETDATE() is NOW(), CAST(x AS varchar) is CAST(x AS
-    ''' CHAR), and "SELECT [DISTINCT] TOP n" becomes a LIMIT n at the end of that select.
+    ''' "dbo." and the table-name marker "-!-" go, GETDATE() is NOW(), DATEADD(part, n, date) is
+    ''' DATE_ADD(date, INTERVAL (n) part), CAST(x AS varchar) is CAST(x AS CHAR), and
+    ''' "SELECT [DISTINCT] TOP n" becomes a LIMIT n at the end of that select.
     Friend Function ToMariaDbSql(ByVal strSql As String) As String
         Dim strMask As String = MaskQuoted(strSql)
         Dim objEdits As New SortedDictionary(Of Integer, KeyValuePair(Of Integer, String))
@@ -177,6 +178,44 @@ Public Module Database
         Dim strResult As String
         Dim intKey As Integer
         Const RX As System.Text.RegularExpressions.RegexOptions = System.Text.RegularExpressions.RegexOptions.IgnoreCase
+
+        ' DATEADD(part, n, date) is DATE_ADD(date, INTERVAL (n) PART), its arguments turned as the rest.
+        objMatch = System.Text.RegularExpressions.Regex.Match(strMask, "\bDATEADD\s*\(", RX)
+        Do While objMatch.Success
+            Dim objArgs As New List(Of String)
+            Dim strUnit As String
+            intDepth = 0
+            intEnd = -1
+            intKey = objMatch.Index + objMatch.Length
+            For intPos = intKey To strMask.Length - 1
+                If strMask(intPos) = "("c Then
+                    intDepth += 1
+                ElseIf strMask(intPos) = ")"c And intDepth > 0 Then
+                    intDepth -= 1
+                ElseIf (strMask(intPos) = ","c Or strMask(intPos) = ")"c) And intDepth = 0 Then
+                    objArgs.Add(strSql.Substring(intKey, intPos - intKey).Trim())
+                    intKey = intPos + 1
+                    If strMask(intPos) = ")"c Then intEnd = intPos : Exit For
+                End If
+            Next
+            strUnit = ""
+            If objArgs.Count = 3 Then
+                Select Case LCase(objArgs(0))
+                    Case "year", "yy", "yyyy" : strUnit = "YEAR"
+                    Case "quarter", "qq", "q" : strUnit = "QUARTER"
+                    Case "month", "mm", "m" : strUnit = "MONTH"
+                    Case "day", "dd", "d", "dayofyear", "dy", "y", "weekday", "dw" : strUnit = "DAY"
+                    Case "week", "wk", "ww" : strUnit = "WEEK"
+                    Case "hour", "hh" : strUnit = "HOUR"
+                    Case "minute", "mi", "n" : strUnit = "MINUTE"
+                    Case "second", "ss", "s" : strUnit = "SECOND"
+                End Select
+            End If
+            If strUnit = "" Or intEnd < 0 Then Exit Do
+            strSql = strSql.Substring(0, objMatch.Index) & "DATE_ADD(" & ToMariaDbSql(objArgs(2)) & ", INTERVAL (" & ToMariaDbSql(objArgs(1)) & ") " & strUnit & ")" & strSql.Substring(intEnd + 1)
+            strMask = MaskQuoted(strSql)
+            objMatch = System.Text.RegularExpressions.Regex.Match(strMask, "\bDATEADD\s*\(", RX)
+        Loop
 
         For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "-!-|\bdbo\.", RX)
             objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "")
