@@ -1,0 +1,468 @@
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' The application-server stand-in's database part (stubs/AppServer/Database.vb, on MariaDB) as the
+''' program's own classes use it: the client window's DAD update, a document saved and read back in the
+''' request tester, the client window's x-settings and statistics lists, and the SQL, document and error
+''' rules they rest on. Each test starts the stand-in on a database of its own, made from the DAD below
+''' that an install put into the stand-in's database folder.
+''' </summary>
+Public Class AppServerDataTests
+
+    Private Const PORT As Integer = 18110
+
+    ''' <summary>A role DAD as the DAD step writes it (the attributes the server reads).</summary>
+    Private Shared Function Dad() As System.Xml.Linq.XElement
+        Return _
+        <DAD the-biggest-id="1054">
+            <DocumentGroup name="system">
+                <document name="x_settings" short="xstt">
+                    <array id="1000" table="xstt" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="20" d-type="num-key"/>
+                        <field name="idnt_lbl" xds-id="21" join="0" xjoin="0" d-type="varc(100)" x-source="/identification/label"/>
+                        <field name="idnt_name" xds-id="22" join="0" xjoin="0" d-type="varc(100)" x-source="/identification/name"/>
+                        <field name="idnt_dscr" xds-id="23" join="0" xjoin="0" d-type="varc(500)" x-source="/identification/description"/>
+                        <field name="idnt_grp" xds-id="24" join="0" xjoin="0" d-type="numb(5,0)" default="0" x-source="/identification/group"/>
+                        <field name="sttn_dttp" xds-id="25" join="0" xjoin="0" d-type="varc(4)" x-source="/setting/data_type"/>
+                        <field name="sttn_vrcvl" xds-id="26" join="0" xjoin="0" d-type="varc(250)" x-source="/setting/varchar_value"/>
+                        <field name="sttn_nmbvl" xds-id="27" join="0" xjoin="0" d-type="numb(12,0)" x-source="/setting/number_value"/>
+                        <field name="sttn_dcmvl" xds-id="28" join="0" xjoin="0" d-type="numb(12,4)" x-source="/setting/decimal_value"/>
+                        <field name="sttn_blvl" xds-id="29" join="0" xjoin="0" d-type="bool" x-source="/setting/bool_value"/>
+                        <field name="sttn_dtvl" xds-id="30" join="0" xjoin="0" d-type="date" x-source="/setting/date_value"/>
+                        <field name="sttn_tmvl" xds-id="31" join="0" xjoin="0" d-type="time" x-source="/setting/time_value"/>
+                        <field name="sttn_nkvl" xds-id="32" join="0" xjoin="0" d-type="num-key" x-source="/setting/nkey_value"/>
+                        <field name="xc_del" xds-id="33" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
+                        <field name="xc_chdt" xds-id="34" join="0" xjoin="0" d-type="date" x-source="/x_common/changed_date"/>
+                        <field name="xc_chtm" xds-id="35" join="0" xjoin="0" d-type="time" x-source="/x_common/changed_time"/>
+                    </array>
+                </document>
+            </DocumentGroup>
+            <DocumentGroup name="business">
+                <document name="kontakt" short="kntk">
+                    <array id="1010" table="kntk" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="40" d-type="num-key"/>
+                        <field name="jmatp_name" xds-id="41" join="0" xjoin="0" d-type="varc(100)" x-source="/jmeno_a_typ/name"/>
+                        <field name="xc_del" xds-id="42" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
+                    </array>
+                </document>
+                <document name="faktura" short="fktr">
+                    <array id="1020" table="fktr" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="50" d-type="num-key"/>
+                        <field name="hlvc_cslfkt" xds-id="51" join="0" xjoin="0" d-type="numb(10,0)" x-source="/hlavicka/cislo_faktury"/>
+                        <field name="fdk1" xds-id="0" join="1021" xjoin="52" d-type="num-key" x-source="/hlavicka/odberatel"/>
+                        <field name="smast_stav" xds-id="54" join="0" xjoin="0" d-type="varc(1)" x-source="/suma_a_stav/stav"/>
+                        <field name="smast_dtmuhr" xds-id="55" join="0" xjoin="0" d-type="date" x-source="/suma_a_stav/datum_uhrady"/>
+                        <field name="xc_del" xds-id="56" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
+                        <field name="xc_chdt" xds-id="57" join="0" xjoin="0" d-type="date" x-source="/x_common/changed_date"/>
+                        <field name="xc_chtm" xds-id="58" join="0" xjoin="0" d-type="time" x-source="/x_common/changed_time"/>
+                    </array>
+                    <array id="1021" table="kntk" key-prev="1020" basic="False" select="True" join-key="fdk1">
+                        <field name="pdk" xds-id="0" join="0" xjoin="52" d-type="num-key"/>
+                        <field name="jmatp_name" xds-id="53" join="0" xjoin="0" d-type="varc(100)" x-source="/hlavicka/odberatel/name"/>
+                    </array>
+                    <array id="1022" table="fktr_pol" key-prev="1020" basic="True" select="True">
+                        <field name="psk" xds-id="0" join="0" xjoin="60" d-type="num-key" x-source="/polozky/polozka"/>
+                        <field name="tdk" xds-id="0" join="1020" xjoin="60" d-type="num-key"/>
+                        <field name="tak" xds-id="0" join="1020" xjoin="60" d-type="num-key"/>
+                        <field name="text" xds-id="61" join="0" xjoin="0" d-type="varc(200)" x-source="/polozky/polozka/text"/>
+                        <field name="cena" xds-id="62" join="0" xjoin="0" d-type="curr(12,2,'CZK')" x-source="/polozky/polozka/cena"/>
+                    </array>
+                    <array id="1023" table="fktr_pol_pozn" key-prev="1022" basic="True" select="True">
+                        <field name="psk" xds-id="0" join="0" xjoin="63" d-type="num-key" x-source="/polozky/polozka/poznamka"/>
+                        <field name="tdk" xds-id="0" join="1020" xjoin="63" d-type="num-key"/>
+                        <field name="tak" xds-id="0" join="1022" xjoin="63" d-type="num-key"/>
+                        <field name="pozn" xds-id="63" join="0" xjoin="0" d-type="varc(100)" x-source="/polozky/polozka/poznamka"/>
+                    </array>
+                </document>
+                <document name="pracovnik" short="prcv">
+                    <array id="1030" table="prcv" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="70" d-type="num-key"/>
+                        <field name="jmn" xds-id="71" join="0" xjoin="0" d-type="varc(100)" x-source="/jmeno"/>
+                        <field name="xc_srckey" xds-id="72" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                    </array>
+                </document>
+                <document name="projekt" short="prjk">
+                    <array id="1040" table="prjk" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="80" d-type="num-key"/>
+                        <field name="nzv" xds-id="81" join="0" xjoin="0" d-type="varc(100)" x-source="/nazev"/>
+                        <field name="xc_srckey" xds-id="82" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                    </array>
+                </document>
+                <document name="financni_zaznam" short="fnnzzn">
+                    <array id="1050" table="fnnzzn" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="90" d-type="num-key"/>
+                        <field name="fdk1" xds-id="0" join="1051" xjoin="91" d-type="num-key" x-source="/pracovnik"/>
+                        <field name="fdk2" xds-id="0" join="1052" xjoin="92" d-type="num-key" x-source="/projekt"/>
+                        <field name="fdk3" xds-id="0" join="1053" xjoin="93" d-type="num-key" x-source="/schvalil"/>
+                        <field name="xc_del" xds-id="94" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
+                        <field name="xc_srckey" xds-id="95" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                        <field name="xc_toprnd" xds-id="96" join="0" xjoin="0" d-type="numb(6,0)" x-source="/x_common/to_process_nd"/>
+                    </array>
+                    <array id="1051" table="prcv" key-prev="1050" basic="False" select="True" join-key="fdk1">
+                        <field name="pdk" xds-id="0" join="0" xjoin="91" d-type="num-key"/>
+                    </array>
+                    <array id="1052" table="prjk" key-prev="1050" basic="False" select="True" join-key="fdk2">
+                        <field name="pdk" xds-id="0" join="0" xjoin="92" d-type="num-key"/>
+                    </array>
+                    <array id="1053" table="prcv" key-prev="1050" basic="False" select="True" join-key="fdk3">
+                        <field name="pdk" xds-id="0" join="0" xjoin="93" d-type="num-key"/>
+                    </array>
+                    <array id="1054" table="fnnzzn_xc_add" key-prev="1050" basic="True" select="True">
+                        <field name="psk" xds-id="0" join="0" xjoin="97" d-type="num-key" x-source="/x_common/addition"/>
+                        <field name="tdk" xds-id="0" join="1050" xjoin="97" d-type="num-key"/>
+                        <field name="tak" xds-id="0" join="1050" xjoin="97" d-type="num-key"/>
+                        <field name="typ" xds-id="98" join="0" xjoin="0" d-type="varc(10)" x-source="/x_common/addition/type"/>
+                        <field name="ref" xds-id="99" join="0" xjoin="0" d-type="file" x-source="/x_common/addition/reference"/>
+                        <field name="icn" xds-id="100" join="0" xjoin="0" d-type="varc(50)" x-source="/x_common/addition/icon"/>
+                        <field name="capt" xds-id="101" join="0" xjoin="0" d-type="varc(100)" x-source="/x_common/addition/caption"/>
+                        <field name="size" xds-id="102" join="0" xjoin="0" d-type="numb(12,0)" x-source="/x_common/addition/size"/>
+                    </array>
+                </document>
+            </DocumentGroup>
+        </DAD>
+    End Function
+
+    ''' <summary>
+    ''' The stand-in on a MariaDB database of its own (named in its db-connection.txt), with the DAD
+    ''' where an install puts a role's DAD; disposing it stops it and drops the database.
+    ''' </summary>
+    Private NotInheritable Class DataServer
+        Implements IDisposable
+        Friend ReadOnly Srv As AppServerStandIn
+        Private ReadOnly mstrDb As String = "dat_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
+
+        Friend Sub New(Optional ByVal objDad As System.Xml.Linq.XElement = Nothing)
+            Srv = New AppServerStandIn(PORT)
+            Srv.Stop()
+            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
+            DadFile(If(objDad, Dad()))
+            Srv.Start()
+        End Sub
+
+        Friend Sub DadFile(ByVal objDad As System.Xml.Linq.XElement)
+            Directory.CreateDirectory(Srv.DataFolder & "/database/roles/R0000001")
+            objDad.Save(Srv.DataFolder & "/database/roles/R0000001/dad.xml")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Srv.Dispose()
+            Try
+                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
+            Catch ex As ComponentModel.Win32Exception
+            End Try
+        End Sub
+    End Class
+
+    ''' <summary>A client of the stand-in, logged in, with the tables of the DAD made (its DAD update).</summary>
+    Private Shared Function Client(ByVal objData As DataServer) As CDatClient
+        Dim objClient As New CDatClient With {.FxnServerAddress = objData.Srv.Address}
+        Assert.True(objClient.LoginToServer(True), objClient.sError)
+        Assert.True(objClient.SendDadUpdate(True), objClient.sError)
+        Return objClient
+    End Function
+
+    ''' <summary>Saves one document as the tools save one; its new dkey.</summary>
+    Private Shared Function Save(ByVal objClient As CDatClient, ByVal strDocXml As String) As Integer
+        Dim objDom As New MSXML2.DOMDocument60
+        Assert.True(objDom.loadXML(strDocXml))
+        Save = objClient.SaveSingleDocument(objDom.documentElement, True)
+        Assert.True(Save > 0, objClient.sError)
+    End Function
+
+    ''' <summary>A new application whose server is the stand-in, with its server client window open (logged in).</summary>
+    Private Shared Function OpenClientWindow(ByVal objData As DataServer) As frmFxnClient
+        Dim strWf As String = CopyOfWorkFolder()
+        RpTransfer.rpData.WorkFolder = strWf
+        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
+        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+        With RpTransfer.rpSettings.AppSettings
+            .BasicReplicFoldersSystem = strWf
+            .BasicServerFoldersSrvName = objData.Srv.Address
+            .Changed = False
+        End With
+        ' no client window from an earlier test: it opens and logs in as at its first use
+        If RpTransfer.rpFrmLdr.FxnClientLoaded Then RpTransfer.rpFrmLdr.FxnClient.Dispose()
+        RpTransfer.rpFrmLdr.FxnClientLoaded = False
+        Using frm As New frmMain
+            Click(frm.cmdAppClient)
+        End Using
+        Assert.True(RpTransfer.rpFrmLdr.FxnClient.Client.OnLine)
+        Return RpTransfer.rpFrmLdr.FxnClient
+    End Function
+
+    ''' <summary>Closes the client window and leaves none behind for the next test.</summary>
+    Private Shared Sub CloseClientWindow(ByVal frm As frmFxnClient)
+        Click(frm.cmdClose)
+        frm.Dispose()
+        RpTransfer.rpFrmLdr.FxnClientLoaded = False
+    End Sub
+
+    ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
+    Private Shared Sub Click(ByVal ctl As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>While it lives, answers each message box (Yes, else OK) and keeps its text.</summary>
+    Private NotInheritable Class MessageAnswerer
+        Implements IDisposable
+        Private ReadOnly mtmr As New Timer With {.Interval = 200}
+        Friend ReadOnly Texts As New List(Of String)
+
+        Friend Sub New()
+            AddHandler mtmr.Tick, Sub(s, e)
+                                      For Each frm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm").ToList()
+                                          Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                                          Dim lstButtons As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
+                                          Dim btn As Button = If(lstButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK"))
+                                          btn.PerformClick()
+                                      Next
+                                  End Sub
+            mtmr.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mtmr.Stop()
+        End Sub
+    End Class
+
+    ' ---- the jobs
+
+    <Fact>
+    Public Sub DadUpdateOfTheClientWindowMakesTheTablesOfTheInstalledDad()
+        Using objData As New DataServer
+            Dim frm As frmFxnClient = OpenClientWindow(objData)
+            Using objAnswers As New MessageAnswerer
+                Click(frm.cmdSendDadUpdate)
+                Assert.Equal(2, objAnswers.Texts.Count)   ' "do it?" and "done"
+            End Using
+            Dim lstCols As List(Of String) = frm.Client.GetFxnSqlQryResultNdLst("SELECT TABLE_NAME as 'table', COLUMN_NAME as 'column' FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE()", "dad", True) _
+                .Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) CStr(r.getAttribute("table")) & "." & CStr(r.getAttribute("column"))).ToList()
+            ' each basic array a table, each field a column; the foreign arrays only read other tables
+            Assert.Equal({"fktr", "fktr_pol", "fktr_pol_pozn", "fnnzzn", "fnnzzn_xc_add", "kntk", "prcv", "prjk", "xstt"}, lstCols.Select(Function(s) s.Split("."c)(0)).Distinct().OrderBy(Function(s) s).ToArray())
+            Assert.Equal(Dad().Descendants("array").Where(Function(a) a.@basic = "True").Sum(Function(a) a.Elements("field").Count()), lstCols.Count)
+            Assert.Contains("fktr_pol_pozn.tak", lstCols)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RequestTesterSavesADocumentAndReadsItBackWithItsRowsAndForeignName()
+        Using objData As New DataServer
+            Dim frm As frmFxnClient = OpenClientWindow(objData)
+            Assert.True(frm.Client.SendDadUpdate(True))
+            Dim strSaved As String = "", strRead As String = ""
+            WhenShown(Sub()
+                          Dim frmReq As frmRequestResponse = RpTransfer.rpFrmLdr.RequestResponse
+                          frmReq.txtRequest.Text = "<request><save-document>" &
+                              "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa s.r.o.</name></jmeno_a_typ></kontakt>" &
+                              "<faktura dkey='#f'><hlavicka><cislo_faktury>2026001</cislo_faktury><odberatel fdk='#k'/></hlavicka>" &
+                              "<suma_a_stav><stav>u</stav><datum_uhrady>2026-12-01</datum_uhrady></suma_a_stav><polozky>" &
+                              "<polozka skey='#1'><text>Práce</text><cena>1200,50</cena><poznamka skey='#a'>první</poznamka></polozka>" &
+                              "<polozka skey='#2'><text>Materiál</text><cena>99.9</cena></polozka></polozky></faktura></save-document></request>"
+                          Click(frmReq.cmdSentRequest)
+                          strSaved = frmReq.txtResponse.Text
+                          frmReq.txtRequest.Text = "<request><get-document><document type='faktura' dkey='1'/></get-document></request>"
+                          Click(frmReq.cmdSentRequest)
+                          strRead = frmReq.txtResponse.Text
+                          ' closing asks whether to keep the changed request: no
+                          WhenShown(Sub() Application.OpenForms.OfType(Of Form)().Last(Function(f) f.Visible).Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick())
+                          frmReq.Close()
+                      End Sub)
+            Click(frm.cmdReqRespWind)
+            RpTransfer.rpFrmLdr.RequestResponse.Dispose()
+            RpTransfer.rpFrmLdr.RequestResponseLoaded = False
+            Assert.Equal("<response><save-result doc-type=""kontakt"" orig-dkey=""#k"" type=""ok"" dkey=""1"" /><save-result doc-type=""faktura"" orig-dkey=""#f"" type=""ok"" dkey=""1"" /></response>", strSaved)
+            Dim objDoc As New MSXML2.DOMDocument60
+            Assert.True(objDoc.loadXML(strRead))
+            Dim objFkt As MSXML2.IXMLDOMElement = objDoc.selectSingleNode("/response/document-set/faktura[@dkey='1']")
+            Assert.Equal("2026001", objFkt.selectSingleNode("hlavicka/cislo_faktury").text)
+            Assert.Equal("1", objFkt.selectSingleNode("hlavicka/odberatel/@fdk").text)
+            Assert.Equal("Alfa s.r.o.", objFkt.selectSingleNode("hlavicka/odberatel/name").text)
+            Assert.Equal("2026-12-01", objFkt.selectSingleNode("suma_a_stav/datum_uhrady").text)
+            Assert.Equal("false", objFkt.selectSingleNode("x_common/deleted").text)   ' the DAD's default
+            Assert.Equal({"1:Práce:1200.50:první", "2:Materiál:99.90:"}, objFkt.selectNodes("polozky/polozka").Cast(Of MSXML2.IXMLDOMElement)().Select(
+                         Function(p) p.getAttribute("skey") & ":" & p.selectSingleNode("text").text & ":" & p.selectSingleNode("cena").text & ":" & If(p.selectSingleNode("poznamka[@skey]") Is Nothing, "", p.selectSingleNode("poznamka").text)).ToArray())
+            CloseClientWindow(frm)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub XSettingsListOfTheClientWindowShowsTheUndeletedSettingsOfGroupZero()
+        Using objData As New DataServer
+            Dim frm As frmFxnClient = OpenClientWindow(objData)
+            Assert.True(frm.Client.SendDadUpdate(True))
+            Save(frm.Client, "<x_settings dkey='#1'><identification><label>Rows</label><name>max_rows</name><group>0</group></identification><setting><data_type>numb</data_type><number_value>1000</number_value></setting></x_settings>")
+            Save(frm.Client, "<x_settings dkey='#2'><identification><label>Title</label><name>title</name></identification><setting><data_type>varc</data_type><varchar_value>Shop</varchar_value></setting></x_settings>")
+            Save(frm.Client, "<x_settings dkey='#3'><identification><label>Other</label><name>other</name><group>1</group></identification><setting><data_type>bool</data_type><bool_value>true</bool_value></setting></x_settings>")
+            Save(frm.Client, "<x_settings dkey='#4'><identification><label>Gone</label><name>gone</name></identification><setting><data_type>varc</data_type></setting><x_common><deleted>true</deleted></x_common></x_settings>")
+            Dim astrItems() As String = Nothing
+            WhenShown(Sub()
+                          Dim dlg As dlgXSettsTransfer = Application.OpenForms.OfType(Of dlgXSettsTransfer)().Single()
+                          astrItems = dlg.lstXSettings.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+                          dlg.cmdClose.PerformClick()
+                      End Sub)
+            Click(frm.cmdXSettings)
+            Assert.Equal({"max_rows (numb): 1000", "title (varc): Shop"}, astrItems)
+            CloseClientWindow(frm)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The client window's extra function for the one server address (My.Settings) logs in to the
+    ''' second server, then takes the oldest financial record still to process: its statistics list
+    ''' names the record's file additions, which go to the second server as attachments.
+    ''' </summary>
+    <Fact>
+    Public Sub StatisticsListOfTheExtrasSendsTheRecordsFilesToTheSecondServer()
+        Dim strOldSrv As String = MySettings.Default.FxnExtrasServerAddress
+        Dim strOldLogin As String = MySettings.Default.FxnExtrasLoginAddress
+        Using objData As New DataServer, objSecond As New AppServerStandIn(PORT + 1)
+            Try
+                MySettings.Default.FxnExtrasServerAddress = objData.Srv.Address
+                MySettings.Default.FxnExtrasLoginAddress = objSecond.Address
+                Dim frm As frmFxnClient = OpenClientWindow(objData)
+                Assert.True(frm.cmdOBVETROSet.Visible)
+                Assert.True(frm.Client.SendDadUpdate(True))
+                Directory.CreateDirectory(objData.Srv.DataFolder & "/site/files/r1")
+                File.WriteAllText(objData.Srv.DataFolder & "/site/files/r1/invoice.pdf", "%PDF-1.4 record 1")
+                Dim intPrc As Integer = Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Eva</jmeno></pracovnik>")
+                Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><pracovnik fdk='" & intPrc & "'/><x_common><to_process_nd>52003</to_process_nd>" &
+                                         "<addition skey='#1'><type>file</type><reference>files/r1/invoice.pdf</reference><caption>Invoice</caption></addition>" &
+                                         "<addition skey='#2'><type>link</type><reference>http://example.test/</reference></addition></x_common></financni_zaznam>")
+                Using New MessageAnswerer
+                    Click(frm.cmdOBVETROSet)
+                End Using
+                Assert.Contains("FZ " & intRec, frm.lblObvetroLog.Text)
+                Dim astrSent() As String = Directory.GetFiles(objSecond.DataFolder & "/site/files", "*", SearchOption.AllDirectories)
+                Assert.Equal({"invoice.pdf"}, astrSent.Select(Function(s) Path.GetFileName(s)).ToArray())
+                Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(astrSent(0)))
+                CloseClientWindow(frm)
+            Finally
+                MySettings.Default.FxnExtrasServerAddress = strOldSrv
+                MySettings.Default.FxnExtrasLoginAddress = strOldLogin
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SqlErrorIsShownWithTheQueryAndTheDatabasesDetail()
+        Using objData As New DataServer
+            Dim objClient As CDatClient = Client(objData)
+            Using objAnswers As New MessageAnswerer
+                ' as the client window's extra lists ask, with the error shown
+                Assert.Null(objClient.GetFxnSqlQryResultNdLst("SELECT TOP 10 pdk as 'pdk' FROM dbo.ukol-!- as top10 ORDER BY pdk ASC", "ukol", True, True))
+                Assert.Single(objAnswers.Texts)
+                Assert.StartsWith("Select data error: ", objAnswers.Texts(0))
+                Assert.Contains("SELECT TOP 10 pdk as 'pdk' FROM dbo.ukol-!- as top10", objAnswers.Texts(0))
+                Assert.Contains("Table '", objAnswers.Texts(0))
+                Assert.Contains(".ukol' doesn't exist", objAnswers.Texts(0))
+            End Using
+        End Using
+    End Sub
+
+    ' ---- the rules the jobs rest on
+
+    <Fact>
+    Public Sub DadUpdateAltersTheTablesOfAChangedDadAndKeepsTheirRows()
+        Using objData As New DataServer
+            Dim objClient As CDatClient = Client(objData)
+            Save(objClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa</name></jmeno_a_typ></kontakt>")
+            ' the next version's DAD: a new field, a longer text, a new sub-array
+            Dim objDad As System.Xml.Linq.XElement = Dad()
+            Dim objKntk As System.Xml.Linq.XElement = objDad...<array>.First(Function(a) a.@table = "kntk")
+            objKntk.Elements("field").First(Function(f) f.@name = "jmatp_name").@<d-type> = "varc(200)"
+            objKntk.Add(<field name="jmatp_ico" xds-id="43" join="0" xjoin="0" d-type="varc(12)" x-source="/jmeno_a_typ/ico"/>)
+            objKntk.AddAfterSelf(<array id="1011" table="kntk_tlf" key-prev="1010" basic="True">
+                                     <field name="psk" xds-id="0" join="0" xjoin="44" d-type="num-key" x-source="/telefony/telefon"/>
+                                     <field name="tdk" xds-id="0" join="1010" xjoin="44" d-type="num-key"/>
+                                     <field name="tak" xds-id="0" join="1010" xjoin="44" d-type="num-key"/>
+                                     <field name="tlf" xds-id="44" join="0" xjoin="0" d-type="varc(20)" x-source="/telefony/telefon"/>
+                                 </array>)
+            objData.DadFile(objDad)
+            Assert.True(objClient.SendDadUpdate(True), objClient.sError)
+            Dim strName As String = New String("x"c, 150)
+            Save(objClient, "<kontakt dkey='1'><jmeno_a_typ><name changed='true'>" & strName & "</name><ico changed='true'>12345678</ico></jmeno_a_typ><telefony><telefon skey='#t'>+420 1</telefon></telefony></kontakt>")
+            Dim objDoc As MSXML2.IXMLDOMElement = objClient.GetSingleDocumentElm("kontakt", 1, True)
+            Assert.Equal(strName, objDoc.selectSingleNode("jmeno_a_typ/name").text)
+            Assert.Equal("12345678", objDoc.selectSingleNode("jmeno_a_typ/ico").text)
+            Assert.Equal("+420 1", objDoc.selectSingleNode("telefony/telefon[@skey='1']").text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A document read, changed and saved back as the tools do: only fields marked changed are
+    ''' written, rows marked deleted go with the rows below them, rows with a '#' key are new, and in one
+    ''' request a new document's '#' key stands for its new key in the foreign keys of the ones after it.
+    ''' A document that fails is saved not at all, and the others of the request still are.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedDocumentWritesChangedFieldsAndMarkedRowsOnly()
+        Using objData As New DataServer
+            Dim objClient As CDatClient = Client(objData)
+            Save(objClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>1</cislo_faktury></hlavicka><suma_a_stav><stav>u</stav></suma_a_stav><polozky>" &
+                            "<polozka skey='#1'><text>A</text><poznamka skey='#a'>a1</poznamka><poznamka skey='#b'>a2</poznamka></polozka>" &
+                            "<polozka skey='#2'><text>B</text><poznamka skey='#c'>b1</poznamka></polozka></polozky></faktura>")
+            Dim objDoc As MSXML2.IXMLDOMElement = objClient.GetSingleDocumentElm("faktura", 1, True)
+            objDoc.selectSingleNode("hlavicka/cislo_faktury").text = "99"                        ' not marked: stays 1
+            objDoc.selectSingleNode("suma_a_stav/stav").text = "s"
+            CType(objDoc.selectSingleNode("suma_a_stav/stav"), MSXML2.IXMLDOMElement).setAttribute("changed", "true")
+            CType(objDoc.selectSingleNode("polozky/polozka[@skey='2']"), MSXML2.IXMLDOMElement).setAttribute("deleted", "true")
+            CType(objDoc.selectSingleNode("polozky/polozka[@skey='1']/poznamka[@skey='2']"), MSXML2.IXMLDOMElement).setAttribute("deleted", "true")
+            Dim objNew As MSXML2.IXMLDOMElement = objDoc.selectSingleNode("polozky").appendChild(objDoc.ownerDocument.createElement("polozka"))
+            objNew.setAttribute("skey", "#3")
+            objNew.appendChild(objDoc.ownerDocument.createElement("text")).text = "C"
+            Assert.Equal(1, objClient.SaveSingleDocument(objDoc, True))
+
+            objDoc = objClient.GetSingleDocumentElm("faktura", 1, True)
+            Assert.Equal("1", objDoc.selectSingleNode("hlavicka/cislo_faktury").text)
+            Assert.Equal("s", objDoc.selectSingleNode("suma_a_stav/stav").text)
+            Assert.Equal({"1:A:a1", "3:C:"}, objDoc.selectNodes("polozky/polozka").Cast(Of MSXML2.IXMLDOMElement)().Select(
+                         Function(p) p.getAttribute("skey") & ":" & p.selectSingleNode("text").text & ":" & String.Join(",", p.selectNodes("poznamka").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(n) n.text))).ToArray())
+            Assert.Equal("0", objClient.GetFxnSqlQryResult("SELECT COUNT(*) as 'n' FROM fktr_pol_pozn WHERE pozn IN ('a2', 'b1')", "", True).selectSingleNode("result/row/@n").text)
+
+            ' one request: a new contact, an invoice naming it by its '#' key, an invoice that fails
+            Dim objReq As New MSXML2.DOMDocument60
+            objReq.loadXML("<request><save-document><kontakt dkey='#k9'><jmeno_a_typ><name>Beta</name></jmeno_a_typ></kontakt>" &
+                           "<faktura dkey='#f9'><hlavicka><odberatel fdk='#k9'/></hlavicka><polozky><polozka skey='#1'><text>X</text></polozka></polozky></faktura>" &
+                           "<faktura dkey='1'><suma_a_stav><stav changed='true'>s</stav><datum_uhrady changed='true'>someday</datum_uhrady></suma_a_stav></faktura>" &
+                           "</save-document></request>")
+            Dim objRes As MSXML2.IXMLDOMElement = objClient.GetXMLFromServer(objReq.documentElement, "", True)
+            ' as the branch transfer accepts a save
+            Assert.NotNull(objRes.selectSingleNode("/response/save-result[@type='ok' and @doc-type='kontakt' and @dkey[.!=0] and @orig-dkey='#k9']"))
+            Dim strInvoice As String = objRes.selectSingleNode("/response/save-result[@type='ok' and @orig-dkey='#f9']/@dkey").text
+            Assert.Equal("'someday' is no date for smast_dtmuhr.", objRes.selectSingleNode("/response/save-result[@type='error' and @orig-dkey='1']/error/@detail").text)
+            objDoc = objClient.GetSingleDocumentElm("faktura", CLng(strInvoice), True)
+            Assert.Equal("Beta", objDoc.selectSingleNode("hlavicka/odberatel/name").text)
+            Assert.Equal("X", objDoc.selectSingleNode("polozky/polozka/text").text)
+            Assert.Equal("s", objClient.GetSingleDocumentElm("faktura", 1, True).selectSingleNode("suma_a_stav/stav").text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The program's SQL runs as sent, its MS SQL Server forms in MariaDB's: TOP n after the ORDER BY,
+    ''' GETDATE(), DATEADD, dbo. and the table-name marker, CAST AS varchar; quoted text stays; several
+    ''' selects answer by their types.
+    ''' </summary>
+    <Fact>
+    Public Sub SqlInMsSqlServerFormsRunsAsTheProgramSendsIt()
+        Using objData As New DataServer
+            Dim objClient As CDatClient = Client(objData)
+            For intI As Integer = 1 To 4
+                Save(objClient, "<pracovnik dkey='#p'><jmeno>P" & intI & "</jmeno><x_common><source_key>" & (intI * 10) & "</source_key></x_common></pracovnik>")
+            Next
+            ' the extras' copy mark: the highest source key
+            Assert.Equal("40", objClient.GetFxnSqlQryResult("SELECT TOP 1 xc_srckey as 'key' FROM dbo.prcv-!- as xtop WHERE xc_srckey > 0 ORDER BY xc_srckey DESC", "", True).selectSingleNode("result/row/@key").text)
+            Assert.Equal("P2,P3", String.Join(",", objClient.GetFxnSqlQryResultNdLst("SELECT TOP 2 pdk as 'pdk', jmn as 'name' FROM dbo.prcv-!- as top10 WHERE pdk > 1 ORDER BY pdk ASC", "prcv", True) _
+                                                   .Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) r.getAttribute("name"))))
+            Assert.Equal(Format(Today, "dd.MM.yyyy"), Format(CDate(objClient.GetFxnDate(False, True, False)), "dd.MM.yyyy"))
+            Dim objRow As MSXML2.IXMLDOMElement = objClient.GetFxnSqlQryResult("SELECT cast(12.50 as varchar) as 'v', 'dbo.x-!- TOP 1 GETDATE()' as 'text', DATEADD(MONTH, -1, '2026-03-31') as 'month_before'", "", True).selectSingleNode("result/row")
+            Assert.Equal("12.50", objRow.getAttribute("v"))
+            Assert.Equal("dbo.x-!- TOP 1 GETDATE()", objRow.getAttribute("text"))
+            Assert.Equal("2026-02-28", objRow.getAttribute("month_before"))
+            Dim objMulti As MSXML2.IXMLDOMElement = objClient.GetFxnSqlMultiQryResult({"SELECT pdk as 'pdk' FROM dbo.prcv-!-", "SELECT jmn as 'name' FROM dbo.prcv-!- WHERE pdk = 4"}, {"all", "fourth"}, True)
+            Assert.Equal(4, objMulti.selectNodes("result[@type='all']/row").length)
+            Assert.Equal("P4", objMulti.selectSingleNode("result[@type='fourth']/row/@name").text)
+        End Using
+    End Sub
+
+End Class
