@@ -10,9 +10,9 @@ Partial Friend Class CblvCmpDocumentDefs
         For Each objDocDefElem In objCntList
             frmMain.WizardChangeLastItem(rpLang("CblvCmpDocumentDefs", 3, 5, 1) & rpLang("CblvCmpDocumentDefs", 3, 5, 2) & rpTransfer.rpU.GetChildNdText(objDocDefElem, "name"))
             objDocElemList = objDocDefElem.selectNodes("content//element[starts-with(@source,'count::')]")
-            ' Only definitions with more than one count element are checked. One element alone is
-            ' skipped.
-            If objDocElemList.length > 1 Then
+            ' Every count element is checked, which also gives it the count-level the recount plan
+            ' is made by.
+            If objDocElemList.length > 0 Then
                 For Each objCntElem In objDocElemList
                     ' Split with a limit of 3 keeps any later colons in the last part, so
                     ' "count::a:b" gives "a:b" at index 2, not "a".
