@@ -1,0 +1,214 @@
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' The tools of the tools window (frmTools), each run from the window as a user runs it to its real
+''' result against the application-server stand-in (stubs/AppServer) that the test starts, and the
+''' rules of the tools that the runs rest on. The stand-in holds a version of an application built
+''' by the create-version wizard and laid out as its install puts it (tests/tool-site: the role
+''' files in site/, the DAD in database/; documents customer and invoice, the system documents
+''' x_item_shared and x_action_register), on a MariaDB database of its own.
+''' </summary>
+Public Class ToolRunTests
+    Implements IDisposable
+
+    Private Const PORT As Integer = 18180
+
+    ' every window seen during a test: disposed after it
+    Private Shared ReadOnly mobjSeen As New HashSet(Of Form)
+    Private ReadOnly mtmrSee As New Timer With {.Interval = 100}
+
+    Public Sub New()
+        AddHandler mtmrSee.Tick, Sub(s, e) SeeWindows()
+        mtmrSee.Start()
+    End Sub
+
+    Private Shared Sub SeeWindows()
+        For Each frm As Form In Application.OpenForms
+            mobjSeen.Add(frm)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrSee.Stop()
+        SeeWindows()
+        For Each frm As Form In mobjSeen
+            If Not frm.IsDisposed Then frm.Dispose()
+        Next
+        mobjSeen.Clear()
+    End Sub
+
+    ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
+    Private Shared Sub Click(ByVal ctl As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' A new application whose server is the stand-in (its web root the stand-in's site folder), the
+    ''' version's tables made by the DAD update, and the tools window open as the main window's tools
+    ''' button opens it. While it lives, each message box is answered (Yes, else OK) and its text kept.
+    ''' </summary>
+    Private NotInheritable Class ToolsBench
+        Implements IDisposable
+
+        Friend ReadOnly Srv As AppServerStandIn
+        Friend ReadOnly Wf As String
+        Friend ReadOnly Client As CDatClient
+        Friend ReadOnly Texts As New List(Of String)
+        Private ReadOnly mstrDb As String = "tls_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
+        Private ReadOnly mtmr As New Timer With {.Interval = 200}
+        Private ReadOnly mobjCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+        Friend Sub New()
+            ' the program counts on a Czech system: numbers with a decimal comma
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("cs-CZ")
+            Srv = New AppServerStandIn(PORT, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"))
+            Srv.Stop()
+            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
+            Srv.Start()
+            RpTransfer.rpU = New CReplicUtilities
+            Wf = CopyOfWorkFolder()
+            RpTransfer.rpData.WorkFolder = Wf
+            Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
+            Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+            With RpTransfer.rpSettings.AppSettings
+                .BasicReplicFoldersSystem = Wf
+                .BasicServerFoldersSrvName = Srv.Address
+                .BasicServerFoldersWebRoot = Srv.DataFolder & "/site"
+                .BasicServerFoldersDatabase = Srv.DataFolder & "/database"
+                .Changed = False
+            End With
+            Client = New CDatClient With {.FxnServerAddress = Srv.Address}
+            Assert.True(Client.LoginToServer(True), Client.sError)
+            Assert.True(Client.SendDadUpdate(True), Client.sError)
+            AddHandler mtmr.Tick, AddressOf Answer
+            mtmr.Start()
+            Using frm As New frmMain
+                Click(frm.cmdAppQuavarelTools)
+            End Using
+            ' the window's first activation starts the tools (Mono raises it only under a window manager)
+            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tools, {EventArgs.Empty})
+        End Sub
+
+        Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+            For Each frm As Form In Application.OpenForms.Cast(Of Form)().Reverse()
+                If frm.Visible AndAlso frm.GetType().Name = "MessageBoxForm" Then
+                    Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                    Dim lstButtons As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
+                    Dim btn As Button = If(lstButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK"))
+                    btn.PerformClick()
+                    Exit Sub
+                ElseIf frm.Visible AndAlso TypeOf frm Is frmErrorView Then
+                    Texts.Add("error " & DirectCast(frm, frmErrorView).lblNumber.Text & ": " & DirectCast(frm, frmErrorView).txtError.Text)
+                    frm.Close()
+                    Exit Sub
+                End If
+            Next
+        End Sub
+
+        ''' <summary>The tools window (the program's one instance of it).</summary>
+        Friend ReadOnly Property Tools As frmTools
+            Get
+                Return Global.sellaVan.My.MyProject.Forms.frmTools
+            End Get
+        End Property
+
+        ''' <summary>Picks the tool by its label in the tools window.</summary>
+        Friend Sub PickTool(ByVal strName As String)
+            Dim strLabel As String = CStr(CType(ftTransfer.fTools.data.Settings.ToolList.Cast(Of MSXML2.IXMLDOMElement)().Single(Function(t) CStr(t.getAttribute("name")) = strName), MSXML2.IXMLDOMElement).getAttribute("label"))
+            For intNo As Short = 1 To 12
+                If Tools.SelectToolLbl(intNo).Text = strLabel Then
+                    Click(Tools.SelectToolLbl(intNo))
+                    Assert.Equal(strName, ftTransfer.fTools.data.Settings.ActualToolName)
+                    Exit Sub
+                End If
+            Next
+            Throw New InvalidOperationException("No tool label " & strLabel)
+        End Sub
+
+        ''' <summary>Types a value into the task's input of that name (text, text area, check or combo).</summary>
+        Friend Sub SetInput(ByVal strName As String, ByVal strValue As String)
+            Dim objInp As MSXML2.IXMLDOMElement = ftTransfer.fTools.data.Settings.ActualToolElem.selectSingleNode("form/*[@name='" & strName & "']")
+            Dim intNo As Short = CShort(objInp.getAttribute("no"))
+            Select Case objInp.nodeName
+                Case "text" : Tools.SelectTxt(intNo).Text = strValue
+                Case "textarea" : Tools.SelectTxa(intNo).Text = strValue
+                Case "check" : Tools.SelectChk(intNo).CheckState = If(strValue = "true", CheckState.Checked, CheckState.Unchecked)
+                Case "combo" : Tools.SelectCmb(intNo).SelectedIndex = objInp.selectNodes("option").Cast(Of MSXML2.IXMLDOMElement)().ToList().FindIndex(Function(o) CStr(o.getAttribute("value")) = strValue)
+            End Select
+            Assert.Equal(strValue, ftTransfer.fTools.data.GetTaskInpValue(strName))
+        End Sub
+
+        ''' <summary>Clicks the task's command button of that name (its Run).</summary>
+        Friend Sub RunCommand(ByVal strName As String)
+            Dim objCmd As MSXML2.IXMLDOMElement = ftTransfer.fTools.data.Settings.ActualToolElem.selectSingleNode("form/command[@name='" & strName & "']")
+            Click(Tools.SelectCmd(CShort(objCmd.getAttribute("no"))))
+        End Sub
+
+        ''' <summary>Saves documents as the program saves them (save-document); the new dkey of each.</summary>
+        Friend Function Save(ByVal strDocsXml As String) As List(Of Long)
+            Dim objDom As New MSXML2.DOMDocument60
+            Assert.True(objDom.loadXML("<request><save-document>" & strDocsXml & "</save-document></request>"))
+            Dim objRes As MSXML2.IXMLDOMElement = Client.GetXMLFromServer(objDom.documentElement, "", True)
+            Assert.True(objRes IsNot Nothing, Client.sError)
+            Assert.True(objRes.selectNodes("//save-result[@type='error']").length = 0, objRes.xml)
+            Return objRes.selectNodes("//save-result").Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) CLng(r.getAttribute("dkey"))).ToList()
+        End Function
+
+        ''' <summary>The rows of a select on the stand-in's database, as "alias=value" lists.</summary>
+        Friend Function Rows(ByVal strSql As String) As List(Of String)
+            Dim objRows As MSXML2.IXMLDOMNodeList = Client.GetFxnSqlQryResultNdLst(strSql, "test", True)
+            Assert.True(objRows IsNot Nothing, Client.sError)
+            Return objRows.Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) String.Join(";", r.selectNodes("@*").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(a) a.nodeName & "=" & a.text))).ToList()
+        End Function
+
+        ''' <summary>The lines of the tools window's info panel.</summary>
+        Friend ReadOnly Property Info As String
+            Get
+                Return Tools.lblInfo.Text
+            End Get
+        End Property
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mtmr.Stop()
+            Threading.Thread.CurrentThread.CurrentCulture = mobjCulture
+            Tools.Dispose()
+            Srv.Dispose()
+            Try
+                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
+            Catch ex As ComponentModel.Win32Exception
+            End Try
+        End Sub
+    End Class
+
+    ' ---- the tools
+
+    <Fact>
+    Public Sub CsvImportSavesEachLineAsADocumentAndRemovesTheFile()
+        Using objBench As New ToolsBench
+            Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
+            Directory.CreateDirectory(strIn)
+            ' the id line names the fields (xds-ids of the invoice's structure), the next line heads them
+            Dim strIds As String = CsvIds(objBench, "invoice", "/general/number", "/general/qty", "/general/price")
+            File.WriteAllText(strIn & "/a.csv", strIds & vbCrLf & "Number;Qty;Price" & vbCrLf & "F-1;3;2,50" & vbCrLf & "F-2;1;10" & vbCrLf)
+            objBench.PickTool("csv-import")
+            objBench.SetInput("doc-name", "invoice")
+            objBench.SetInput("input-folder", strIn)
+            objBench.SetInput("file-mask", "*.csv")
+            objBench.SetInput("separator", ";")
+            objBench.SetInput("with-head", "true")
+            objBench.RunCommand("import-data")
+            Assert.Equal({"gnrl_nmbr=F-1;gnrl_qty=3;gnrl_prc=2.50", "gnrl_nmbr=F-2;gnrl_qty=1;gnrl_prc=10.00"},
+                         objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', gnrl_qty as 'gnrl_qty', gnrl_prc as 'gnrl_prc' FROM dbo.invc-!- ORDER BY pdk"))
+            Assert.False(File.Exists(strIn & "/a.csv"), objBench.Info)
+        End Using
+    End Sub
+
+    ''' <summary>The xds-ids of fields of a document's structure (from its role folder), as a CSV id line.</summary>
+    Private Shared Function CsvIds(ByVal objBench As ToolsBench, ByVal strDoc As String, ByVal ParamArray astrWays() As String) As String
+        Dim objStruct As New MSXML2.DOMDocument60
+        Assert.True(objStruct.load(objBench.Srv.DataFolder & "/site/roles/R0000001/" & strDoc & "/structure.xml"))
+        Return String.Join(";", astrWays.Select(Function(w) CStr(CType(objStruct.selectSingleNode("/document-set/" & strDoc & w), MSXML2.IXMLDOMElement).getAttribute("xds-id"))))
+    End Function
+
+End Class
