@@ -162,6 +162,17 @@ Public Class ToolRunTests
             Return objRows.Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) String.Join(";", r.selectNodes("@*").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(a) a.nodeName & "=" & a.text))).ToList()
         End Function
 
+        ''' <summary>Runs a statement on the stand-in's database as its administrator would.</summary>
+        Friend Sub Sql(ByVal strStatement As String)
+            Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mysql", "-D " & mstrDb) With {.UseShellExecute = False, .RedirectStandardInput = True})
+                objMysql.StandardInput.WriteLine(strStatement)
+                objMysql.StandardInput.Close()
+                objMysql.WaitForExit()
+                Assert.Equal(0, objMysql.ExitCode)
+            End Using
+        End Sub
+
+
         ''' <summary>The lines of the tools window's info panel.</summary>
         Friend ReadOnly Property Info As String
             Get
@@ -202,6 +213,51 @@ Public Class ToolRunTests
                          objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', gnrl_qty as 'gnrl_qty', gnrl_prc as 'gnrl_prc' FROM dbo.invc-!- ORDER BY pdk"))
             Assert.False(File.Exists(strIn & "/a.csv"), objBench.Info)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DuplicityReducerRemovesTheDuplicateAndMovesItsReferencesToTheKeptDocument()
+        Using objBench As New ToolsBench
+            Dim lngCust As List(Of Long) = objBench.Save("<customer dkey='#1'><general><name>Alfa</name><city>Brno</city></general></customer>" &
+                                                         "<customer dkey='#2'><general><name>Alfa</name><city>Brno</city></general></customer>" &
+                                                         "<customer dkey='#3'><general><name>Beta</name><city>Brno</city></general></customer>")
+            objBench.Save("<invoice dkey='#i1'><general><number>F-1</number><customer fdk='" & lngCust(1) & "'/></general></invoice>" &
+                          "<invoice dkey='#i2'><general><number>F-2</number><customer fdk='" & lngCust(2) & "'/></general></invoice>")
+            RunDuplicityReducer(objBench)
+            Assert.Equal({"pdk=" & lngCust(0) & ";del=0", "pdk=" & lngCust(1) & ";del=1", "pdk=" & lngCust(2) & ";del=0"},
+                         objBench.Rows("SELECT pdk as 'pdk', xc_del as 'del' FROM dbo.cstm-!- ORDER BY pdk"))
+            Assert.Equal({"nmbr=F-1;cust=" & lngCust(0), "nmbr=F-2;cust=" & lngCust(2)},
+                         objBench.Rows("SELECT gnrl_nmbr as 'nmbr', fdk1 as 'cust' FROM dbo.invc-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A run of the duplicity reducer starts from no list a failed run left: after a run whose save
+    ''' the database refused, the next run still keeps the first document and removes only its
+    ''' duplicate.
+    ''' </summary>
+    <Fact>
+    Public Sub DuplicityReducerRunAfterAFailedRunStartsAfresh()
+        Using objBench As New ToolsBench
+            Dim lngCust As List(Of Long) = objBench.Save("<customer dkey='#1'><general><name>Alfa</name><city>Brno</city></general></customer>" &
+                                                         "<customer dkey='#2'><general><name>Alfa</name><city>Brno</city></general></customer>")
+            objBench.Sql("CREATE TRIGGER keep_cstm BEFORE UPDATE ON cstm FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'kept'")
+            RunDuplicityReducer(objBench)
+            Assert.Equal({"del=0", "del=0"}, objBench.Rows("SELECT xc_del as 'del' FROM dbo.cstm-!- ORDER BY pdk"))
+            objBench.Sql("DROP TRIGGER keep_cstm")
+            RunDuplicityReducer(objBench)
+            Assert.Equal({"pdk=" & lngCust(0) & ";del=0", "pdk=" & lngCust(1) & ";del=1"}, objBench.Rows("SELECT pdk as 'pdk', xc_del as 'del' FROM dbo.cstm-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
+
+    ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
+    Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
+        objBench.PickTool("duplicity-reducer")
+        objBench.SetInput("doc-type", "customer")
+        objBench.SetInput("indicator-a", CsvIds(objBench, "customer", "/general/name"))
+        objBench.SetInput("indicator-b", CsvIds(objBench, "customer", "/general/city"))
+        objBench.RunCommand("run-reducer")
     End Sub
 
     ''' <summary>The xds-ids of fields of a document's structure (from its role folder), as a CSV id line.</summary>

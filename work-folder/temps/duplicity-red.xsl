@@ -14,17 +14,17 @@
   <xsl:param name='joinRefsOnRemoved' select='false()'/>
   <xsl:param name='keepAttachs' select='false()'/>
   <xsl:template name='selects'><sql-query/></xsl:template>
-  <xsl:template match='/'>
+  <xsl:template match='/response'>
     <request>
       <save-document>
         <xsl:call-template name='removeRedundants'>
           <xsl:with-param name='list' select="concat($redundantPdkList, ',')"/>
         </xsl:call-template>
-        <xsl:if test="$keepAttachs and */sql-query-result/result[@type='__attachs']/row">
+        <xsl:if test="$keepAttachs and sql-query-result/result[@type='__attachs']/row">
           <xsl:element name='{$docType}'>
             <xsl:attribute name='dkey'><xsl:value-of select='$preservedPdk'/></xsl:attribute>
             <x_common>
-              <xsl:for-each select="*/sql-query-result/result[@type='__attachs']/row">
+              <xsl:for-each select="sql-query-result/result[@type='__attachs']/row">
                 <addition skey='#a{position()}'>
                   <add_type__ changed='true'>file</add_type__>
                   <icon changed='true'><xsl:value-of select='@icon'/></icon>
@@ -37,7 +37,7 @@
             </x_common>
           </xsl:element>
         </xsl:if>
-        <xsl:apply-templates select="*/sql-query-result/result[@type!='__attachs']/row"/>
+        <xsl:apply-templates select="sql-query-result/result[@type!='__attachs']/row"/>
       </save-document>
     </request>
   </xsl:template>
