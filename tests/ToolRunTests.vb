@@ -251,6 +251,21 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub DocumentRecounterRecountsTheSelectedDocumentsByTheirPlan()
+        Using objBench As New ToolsBench
+            objBench.Save("<invoice dkey='#1'><general><number>F-1</number><qty>3</qty><price>2,50</price><total>0</total><vat>0</vat></general></invoice>" &
+                          "<invoice dkey='#2'><general><number>F-2</number><qty>2</qty><price>100</price><total>200</total><vat>42</vat></general></invoice>")
+            objBench.PickTool("document-recounter")
+            objBench.SetInput("doc-type", "invoice")
+            objBench.SetInput("batch-size", "10")
+            objBench.SetInput("select", "SELECT pdk as 'pdk' FROM dbo.invc-!- WHERE xc_del = 0")
+            objBench.RunCommand("run-recounter")
+            Assert.Equal({"ttl=7.50;vat=1.58", "ttl=200.00;vat=42.00"}, objBench.Rows("SELECT gnrl_ttl as 'ttl', gnrl_vat as 'vat' FROM dbo.invc-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")

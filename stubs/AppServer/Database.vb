@@ -570,7 +570,9 @@ Public Module Database
     Private Function IsValueField(ByVal objFld As DadField) As Boolean
         If objFld.XSource = "" Then Return False
         If IsKeyField(objFld) Then Return False
-        If objFld.XdsId = "0" And objFld.XJoin <> "" And objFld.XJoin <> "0" Then Return False
+        ' the DAD step joins the change mark of a count (name_chng) and the size of a file to their
+        ' element by join
+        If objFld.XdsId = "0" And (objFld.XJoin <> "" And objFld.XJoin <> "0" Or objFld.Join <> "" And objFld.Join <> "0") Then Return False
         Return True
     End Function
 
