@@ -266,6 +266,29 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub CsvFillingWritesTheValuesOfThePairedDocumentsIntoTheFile()
+        Using objBench As New ToolsBench
+            objBench.Save("<customer dkey='#1'><general><name>Alfa</name><city>Brno</city></general></customer>" &
+                          "<customer dkey='#2'><general><name>Beta</name><city>Praha</city></general></customer>")
+            Dim strIn As String = Path.Combine(objBench.Wf, "csv-fill")
+            Directory.CreateDirectory(strIn)
+            Dim strIds As String = CsvIds(objBench, "customer", "/general/name", "/general/city")
+            File.WriteAllText(strIn & "/c.csv", strIds & vbCrLf & "Name;City" & vbCrLf & "Beta;" & vbCrLf & "Alfa;" & vbCrLf & "Gama;" & vbCrLf)
+            objBench.PickTool("csv-filling")
+            objBench.SetInput("doc-name", "customer")
+            objBench.SetInput("input-folder", strIn)
+            objBench.SetInput("file-mask", "*.csv")
+            objBench.SetInput("separator", ";")
+            objBench.SetInput("with-head", "true")
+            objBench.SetInput("pair-to", strIds.Split(";"c)(0))
+            objBench.SetInput("items-to-fill", strIds.Split(";"c)(1))
+            objBench.RunCommand("fill-in-data")
+            Assert.Equal({strIds, "Name;City", "Beta;Praha", "Alfa;Brno", "Gama;"}, File.ReadAllText(strIn & "/c.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")
