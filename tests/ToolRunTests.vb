@@ -289,6 +289,43 @@ Public Class ToolRunTests
     End Sub
 
 
+    ''' <summary>
+    ''' CSV export through a port (an action of the server, with a parameter line) and by the DAD (a
+    ''' file per table of the documents, with the table's fields as columns).
+    ''' </summary>
+    <Fact>
+    Public Sub CsvExportWritesAPortsRowsAndTheDadsTables()
+        Using objBench As New ToolsBench
+            objBench.Save("<invoice dkey='#1'><general><number>F-1</number><qty>3</qty></general></invoice>" &
+                          "<invoice dkey='#2'><general><number>F-2</number><qty>1</qty></general></invoice>" &
+                          "<customer dkey='#3'><general><name>Alfa</name><city>Brno</city></general></customer>")
+            File.WriteAllText(objBench.Srv.DataFolder & "/actions/invoices.sql", "SELECT gnrl_nmbr as 'number', gnrl_qty as 'qty' FROM invc WHERE xc_del = 0 AND gnrl_qty >= @minqty ORDER BY pdk")
+            Dim strOut As String = Path.Combine(objBench.Wf, "csv-out")
+            Directory.CreateDirectory(strOut)
+            objBench.PickTool("csv-export")
+            objBench.SetInput("export-type", "port")
+            objBench.SetInput("output-folder", strOut)
+            objBench.SetInput("output-file", "invoices.csv")
+            objBench.SetInput("port-name", "invoices")
+            objBench.SetInput("params", "minqty" & vbCrLf & "2")
+            objBench.SetInput("insert-head", "true")
+            objBench.RunCommand("export-data")
+            Assert.Equal({"number;qty", "F-1;3"}, File.ReadAllText(strOut & "/invoices.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None))
+
+            objBench.SetInput("export-type", "dad")
+            objBench.SetInput("dad-map", objBench.Srv.DataFolder & "/database/roles/R0000001/dad.xml")
+            objBench.RunCommand("export-data")
+            Dim astrCust() As String = File.ReadAllText(strOut & "/cstm.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None)
+            Dim astrCols() As String = astrCust(0).Split(";"c)
+            Assert.Equal(2, astrCust.Length)
+            Assert.Equal("Alfa", astrCust(1).Split(";"c)(Array.IndexOf(astrCols, "gnrl_name")))
+            Assert.Equal(3, File.ReadAllText(strOut & "/invc.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None).Length)
+            Assert.False(File.Exists(strOut & "/invc_xc_add.csv"))   ' the additions only with incl-xadds
+            Assert.False(File.Exists(strOut & "/xishd.csv"))         ' the system documents only with incl-xsyst
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")

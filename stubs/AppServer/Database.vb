@@ -277,7 +277,8 @@ Public Module Database
     End Function
 
     ''' A value as MS SQL Server gives it in XML: dates as yyyy-MM-dd, date and time as
-    ''' yyyy-MM-ddTHH:mm:ss, numbers with a dot.
+    ''' yyyy-MM-ddTHH:mm:ss, times as the datetime it keeps them in (1900-01-01THH:mm:ss, as the
+    ''' csv export reads them), numbers with a dot.
     Private Function FormatSqlValue(ByVal objReader As MySqlConnector.MySqlDataReader, ByVal intCol As Integer) As String
         Dim objValue As Object = objReader.GetValue(intCol)
 
@@ -285,7 +286,7 @@ Public Module Database
             If objReader.GetDataTypeName(intCol).ToUpperInvariant() = "DATE" Then Return CDate(objValue).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
             Return FormatDateTime(CDate(objValue))
         ElseIf TypeOf objValue Is TimeSpan Then
-            Return FormatTime(CType(objValue, TimeSpan))
+            Return "1900-01-01T" & FormatTime(CType(objValue, TimeSpan))
         ElseIf TypeOf objValue Is Byte() Then
             Return Convert.ToBase64String(CType(objValue, Byte()))
         ElseIf TypeOf objValue Is IFormattable Then
