@@ -326,6 +326,36 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub AddAttachsUploadsTheFilesAsAdditionsOfTheDocumentsTheirNamesNumber()
+        Using objBench As New ToolsBench
+            Dim lngInv As List(Of Long) = objBench.Save("<invoice dkey='#1'><general><number>10001</number></general></invoice>" &
+                                                        "<invoice dkey='#2'><general><number>10002</number></general></invoice>")
+            Dim strIn As String = Path.Combine(objBench.Wf, "scans")
+            Directory.CreateDirectory(strIn)
+            File.WriteAllText(strIn & "/10001_order.pdf", "%PDF-1.4 order")
+            File.WriteAllText(strIn & "/10001_delivery.pdf", "%PDF-1.4 delivery")
+            File.WriteAllText(strIn & "/10002_order.pdf", "%PDF-1.4 second")
+            objBench.PickTool("add-attachs")
+            objBench.SetInput("doc-name", "invoice")
+            objBench.SetInput("doc-label", "Faktury")
+            objBench.SetInput("input-folder", strIn)
+            objBench.SetInput("column", CsvIds(objBench, "invoice", "/general/number"))
+            objBench.SetInput("id-length", "5")
+            objBench.SetInput("cut-id-for-name", "true")
+            objBench.RunCommand("add-attachs")
+            Dim lstAdds As List(Of String) = objBench.Rows("SELECT tdk as 'doc', typ as 'typ', capt as 'capt', ref as 'ref' FROM dbo.invc_xc_add-!- ORDER BY tdk, capt")
+            Assert.Equal({"doc=" & lngInv(0) & ";typ=file;capt=_delivery.pdf", "doc=" & lngInv(0) & ";typ=file;capt=_order.pdf", "doc=" & lngInv(1) & ";typ=file;capt=_order.pdf"},
+                         lstAdds.Select(Function(s) s.Substring(0, s.IndexOf(";ref="))).ToArray())
+            ' each reference is the uploaded file in the site's files
+            Dim strRef As String = lstAdds(2).Substring(lstAdds(2).IndexOf(";ref=") + 5)
+            Assert.StartsWith("files/", strRef)
+            Assert.Equal("%PDF-1.4 second", File.ReadAllText(objBench.Srv.DataFolder & "/site/" & strRef))
+            Assert.Empty(Directory.GetFiles(strIn))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")
