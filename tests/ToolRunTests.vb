@@ -356,6 +356,30 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub ExportFilesCopiesTheFileAdditionsOfTheDocumentsOut()
+        Using objBench As New ToolsBench
+            Directory.CreateDirectory(objBench.Srv.DataFolder & "/site/files/a1")
+            File.WriteAllText(objBench.Srv.DataFolder & "/site/files/a1/scan.pdf", "%PDF-1.4 scan")
+            Dim lngInv As List(Of Long) = objBench.Save("<invoice dkey='#1'><general><number>F-1</number></general><x_common><addition skey='#a'>" &
+                                                        "<add_type__>file</add_type__><caption>scan.pdf</caption><reference>files/a1/scan.pdf</reference><date>2026-12-01</date></addition>" &
+                                                        "<addition skey='#b'><add_type__>file</add_type__><caption>lost.pdf</caption><reference>files/a1/lost.pdf</reference><date>2026-12-02</date></addition></x_common></invoice>")
+            Dim strOut As String = Path.Combine(objBench.Wf, "exported")
+            Directory.CreateDirectory(strOut)
+            objBench.PickTool("export-files")
+            objBench.SetInput("doc-type", "invoice")
+            objBench.SetInput("files-prefix", objBench.Srv.DataFolder & "/site")
+            objBench.SetInput("output-folder", strOut)
+            objBench.SetInput("for-label-a", CsvIds(objBench, "invoice", "/general/number"))
+            objBench.RunCommand("export-files")
+            Dim astrOut() As String = Directory.GetFiles(strOut)
+            Assert.Equal(1, astrOut.Length)    ' the addition whose file is missing is counted, not copied
+            Assert.StartsWith("F-1 - __2026-12-01 - scan_pdf (" & lngInv(0) & "-", Path.GetFileName(astrOut(0)))
+            Assert.Equal("%PDF-1.4 scan", File.ReadAllText(astrOut(0)))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")
