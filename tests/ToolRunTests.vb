@@ -380,6 +380,25 @@ Public Class ToolRunTests
     End Sub
 
 
+    ''' <summary>
+    ''' Requests sending: a typed request goes to the server and its response shows in the task; with
+    ''' the dispenser its documents are saved in batches.
+    ''' </summary>
+    <Fact>
+    Public Sub RequestsSendingSendsTheRequestAndShowsTheResponse()
+        Using objBench As New ToolsBench
+            objBench.PickTool("requests-sending")
+            objBench.SetInput("request", "<request><save-document><customer dkey='#1'><general><name>Alfa</name></general></customer></save-document></request>")
+            objBench.RunCommand("send-request")
+            Assert.Contains("<save-result doc-type=""customer"" orig-dkey=""#1"" type=""ok"" dkey=""1"" />", ftTransfer.fTools.data.GetTaskInpValue("response"))
+            objBench.SetInput("request", "<request><save-document><customer dkey='#2'><general><name>Beta</name></general></customer><customer dkey='#3'><general><name>Gama</name></general></customer></save-document></request>")
+            objBench.SetInput("dispenser", "true")
+            objBench.RunCommand("send-request")
+            Assert.Equal({"name=Alfa", "name=Beta", "name=Gama"}, objBench.Rows("SELECT gnrl_name as 'name' FROM dbo.cstm-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")
