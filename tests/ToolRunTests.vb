@@ -155,6 +155,15 @@ Public Class ToolRunTests
             Return objRes.selectNodes("//save-result").Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) CLng(r.getAttribute("dkey"))).ToList()
         End Function
 
+        ''' <summary>Saves settings of a type and table id as the program saves them (save-settings).</summary>
+        Friend Sub SaveSettings(ByVal strType As String, ByVal strTbId As String, ByVal strXml As String)
+            Dim objDom As New MSXML2.DOMDocument60
+            Assert.True(objDom.loadXML("<request><save-settings type='" & strType & "' tb-id='" & strTbId & "'>" & strXml & "</save-settings></request>"))
+            Dim objRes As MSXML2.IXMLDOMElement = Client.GetXMLFromServer(objDom.documentElement, "", True)
+            Assert.True(objRes IsNot Nothing AndAlso objRes.selectNodes("//*[@type='error']").length = 0, Client.sError)
+        End Sub
+
+
         ''' <summary>The rows of a select on the stand-in's database, as "alias=value" lists.</summary>
         Friend Function Rows(ByVal strSql As String) As List(Of String)
             Dim objRows As MSXML2.IXMLDOMNodeList = Client.GetFxnSqlQryResultNdLst(strSql, "test", True)
@@ -395,6 +404,29 @@ Public Class ToolRunTests
             objBench.SetInput("dispenser", "true")
             objBench.RunCommand("send-request")
             Assert.Equal({"name=Alfa", "name=Beta", "name=Gama"}, objBench.Rows("SELECT gnrl_name as 'name' FROM dbo.cstm-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
+
+    <Fact>
+    Public Sub LookForXdsIdsListsTheTablesWhoseSettingsNameTheIds()
+        Using objBench As New ToolsBench
+            objBench.Save("<x_item_shared dkey='#1'><general><auto_id>5</auto_id><display_label>Invoices</display_label><root_type>corporate</root_type><item_type>t</item_type></general></x_item_shared>" &
+                          "<x_item_shared dkey='#2'><general><auto_id>6</auto_id><display_label>Customers</display_label><root_type>corporate</root_type><item_type>t</item_type></general></x_item_shared>")
+            Dim strTotal As String = CsvIds(objBench, "invoice", "/general/total")
+            objBench.SaveSettings("corporate-table", "5", "<table-file><table id='5' doc-type='invoice'><select><columns><column id-label='e" & strTotal & "' col-label='Total' width='80'/></columns></select></table></table-file>")
+            objBench.SaveSettings("corporate-table", "6", "<table-file><table id='6' doc-type='customer'><select><columns><column id-label='name' col-label='Name' width='80'/></columns></select></table></table-file>")
+            Dim strTarget As String = Path.Combine(objBench.Wf, "found-ids.xml")
+            objBench.PickTool("look-for-xds-ids")
+            objBench.SetInput("root-type", "corporate")
+            objBench.SetInput("id-list", strTotal)
+            objBench.SetInput("target-file", strTarget)
+            objBench.RunCommand("look-for-xds-ids")
+            Dim objFound As New MSXML2.DOMDocument60
+            Assert.True(objFound.load(strTarget))
+            Assert.Equal("5", CStr(objFound.selectSingleNode("/found-ids/table/@id").text))
+            Assert.Equal(1, objFound.selectNodes("/found-ids/table").length)
+            Assert.Equal(1, objFound.selectNodes("/found-ids/table/id[@value='" & strTotal & "']/occurre/column").length)
         End Using
     End Sub
 
