@@ -431,6 +431,31 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub UpdateTabSettingsTransformsEachTablesSettingsAndSavesThemBack()
+        Using objBench As New ToolsBench
+            objBench.Save("<x_item_shared dkey='#1'><general><auto_id>5</auto_id><root_type>corporate</root_type><item_type>t</item_type></general></x_item_shared>" &
+                          "<x_item_shared dkey='#2'><general><auto_id>6</auto_id><root_type>corporate</root_type><item_type>t</item_type></general></x_item_shared>")
+            objBench.SaveSettings("corporate-table", "5", "<table-file><table id='5' label='Invoices'/></table-file>")
+            objBench.SaveSettings("corporate-table", "6", "<table-file><table id='6' label='Customers'/></table-file>")
+            objBench.PickTool("update-tab-settings")
+            objBench.SetInput("temp-name", "resave-table.xsl")
+            objBench.SetInput("root-type", "corporate")
+            objBench.SetInput("select", "SELECT gnrl_atid as 'id' FROM dbo.xishd-!- WHERE xc_del = 0 ORDER BY gnrl_atid")
+            objBench.RunCommand("update-settings")
+            Dim strTask As String = ftTransfer.fTools.data.Settings.ActualToolTaskFolder
+            For Each strId As String In {"5", "6"}
+                Dim objOut As New MSXML2.DOMDocument60
+                Assert.True(objOut.load(strTask & "/task-spec-file/" & strId & "-output.xml"), objBench.Info)
+                Assert.NotNull(objOut.selectSingleNode("/request/save-settings[@type='corporate-table' and @tb-id='" & strId & "']/table-file/table[@id='" & strId & "']"))
+                ' saved back: the lock the tool took to read them is released
+                Assert.False(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-" & strId & ".u-.xml.lock"))
+                Assert.True(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-" & strId & ".u-.xml"))
+            Next
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")
