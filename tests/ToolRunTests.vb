@@ -57,6 +57,7 @@ Public Class ToolRunTests
         Friend ReadOnly Texts As New List(Of String)
         Private ReadOnly mstrDb As String = "tls_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
         Private ReadOnly mtmr As New Timer With {.Interval = 200}
+        Private ReadOnly mlstOthers As New List(Of AppServerStandIn)
         Private ReadOnly mobjCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
         Friend Sub New()
@@ -145,29 +146,48 @@ Public Class ToolRunTests
             Click(Tools.SelectCmd(CShort(objCmd.getAttribute("no"))))
         End Sub
 
+        ''' <summary>
+        ''' A second stand-in with the same version on a database of its own, as the source of a
+        ''' branch; stopped with the bench.
+        ''' </summary>
+        Friend Function SourceServer() As CDatClient
+            Dim objSrc As New AppServerStandIn(PORT + 1, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"))
+            mlstOthers.Add(objSrc)
+            objSrc.Stop()
+            File.WriteAllText(objSrc.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb & "s")
+            objSrc.Start()
+            SourceServer = New CDatClient With {.FxnServerAddress = objSrc.Address}
+            Assert.True(SourceServer.LoginToServer(True), SourceServer.sError)
+            Assert.True(SourceServer.SendDadUpdate(True), SourceServer.sError)
+        End Function
+
+
         ''' <summary>Saves documents as the program saves them (save-document); the new dkey of each.</summary>
-        Friend Function Save(ByVal strDocsXml As String) As List(Of Long)
+        Friend Function Save(ByVal strDocsXml As String, Optional ByVal objTo As CDatClient = Nothing) As List(Of Long)
             Dim objDom As New MSXML2.DOMDocument60
+            If objTo Is Nothing Then objTo = Client
             Assert.True(objDom.loadXML("<request><save-document>" & strDocsXml & "</save-document></request>"))
-            Dim objRes As MSXML2.IXMLDOMElement = Client.GetXMLFromServer(objDom.documentElement, "", True)
-            Assert.True(objRes IsNot Nothing, Client.sError)
+            Dim objRes As MSXML2.IXMLDOMElement = objTo.GetXMLFromServer(objDom.documentElement, "", True)
+            Assert.True(objRes IsNot Nothing, objTo.sError)
             Assert.True(objRes.selectNodes("//save-result[@type='error']").length = 0, objRes.xml)
             Return objRes.selectNodes("//save-result").Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) CLng(r.getAttribute("dkey"))).ToList()
         End Function
 
         ''' <summary>Saves settings of a type and table id as the program saves them (save-settings).</summary>
-        Friend Sub SaveSettings(ByVal strType As String, ByVal strTbId As String, ByVal strXml As String)
+        Friend Sub SaveSettings(ByVal strType As String, ByVal strTbId As String, ByVal strXml As String, Optional ByVal objTo As CDatClient = Nothing)
             Dim objDom As New MSXML2.DOMDocument60
+            If objTo Is Nothing Then objTo = Client
             Assert.True(objDom.loadXML("<request><save-settings type='" & strType & "' tb-id='" & strTbId & "'>" & strXml & "</save-settings></request>"))
-            Dim objRes As MSXML2.IXMLDOMElement = Client.GetXMLFromServer(objDom.documentElement, "", True)
-            Assert.True(objRes IsNot Nothing AndAlso objRes.selectNodes("//*[@type='error']").length = 0, Client.sError)
+            Dim objRes As MSXML2.IXMLDOMElement = objTo.GetXMLFromServer(objDom.documentElement, "", True)
+            Assert.True(objRes IsNot Nothing AndAlso objRes.selectNodes("//*[@type='error']").length = 0, objTo.sError)
         End Sub
 
 
         ''' <summary>The rows of a select on the stand-in's database, as "alias=value" lists.</summary>
-        Friend Function Rows(ByVal strSql As String) As List(Of String)
-            Dim objRows As MSXML2.IXMLDOMNodeList = Client.GetFxnSqlQryResultNdLst(strSql, "test", True)
-            Assert.True(objRows IsNot Nothing, Client.sError)
+        Friend Function Rows(ByVal strSql As String, Optional ByVal objOn As CDatClient = Nothing) As List(Of String)
+            If objOn Is Nothing Then objOn = Client
+            Dim objRows As MSXML2.IXMLDOMNodeList = objOn.GetFxnSqlQryResultNdLst(strSql, "test", True)
+            Assert.True(objRows IsNot Nothing, objOn.sError)
             Return objRows.Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) String.Join(";", r.selectNodes("@*").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(a) a.nodeName & "=" & a.text))).ToList()
         End Function
 
@@ -194,8 +214,11 @@ Public Class ToolRunTests
             Threading.Thread.CurrentThread.CurrentCulture = mobjCulture
             Tools.Dispose()
             Srv.Dispose()
+            For Each objSrv As AppServerStandIn In mlstOthers
+                objSrv.Dispose()
+            Next
             Try
-                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
+                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & "; DROP DATABASE IF EXISTS " & mstrDb & "s""").WaitForExit()
             Catch ex As ComponentModel.Win32Exception
             End Try
         End Sub
@@ -452,6 +475,70 @@ Public Class ToolRunTests
                 Assert.False(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-" & strId & ".u-.xml.lock"))
                 Assert.True(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-" & strId & ".u-.xml"))
             Next
+        End Using
+    End Sub
+
+
+    ''' <summary>A branch on the source: folder 10 with its table 11 (the table's settings kept).</summary>
+    Private Shared Function SourceBranch(ByVal objBench As ToolsBench) As CDatClient
+        Dim objSrc As CDatClient = objBench.SourceServer()
+        Dim lngFolder As Long = objBench.Save("<x_item_shared dkey='#f'><general><auto_id>10</auto_id><item_type>f</item_type><system_name>orders</system_name><display_label>Orders</display_label><root_type>corporate</root_type></general></x_item_shared>", objSrc)(0)
+        objBench.Save("<x_item_shared dkey='#t'><general><auto_id>11</auto_id><item_type>t</item_type><system_name>invoices</system_name><display_label>Invoices</display_label><root_type>corporate</root_type>" &
+                      "<parent fdk='" & lngFolder & "'/><branch_string>" & lngFolder & "-</branch_string></general><table_properties><multiple>n</multiple><doc_type>invoice</doc_type></table_properties></x_item_shared>", objSrc)
+        objBench.SaveSettings("corporate-table", "11", "<table-file><table id='11' label='Invoices' doc-type='invoice'/></table-file>", objSrc)
+        Return objSrc
+    End Function
+
+    <Fact>
+    Public Sub BranchTransferCopiesABranchWithItsSettingsFromTheSourceServer()
+        Using objBench As New ToolsBench
+            Dim objSrc As CDatClient = SourceBranch(objBench)
+            objBench.PickTool("branch-transfer")
+            objBench.SetInput("transfer-type", "direct")
+            objBench.SetInput("source-app-http", objSrc.FxnServerAddress)
+            objBench.SetInput("ids-to-transfer", "10")
+            objBench.SetInput("include-descendants", "true")
+            objBench.SetInput("do-intranet", "true")
+            objBench.RunCommand("branch-transfer")
+            Dim lstItems As List(Of String) = objBench.Rows("SELECT pdk as 'pdk', gnrl_atid as 'id', gnrl_itmtp as 'type', fdk1 as 'parent', gnrl_brnstr as 'branch' FROM dbo.xishd-!- ORDER BY gnrl_atid")
+            Assert.Equal(2, lstItems.Count)
+            Dim strFolderPdk As String = lstItems(0).Split(";"c)(0).Substring(4)
+            Assert.Equal("pdk=" & strFolderPdk & ";id=10;type=f;branch=", lstItems(0))
+            Assert.EndsWith(";id=11;type=t;parent=" & strFolderPdk & ";branch=" & strFolderPdk & "-", lstItems(1))
+            Assert.True(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-11.u-.xml"))
+        End Using
+    End Sub
+
+
+    ''' <summary>
+    ''' Branch transfer through files: to-file writes the source branch's requests and their list into
+    ''' the transfer folder; from-file sends them to the target, each child under its new parent.
+    ''' </summary>
+    <Fact>
+    Public Sub BranchTransferWritesTheBranchToFilesAndSendsThemFromThere()
+        Using objBench As New ToolsBench
+            Dim objSrc As CDatClient = SourceBranch(objBench)
+            Dim strFolder As String = Path.Combine(objBench.Wf, "transfer")
+            Directory.CreateDirectory(strFolder)
+            objBench.PickTool("branch-transfer")
+            objBench.SetInput("transfer-type", "to-file")
+            objBench.SetInput("tranfer-folder", strFolder)
+            objBench.SetInput("source-app-http", objSrc.FxnServerAddress)
+            objBench.SetInput("ids-to-transfer", "10")
+            objBench.SetInput("include-descendants", "true")
+            objBench.SetInput("do-intranet", "true")
+            objBench.RunCommand("branch-transfer")
+            Dim objList As New MSXML2.DOMDocument60
+            Assert.True(objList.load(strFolder & "/file-list.xml"))
+            Assert.Equal({"tf-10.xml:10:", "tf-11.xml:11:10"}, objList.selectNodes("/file-list/file").Cast(Of MSXML2.IXMLDOMElement)().Select(Function(f) f.getAttribute("name") & ":" & f.getAttribute("id") & ":" & f.getAttribute("parent-id")).ToArray())
+            Assert.Empty(objBench.Rows("SELECT pdk as 'pdk' FROM dbo.xishd-!-"))
+
+            objBench.SetInput("transfer-type", "from-file")
+            objBench.RunCommand("branch-transfer")
+            Dim lstItems As List(Of String) = objBench.Rows("SELECT pdk as 'pdk', gnrl_atid as 'id', fdk1 as 'parent' FROM dbo.xishd-!- ORDER BY gnrl_atid")
+            Assert.Equal(2, lstItems.Count)
+            Assert.EndsWith(";id=11;parent=" & lstItems(0).Split(";"c)(0).Substring(4), lstItems(1))
+            Assert.True(File.Exists(objBench.Srv.DataFolder & "/settings/corporate-table.t-11.u-.xml"))
         End Using
     End Sub
 

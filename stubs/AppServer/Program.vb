@@ -252,6 +252,7 @@ Module Program
                 If File.Exists(Path.Combine(strFile, strHome)) Then strFile = Path.Combine(strFile, strHome) : Exit For
             Next
         End If
+        If Not File.Exists(strFile) Then strFile = AnyCaseFile(strFile)
         If Not File.Exists(strFile) Then
             ctx.Response.StatusCode = 404
             Return
@@ -261,6 +262,18 @@ Module Program
         ctx.Response.ContentLength64 = arrBytes.Length
         ctx.Response.OutputStream.Write(arrBytes, 0, arrBytes.Length)
     End Sub
+
+    ''' The site file at a path whatever the case of its names, as the server (IIS on Windows) finds it
+    ''' (branch-transfer asks for roles/r0000001/...); the path itself when there is none.
+    Private Function AnyCaseFile(ByVal strFile As String) As String
+        Dim strFound As String = mstrSite
+        For Each strPart As String In strFile.Substring(mstrSite.Length).Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
+            If Not Directory.Exists(strFound) Then Return strFile
+            strFound = Directory.EnumerateFileSystemEntries(strFound).FirstOrDefault(Function(s) String.Equals(Path.GetFileName(s), strPart, StringComparison.OrdinalIgnoreCase))
+            If strFound Is Nothing Then Return strFile
+        Next
+        Return strFound
+    End Function
 
     Private Function ContentType(ByVal strExt As String) As String
         Select Case strExt.ToLowerInvariant()
