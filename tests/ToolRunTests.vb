@@ -543,6 +543,29 @@ Public Class ToolRunTests
     End Sub
 
 
+    <Fact>
+    Public Sub BrimeriaCreatorSavesTheBrimeriaDefinitionsOfTheItems()
+        Using objBench As New ToolsBench
+            Dim lngFolder As Long = objBench.Save("<x_item_shared dkey='#f'><general><auto_id>20</auto_id><item_type>f</item_type><system_name>sales</system_name><display_label>Sales</display_label><root_type>corporate</root_type></general><access><on_brimeria>true</on_brimeria></access></x_item_shared>")(0)
+            objBench.Save("<x_item_shared dkey='#t'><general><auto_id>21</auto_id><item_type>t</item_type><system_name>invoices</system_name><display_label>Invoices</display_label><root_type>corporate</root_type>" &
+                          "<parent fdk='" & lngFolder & "'/><branch_string>" & lngFolder & "-</branch_string></general><table_properties><multiple>n</multiple><doc_type>invoice</doc_type></table_properties><access><on_brimeria>true</on_brimeria></access></x_item_shared>")
+            objBench.SaveSettings("corporate-table", "20", "<table-file><table id='20' label='Sales'><view><sorting/></view></table></table-file>")
+            objBench.SaveSettings("corporate-table", "21", "<table-file><table id='21' label='Invoices' doc-type='invoice'><select><columns><column id-label='number' col-label='Number' width='80'/></columns></select><view><sorting/></view></table></table-file>")
+            objBench.PickTool("brimeria-creator")
+            objBench.SetInput("ids-to-create", "20")
+            objBench.SetInput("include-descendants", "true")
+            objBench.SetInput("make-cxd", "true")
+            objBench.SetInput("make-page-cxd", "true")
+            objBench.RunCommand("create-brimeria")
+            Dim objPage As New MSXML2.DOMDocument60
+            Assert.True(objPage.load(objBench.Srv.DataFolder & "/settings/brimeria.page.t-20.u-.xml"))
+            Assert.Equal("invoices", CStr(objPage.selectSingleNode("/page[@id='20' and @name='sales']/item[@id='21']/@name").text))
+            Assert.True(objPage.load(objBench.Srv.DataFolder & "/settings/brimeria.page.t-21.u-.xml"))
+            Assert.Equal("Number", CStr(objPage.selectSingleNode("/page[@id='21']/table[@doc-type='invoice']/column[@name='number']/@label").text))
+        End Using
+    End Sub
+
+
     ''' <summary>The duplicity reducer on customers of the same name and city, keeping the first.</summary>
     Private Shared Sub RunDuplicityReducer(ByVal objBench As ToolsBench)
         objBench.PickTool("duplicity-reducer")

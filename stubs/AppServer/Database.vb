@@ -166,7 +166,8 @@ Public Module Database
 
     ''' The select as MariaDB takes it. Only MS SQL Server forms outside of quoted text change:
     ''' "dbo." and the table-name marker "-!-" go, GETDATE() is NOW(), DATEADD(part, n, date) is
-    ''' DATE_ADD(date, INTERVAL (n) part), CAST(x AS varchar) is CAST(x AS CHAR), and
+    ''' DATE_ADD(date, INTERVAL (n) part), CAST(x AS varchar) is CAST(x AS CHAR), CAST(x AS bigint) is
+    ''' CAST(x AS SIGNED), CHARINDEX(find, text, start) is LOCATE(find, text, start), and
     ''' "SELECT [DISTINCT] TOP n" becomes a LIMIT n at the end of that select.
     Friend Function ToMariaDbSql(ByVal strSql As String) As String
         Dim strMask As String = MaskQuoted(strSql)
@@ -225,6 +226,13 @@ Public Module Database
         Next
         For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bAS\s+N?VARCHAR\s*\)", RX)
             objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "AS CHAR)")
+        Next
+        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bAS\s+BIGINT\s*\)", RX)
+            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "AS SIGNED)")
+        Next
+        ' CHARINDEX(find, text, start) searches from 1 for a start up to 1; LOCATE(find, text, 0) finds nothing
+        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bCHARINDEX\s*\(([^()]*),\s*(\d+)\s*\)", RX)
+            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "LOCATE(" & strSql.Substring(objMatch.Groups(1).Index, objMatch.Groups(1).Length) & ", " & Math.Max(1, CInt(objMatch.Groups(2).Value)) & ")")
         Next
         For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bSELECT(\s+DISTINCT)?(\s+TOP(\s*\(\s*(\d+)\s*\)|\s+(\d+)\b))", RX)
             objEdits(objMatch.Groups(2).Index) = New KeyValuePair(Of Integer, String)(objMatch.Groups(2).Length, "")
