@@ -82,6 +82,10 @@ Friend Class CblvCmpArea
                 mblnIsComplete = False
                 Exit Sub
             End If
+            ' Document areas get their id through CreateStrIdTemp, as document elements do.
+            If mstrSegmentContext = "document" Then
+                mobjAreaElm.setAttribute("id", mobjSpecFuns.CreateStrIdTemp(GetSegmentAttribute("id")))
+            End If
             If Not CompleteAttributes() Then
                 mblnIsComplete = False
                 Exit Sub

@@ -516,7 +516,7 @@ MKFLD_FAIL:
 
                 frmMain.WizardChangeLastItem(rpLang("CblvCrpMaster", 3, 1) & objXdsSgmInDad.Label)
                 ' CDbl makes any spelling of role 1 match, for example "1" or "0001". The doc-info
-                ' output is written to the fixed folder r0000001, the name CreateRoleFolder gives
+                ' output is written to the fixed folder R0000001, the name CreateRoleFolder gives
                 ' role 1.
                 If CDbl(objRole.Id) = 1.0# Then
                     If Not MakeDocInfoHtml(objXdsSgmInDad) Then Exit Sub
@@ -1150,7 +1150,7 @@ MKFLD_FAIL:
         End If
 
         With objActDocInfo
-            .SetAsNew("doc-info", "r0000001", objXdsDocument.Name)
+            .SetAsNew("doc-info", "R0000001", objXdsDocument.Name)
             TransformElemToObject(objXdsDocument.OwnDocDefNd, mobjDocInfoXsl.DOM, .DOM)
             If Not .Save("", "", "") Then
                 mobjError.AdoptContent(objActDocInfo.RpError)

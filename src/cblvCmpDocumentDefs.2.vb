@@ -407,7 +407,7 @@ Partial Class CblvCmpDocumentDefs
             If Not blnViewDoc And Not blnPseudoDoc Then
                 ' Counts users-register documents across the whole design. Zero or several give a
                 ' fixed message, while exactly one is checked against the user mapping. An empty
-                ' result from that check means failure.
+                ' result from that check means the document maps every user field as required.
                 Select Case mobjDatMergeXDS.DOM.selectNodes(rXdU.XdsFinalDocRef & "[users-register='true']").length
                     Case 0 : strCompatibility = rpLang("CblvCmpDocumentDefs", 3, 2, 1)
                     Case 1
@@ -415,8 +415,8 @@ Partial Class CblvCmpDocumentDefs
                         If strCompatibility = "" Then Exit Sub
                     Case Else : strCompatibility = rpLang("CblvCmpDocumentDefs", 3, 3, 1)
                 End Select
-                ' A successful ordinary-document run always ends here with Number 75, whose
-                ' description carries the compatibility text.
+                ' Otherwise the run ends here with Number 75, whose description carries the
+                ' compatibility text; the master shows it and goes on.
                 With mobjError
                     .ClassName = "CblvCmpDocumentDefs"
                     .Description = strCompatibility

@@ -250,6 +250,11 @@ Friend Class CblvCmpMaster
         ' later steps use the instance from the third pass.
         mobjDocuments = New CblvCmpDocumentDefs
         mobjDocuments.Complete(False, False)
+        ' 75 only carries the users-register compatibility text: it is shown and the completion goes on.
+        If mobjDocuments.RpError.Number = 75 Then
+            frmMain.WizardAddDoneItem(mobjDocuments.RpError.Description)
+            mobjDocuments.RpError.Number = 0
+        End If
         If mobjDocuments.RpError.Number <> 0 Then
             mobjError.AdoptContent(mobjDocuments.RpError)
             frmMain.WizardAddDoneItem(rpLang("CblvCmpMaster", 1, 6, 1, False, "", False) _

@@ -24,6 +24,7 @@ Friend Class frmNewVersion
     Private Sub cmdCreate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCreate.Click
 
         If CheckFilling() Then
+            Me.DialogResult = DialogResult.OK
             Me.Hide()
             mstrResult = "create"
         End If
@@ -34,6 +35,7 @@ Friend Class frmNewVersion
     Private Sub cmdSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSave.Click
 
         If CheckFilling() Then
+            Me.DialogResult = DialogResult.OK
             Me.Hide()
             mstrResult = "save"
         End If
