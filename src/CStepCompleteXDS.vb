@@ -54,8 +54,9 @@ Partial Friend Class CStepCompleteXDS
         mstrStatus = "wait"
 
         ' The first call opens the wizard modally and blocks until it closes. Later calls only
-        ' refresh the caption of the open form.
-        If Not rpFrmLdr.Wizard.Visible Then
+        ' refresh the caption of the open form, or do nothing once a later step has closed it
+        ' (under Mono a closed modal form is no longer Visible while its dialog still runs).
+        If Not rpFrmLdr.Wizard.Visible AndAlso Not rpFrmLdr.Wizard.Modal Then
             rpFrmLdr.Wizard.ShowDialog()
         Else
             rpFrmLdr.Wizard.lblMainCaption.Refresh()

@@ -37,8 +37,8 @@ Friend Class CStepCreateDAD
 				_CStepCLASS_PrepareStepFace = FaceSubStep01()
 		End Select
 		' ShowDialog is modal, so the first call blocks here until the wizard closes. Later calls
-		' only repaint the caption.
-		If Not rpFrmLdr.Wizard.Visible Then
+		' only repaint the caption; a wizard a later step closed is not shown again.
+		If Not rpFrmLdr.Wizard.Visible AndAlso Not rpFrmLdr.Wizard.Modal Then
 			rpFrmLdr.Wizard.ShowDialog()
 		Else
 			rpFrmLdr.Wizard.lblMainCaption.Refresh()

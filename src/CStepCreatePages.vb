@@ -39,9 +39,9 @@ Friend Class CStepCreatePages
 				_CStepCLASS_PrepareStepFace = FaceSubStep02()
 		End Select
 		' Set after the sub-step face is built, so any status change made while building it ends
-		' as "wait".
+		' as "wait". A wizard a later step closed is not shown again.
 		mstrStatus = "wait"
-		If Not rpFrmLdr.Wizard.Visible Then
+		If Not rpFrmLdr.Wizard.Visible AndAlso Not rpFrmLdr.Wizard.Modal Then
 			rpFrmLdr.Wizard.ShowDialog()
 		Else
 			rpFrmLdr.Wizard.lblMainCaption.Refresh()

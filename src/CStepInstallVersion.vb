@@ -70,8 +70,8 @@ Friend Class CStepInstallVersion
         ' Reset after every face, including a revisited one, so DoNext waits for DoStep again.
         mstrStatus = "wait"
 
-        'shows form
-        If rpTransfer.rpFrmLdr.Wizard.Visible = False Then
+        'shows form, unless a later step closed the running dialog
+        If rpTransfer.rpFrmLdr.Wizard.Visible = False AndAlso Not rpTransfer.rpFrmLdr.Wizard.Modal Then
             ' ShowDialog is modal, so the first call does not return until the wizard closes.
             ' Later calls are made while it is open and only refresh the caption.
             rpTransfer.rpFrmLdr.Wizard.ShowDialog()

@@ -246,7 +246,7 @@ Partial Friend Class CblvCrpDocEnclosure
 				objNodeAttr.text = Replace(objNodeAttr.text, "~~DcName~~", Name)
 			Next
 			objSignElRead = CType(mobjDatHReadTemp.SelectSingleNode("/*/*[(local-name()='variable' or local-name()='param') and @name='signDescr']"), MSXML2.IXMLDOMElement)
-			rpU.SetAttribute(objSignElRead, "select", "'" & rpU.GetWordValue(rpU.GetChildNdText(mobjDocDefElement, "form-properties"), "sign-descr", False), "")
+			rpU.SetAttribute(objSignElRead, "select", "'" & rpU.GetWordValue(rpU.GetChildNdText(mobjDocDefElement, "form-properties"), "sign-descr", False) & "'", "")
 		Else
 			mobjError.AdoptContent(mobjDatHReadTemp.RpError)
 		End If
