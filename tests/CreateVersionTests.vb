@@ -1,0 +1,408 @@
+Imports System.Linq
+Imports Xunit
+
+''' <summary>
+''' The create-version wizard (CStepsCreateVersion: completion, DAD, pages, install) on an application made by the
+''' new-application wizard, its steps one by one (the completion's own test is in CmpAreaTests), the install on the
+''' application-server stand-in, closing the built version and building the next one on the first one's history.
+''' The XDS is written as the designer saves it: one document and the users-register document.
+''' </summary>
+Public Class CreateVersionTests
+
+    Private Const PORT As Integer = 18141
+    ''' <summary>Answers for the next message boxes, in turn; with none left, Yes (else OK).</summary>
+    Private Shared ReadOnly mqueAnswers As New Queue(Of String)
+    ''' <summary>What the message boxes and error windows said while a job ran.</summary>
+    Private Shared ReadOnly mlstShown As New List(Of String)
+
+    Private Const SHOP_XDS As String =
+        "<XDS><Group_Definitions><DocGroup name='shop' label='Shop'/></Group_Definitions><Final_Definitions><Definition_Group>" &
+        "<DocumentDef><name>product</name><label>Product</label><group>shop</group><content>" &
+        "<area name='general' label='General'><element name='code' label='Code' data='type:varchar'/><element name='price' label='Price' data='type:number'/></area>" &
+        "</content></DocumentDef>{users}</Definition_Group></Final_Definitions></XDS>"
+    Private Const USERS_DOC As String =
+        "<DocumentDef><name>users</name><label>Users</label><group>shop</group><users-register>true</users-register><content>" &
+        "<area name='login' label='Login'><element name='userid' label='User' data='type:varchar' mapp-to-user='userid'/>" &
+        "<element name='password' label='Password' data='type:varchar' mapp-to-user='password'/><element name='role' label='Role' data='type:number' mapp-to-user='role'/></area>" &
+        "<area name='person' label='Person'><element name='displayname' label='Name' data='type:varchar' mapp-to-user='displayname'/>" &
+        "<element name='email' label='E-mail' data='type:varchar' mapp-to-user='email'/><element name='lang' label='Language' data='type:varchar' mapp-to-user='lang'/>" &
+        "<element name='mail_profile' label='Mail profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/></area>" &
+        "</content></DocumentDef>"
+
+    ''' <summary>
+    ''' Runs objJob while a timer answers message boxes from mqueAnswers, logs in as the stand-in's admin, and closes
+    ''' error windows and the settings window the new-application wizard opens at its end, noting what each said.
+    ''' </summary>
+    Private Shared Sub WithAnswers(ByVal objJob As Action)
+        Dim tmr As New Timer With {.Interval = 150}
+        AddHandler tmr.Tick,
+            Sub(s, e)
+                For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                    If Not frm.Visible Then Continue For
+                    If frm.GetType().Name = "MessageBoxForm" Then
+                        Dim strWant As String = If(mqueAnswers.Count > 0, mqueAnswers.Dequeue(), "Yes")
+                        Dim lstBtns = frm.Controls.OfType(Of Button)().ToList()
+                        mlstShown.Add(String.Join("|", lstBtns.Select(Function(b) b.Text.Replace("&", ""))) & " -> " & strWant)
+                        Dim btn = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = strWant), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
+                        btn.PerformClick()
+                        Exit Sub
+                    ElseIf TypeOf frm Is frmErrorView Then
+                        mlstShown.Add("error " & DirectCast(frm, frmErrorView).lblNumber.Text & ": " & DirectCast(frm, frmErrorView).txtError.Text)
+                        frm.Close()
+                        Exit Sub
+                    ElseIf TypeOf frm Is dlgLogin Then
+                        DirectCast(frm, dlgLogin).txtLogName.Text = "admin"
+                        DirectCast(frm, dlgLogin).txtLogPassword.Text = "admin"
+                        DirectCast(frm, dlgLogin).OK_Button.PerformClick()
+                        Exit Sub
+                    ElseIf TypeOf frm Is frmAppSettsDetail Then
+                        frm.Close()
+                        Exit Sub
+                    End If
+                Next
+            End Sub
+        mlstShown.Clear()
+        tmr.Start()
+        Try
+            objJob()
+        Finally
+            tmr.Stop()
+            mqueAnswers.Clear()
+            RpTransfer.rpFrmLdr.WizardStopEvent = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Starts a wizard as frmMain does and acts on its pages, one action per page shown, with the message boxes
+    ''' answered; with no action left it closes the window as a user would. Gives the kinds of the pages acted on.
+    ''' </summary>
+    Private Shared Function RunWizard(ByVal objWizard As _CStepsCLASS, ByVal ParamArray aobjActs() As Action(Of frmWizard)) As List(Of String)
+        Dim lstPages As New List(Of String)
+        Dim objActs As New Queue(Of Action(Of frmWizard))(aobjActs)
+        Dim tmrAct As New Timer With {.Interval = 150}
+        AddHandler tmrAct.Tick,
+            Sub(s, e)
+                Dim frmWiz As frmWizard = RpTransfer.rpFrmLdr.Wizard
+                If Not frmWiz.Visible Then Exit Sub
+                lstPages.Add(frmWiz.TypeOfForm)
+                If objActs.Count > 0 Then objActs.Dequeue()(frmWiz) Else frmWiz.Close()
+            End Sub
+        tmrAct.Start()
+        WithAnswers(Sub()
+                        RpTransfer.rpFrmLdr.Wizard.SetStepReference(objWizard)
+                        objWizard.StartWizard(False)
+                    End Sub)
+        tmrAct.Stop()
+        Return lstPages
+    End Function
+
+    ''' <summary>
+    ''' A new application "Shop" made by the new-application wizard in a copy of the work folder, with
+    ''' its versions list made by answering strFirstVersion to "with an editable first version?", its server at
+    ''' strAddress, asking before a version is closed or not; its XDS is the shop XDS, with or without the
+    ''' users-register document. Returns the application's folder.
+    ''' </summary>
+    Private Shared Function NewShopApp(Optional ByVal strFirstVersion As String = "No", Optional ByVal blnUsers As Boolean = True, Optional ByVal blnConfirmClose As Boolean = False,
+                                       Optional ByVal strAddress As String = "https://www.shop.example") As String
+        Dim strWf As String = CopyOfWorkFolder()
+        Dim strApp As String = strWf & "\shop"
+        RpTransfer.rpData.WorkFolder = strWf
+        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
+        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+        ' frmMain.cmdIntCerateApp: name, work folder, the two config folders, server address and its two folders, Start;
+        ' the updates list is missing: make it (Yes), with an editable first version or not, then the done message
+        Dim objNext As Action(Of frmWizard) = Sub(w) w.cmdNext.PerformClick()
+        mqueAnswers.Enqueue("Yes")
+        mqueAnswers.Enqueue(strFirstVersion)
+        RunWizard(New CStepsInitNewApplication,
+                  Sub(w)
+                      w.Text1.Text = "Shop"
+                      w.cmdNext.PerformClick()
+                  End Sub,
+                  Sub(w)
+                      w.Text1.Text = strApp
+                      w.cmdNext.PerformClick()
+                  End Sub,
+                  objNext, objNext,
+                  Sub(w)
+                      w.Text1.Text = strAddress
+                      w.Check2.Checked = blnConfirmClose
+                      w.cmdNext.PerformClick()
+                  End Sub,
+                  objNext, objNext,
+                  Sub(w) w.cmdStartDoing.PerformClick())
+        RpTransfer.rpSettings.AppSettings.Changed = False
+        Assert.True(File.Exists(strApp & "/shop.xcf"), String.Join(vbLf, mlstShown))
+        File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", If(blnUsers, USERS_DOC, "")))
+        Return strApp
+    End Function
+
+    ''' <summary>Opens the application and its last version as the wizard's start does, with the shop XDS as input.</summary>
+    Private Shared Sub StartVersion(ByVal strApp As String, Optional ByVal blnOpen As Boolean = True)
+        If blnOpen Then
+            RpTransfer.rpSettings.AppSettings.Changed = False
+            Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+        End If
+        With RpTransfer.rpSettings
+            Assert.True(.IsPossibleToStartCreation(False), .RpError.Description)
+            ' the new-application step gives the first version its XDS; a later one takes it from the wizard's page
+            If blnOpen Then Assert.Equal(strApp & "\shop.xds", .ConfigVer.CreationInputsXDSMain)
+            .ConfigVer.CreationInputsXDSMain = strApp & "\shop.xds"
+        End With
+        RpTransfer.rpFrmLdr.Wizard.FormDoing.Create()
+    End Sub
+
+    ''' <summary>Runs one step's job as its wizard page does and gives its error.</summary>
+    Private Shared Function RunStep(ByVal objJob As _CMainCLASS) As CError
+        WithAnswers(Sub() objJob.StartDoing())
+        Return objJob.RpError
+    End Function
+
+    Private Shared Sub AssertDone(ByVal objError As CError)
+        Assert.True(objError.Number = 0, objError.Number & " " & objError.Description & vbLf & String.Join(vbLf, mlstShown))
+    End Sub
+
+    ''' <summary>The roles window (cmdAppRoleList): add a role, OK.</summary>
+    Private Shared Sub AddRoleInRolesWindow()
+        WhenShown(Sub()
+                      RpTransfer.rpFrmLdr.RolesEdit.cmdAddRole.PerformClick()
+                      RpTransfer.rpFrmLdr.RolesEdit.cmdOK.PerformClick()
+                  End Sub)
+        RpTransfer.rpFrmLdr.RolesEdit.ShowDialog()
+    End Sub
+
+    ''' <summary>Completion, DAD and pages of the open version, each through its step's job.</summary>
+    Private Shared Sub BuildUpToPages()
+        AssertDone(RunStep(New CblvCmpMaster))
+        AssertDone(RunStep(New CblvCrdMaster))
+        AssertDone(RunStep(New CblvCrpMaster))
+    End Sub
+
+    Private Shared Function DevFile(ByVal strApp As String, ByVal strVersion As String, ByVal strFile As String) As MSXML2.DOMDocument60
+        Dim objDom As New MSXML2.DOMDocument60
+        Assert.True(objDom.load(strApp & "\versions\" & strVersion & "\development\" & strFile), strFile)
+        Return objDom
+    End Function
+
+    <Fact>
+    Public Sub DadStepWritesTheTablesTheirMapAndTheUsersRegisterDefinition()
+        Dim strApp As String = NewShopApp()
+        StartVersion(strApp)
+        AssertDone(RunStep(New CblvCmpMaster))
+        AssertDone(RunStep(New CblvCrdMaster))
+        Assert.Equal("2", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+        Dim objDad = DevFile(strApp, "ver01-01-01", "dad.xml")
+        Dim objXds = DevFile(strApp, "ver01-01-01", "xds.xml")
+        ' the product's price is a field of its table, tied to its element in the XDS
+        Dim strPriceId As String = objXds.selectSingleNode("//DocumentDef[name='product']//element[@name='price']/@id").text
+        Assert.NotNull(objDad.selectSingleNode("/DAD/DocumentGroup[@name='shop']/document[@name='product']/array[@table='prdc']/field[@name='gnrl_prc' and @d-type='numb(10,0)' and @xds-id='" & strPriceId & "']"))
+        ' the mail profile key of the users is an array of its own joined to the system table
+        Assert.NotNull(objDad.selectSingleNode("/DAD/DocumentGroup/document[@name='users' and @users-register='true']/array[@source-doc='x_mail_profile' and @foreign-main='True']"))
+        ' the history of the first version, with the lengths the next version's DAD reads
+        Dim objHist = DevFile(strApp, "ver01-01-01", "history-dad.xml")
+        Assert.Equal(CStr(objDad.documentElement.getAttribute("the-biggest-id")), CStr(objHist.documentElement.getAttribute("the-biggest-id")))
+        Assert.NotEqual("", CStr(objHist.documentElement.getAttribute("maxlen_f_name")))
+        Assert.Equal("users", DevFile(strApp, "ver01-01-01", "users-reg-def.xml").selectSingleNode("/users-reg-def/DocumentDef/name").text)
+        Dim strCsv As String = File.ReadAllText(strApp & "/versions/ver01-01-01/development/db-tabs.csv")
+        Assert.True(strCsv.Contains("shop;product;prdc;gnrl_prc;numb(10,0);/general/price" & vbLf), strCsv)
+    End Sub
+
+    <Fact>
+    Public Sub PagesStepWritesTheFilesOfEachRoleAndDocument()
+        Dim strApp As String = NewShopApp()
+        StartVersion(strApp)
+        AddRoleInRolesWindow()
+        BuildUpToPages()
+        Assert.Equal("4", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+        Dim strRole As String = strApp & "/versions/ver01-01-01/roles/R0000001"
+        For Each strFile As String In {"menus.xml", "doc-list.xml", "match-docs.xml", "drd-lists.xml", "dad.xml", "select-new-doc.xml", "x_whole_edit/form.xml",
+                                       "product/form.xml", "product/new.xml", "product/as-new.xml", "product/html-read.xml", "product/hr-lang.xml", "product/print-temp.xml",
+                                       "product/save-elems.xml", "product/info.xml", "users/dsn-temp.xml"}
+            Assert.True(File.Exists(strRole & "/" & strFile), strFile)
+        Next
+        Dim objMatch As New MSXML2.DOMDocument60
+        Assert.True(objMatch.load(strRole & "/match-docs.xml"))
+        Assert.Equal(3, objMatch.selectNodes("/role-match/role-doc-list/document[@by-version='01-01-01' and @ed-code>0]").length)
+        ' every labelled segment has its own text variable: areas carry ids as elements do
+        Dim objLang As New MSXML2.DOMDocument60
+        Assert.True(objLang.load(strRole & "/users/hr-lang.xml"))
+        Dim lstNames As New List(Of String)
+        For Each objVar As MSXML2.IXMLDOMElement In objLang.selectNodes("/*/*")
+            lstNames.Add(CStr(objVar.getAttribute("name")))
+        Next
+        Assert.Equal(lstNames.Count, lstNames.Distinct().Count())
+        Assert.Contains("lg_" & DevFile(strApp, "ver01-01-01", "xds.xml").selectSingleNode("//DocumentDef[name='users']/content/area[@name='login']/@id").text & "_lbl", lstNames)
+        Assert.Contains("<title>Product</title>", File.ReadAllText(strRole & "/product/form.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub InstallStepLogsInCopiesIntoTheServersFoldersAndLeavesTheVersionOpenWhenAskedSo()
+        Using srv As New AppServerStandIn(PORT)
+            Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
+            RpTransfer.rpSettings.AppSettings.Changed = False
+            Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+            AddRoleInRolesWindow()
+            With RpTransfer.rpSettings.AppSettings
+                .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
+                .BasicServerFoldersDatabase = srv.DataFolder & "/database"
+                .Save()
+            End With
+            StartVersion(strApp, False)
+            BuildUpToPages()
+            ' the server runs and the application has its first version: go on (Yes); "close the version now?" No
+            mqueAnswers.Enqueue("Yes")
+            mqueAnswers.Enqueue("No")
+            AssertDone(RunStep(New CblvInsMaster))
+            Assert.True(srv.Log.Contains("POST /solve"), srv.Log)
+            Assert.Equal({"Yes|No -> Yes", "Yes|No -> No"}, mlstShown)
+            Assert.Equal("4", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+            Assert.False(RpTransfer.rpSettings.ConfigVer.CreationAutoFinish)
+            For Each strFile As String In {"site/roles/R0000001/users/form.xml", "site/roles/R0000001/match-docs.xml", "site/shared/checks/product.check",
+                                           "site/versions/ver01-01-01/R0000001/product/print-temp.xml", "database/roles/R0000001/dad.xml"}
+                Assert.True(File.Exists(srv.DataFolder & "/" & strFile), strFile)
+            Next
+            ' the built version still has its role files; cmdAppVersClose closes it
+            Assert.True(Directory.Exists(strApp & "/versions/ver01-01-01/roles/R0000001"))
+            RpTransfer.rpSettings.CloseLastVersion()
+            AssertDone(RpTransfer.rpSettings.RpError)
+            Assert.Equal("5", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("status"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompletionWithoutAUsersRegisterDocumentGoesOnWithItsTextAndTheDadStepStopsOnIt()
+        Dim strApp As String = NewShopApp(blnUsers:=False)
+        StartVersion(strApp)
+        AssertDone(RunStep(New CblvCmpMaster))
+        Assert.Equal("1", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+        Assert.Contains(RpTransfer.rpLang("CblvCmpDocumentDefs", 3, 2, 1), RpTransfer.rpFrmLdr.Wizard.List3.Items.Cast(Of String)())
+        Dim objError As CError = RunStep(New CblvCrdMaster)
+        Assert.Equal(75, CInt(objError.Number))
+        Assert.Equal("1", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+    End Sub
+
+    <Fact>
+    Public Sub NextVersionBuildReadsTheHistoryTheClosedFirstVersionWrote()
+        Dim strApp As String = NewShopApp()
+        StartVersion(strApp)
+        AddRoleInRolesWindow()
+        BuildUpToPages()
+        Dim objXds1 = DevFile(strApp, "ver01-01-01", "xds.xml")
+        ' cmdAppVersClose on the built version
+        RpTransfer.rpSettings.CloseLastVersion()
+        AssertDone(RpTransfer.rpSettings.RpError)
+        Assert.Equal("5", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("status"))
+        Dim objHist As New MSXML2.DOMDocument60
+        Assert.True(objHist.load(strApp & "\app-data\history-xds.xml"))
+        Dim lngBiggest As Long = CLng(objHist.documentElement.getAttribute("the-biggest-id"))
+        Assert.True(File.Exists(strApp & "/app-data/history-dad.xml"))
+        ' cmdAppVersAdd: the new-version window ends its dialog with OK
+        WhenShown(Sub()
+                      RpTransfer.rpFrmLdr.NewVersion.txtCaption.Text = "second"
+                      RpTransfer.rpFrmLdr.NewVersion.cmbVersionImportance.SelectedIndex = 1
+                      RpTransfer.rpFrmLdr.NewVersion.cmdSave.PerformClick()
+                  End Sub)
+        Assert.True(RpTransfer.rpSettings.EstablishNewVersion())
+        Assert.Equal(DialogResult.OK, RpTransfer.rpFrmLdr.NewVersion.DialogResult)
+        Assert.Equal("ver01-02-00", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("subfolder"))
+        File.WriteAllText(strApp & "/shop.xds", File.ReadAllText(strApp & "/shop.xds").Replace("<element name='price' label='Price' data='type:number'/>", "<element name='price' label='Price' data='type:number'/><element name='stock' label='Stock' data='type:number'/>"))
+        StartVersion(strApp, False)
+        AssertDone(RunStep(New CblvCmpMaster))
+        AssertDone(RunStep(New CblvCrdMaster))
+        Dim objXds2 = DevFile(strApp, "ver01-02-00", "xds.xml")
+        ' what the first version had keeps its ids; the new element gets one above the history's biggest
+        For Each strWay As String In {"//DocumentDef[name='product']/id", "//DocumentDef[name='product']/content/area[@name='general']/@id", "//DocumentDef[name='product']//element[@name='price']/@id"}
+            Assert.Equal(objXds1.selectSingleNode(strWay).text, objXds2.selectSingleNode(strWay).text)
+        Next
+        Dim lngStock As Long = CLng(objXds2.selectSingleNode("//element[@name='stock']/@id").text)
+        Assert.True(lngStock > lngBiggest, lngStock & " <= " & lngBiggest)
+        ' the DAD keeps the product's table and adds the new field to it
+        Dim objDad = DevFile(strApp, "ver01-02-00", "dad.xml")
+        Assert.NotNull(objDad.selectSingleNode("//document[@name='product']/array[@table='prdc']/field[@name='gnrl_stck' and @xds-id='" & lngStock & "']"))
+        Assert.Equal(DevFile(strApp, "ver01-01-01", "dad.xml").selectSingleNode("//document[@name='product']/array/@id").text, objDad.selectSingleNode("//document[@name='product']/array/@id").text)
+    End Sub
+
+    <Fact>
+    Public Sub ListMadeWithAnEditableFirstVersionCountsItsBaseVersionAsBuiltSoTheBuildReadsItsHistory()
+        Dim strApp As String = NewShopApp("Yes")
+        StartVersion(strApp)
+        Assert.Equal(2, CInt(RpTransfer.rpSettings.AppSettings.VersionsCount))
+        Assert.Equal("ver01-01-02", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("subfolder"))
+        Dim objError As CError = RunStep(New CblvCmpMaster)
+        Assert.NotEqual(0, CInt(objError.Number))
+        Assert.Contains("history-xds.xml", objError.Description)
+    End Sub
+    <Fact>
+    Public Sub WizardBuildsANewApplicationsFirstVersionFromItsXdsToItsInstallOnTheServer()
+        Using srv As New AppServerStandIn(PORT)
+            Dim strApp As String = NewShopApp(strAddress:=srv.Address)
+            ' the new application speaks the template's language
+            Assert.Equal("cs", RpTransfer.rpSettings.AppSettings.BasicCustomerDefaultLang)
+            RpTransfer.rpSettings.AppSettings.Changed = False
+            Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+            AddRoleInRolesWindow()
+            ' the application settings: the install puts the files into the server's site and database folders,
+            ' which the server takes up from there
+            With RpTransfer.rpSettings.AppSettings
+                .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
+                .BasicServerFoldersDatabase = srv.DataFolder & "/database"
+                .BasicServerFoldersWebDirVal = srv.DataFolder & "/site"
+                .BasicServerFoldersDadDirVal = srv.DataFolder & "/database"
+                .Save()
+            End With
+            ' frmMain.cmdAppReplicWizard: the first page with "finish on its own", the main XDS, Start
+            Dim objWizard As _CStepsCLASS = New CStepsCreateVersion
+            Dim lstPages As List(Of String) = RunWizard(objWizard,
+                                                        Sub(w)
+                                                            w.Check1.Checked = True
+                                                            w.cmdNext.PerformClick()
+                                                        End Sub,
+                                                        Sub(w) w.cmdNext.PerformClick(),
+                                                        Sub(w) w.cmdStartDoing.PerformClick())
+            ' no error on the way; the window closed by the user at the end gives -1, as its close button does
+            Assert.Empty(mlstShown.Where(Function(m) m.StartsWith("error")))
+            Assert.Equal(-1, CInt(objWizard.RpError.Number))
+            Assert.Equal({"info", "findfile", "doing", "doing"}, lstPages)
+            ' the install logged in, and closed the version
+            Assert.True(srv.Log.Contains("POST /solve"), srv.Log & String.Join(vbLf, mlstShown))
+            Assert.Equal("5", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+            Assert.Equal("5", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("status"))
+            ' what each step left: the complete XDS and the DAD with their history, then the installed files
+            For Each strFile As String In {"xds.xml", "dad.xml", "history-xds.xml", "history-dad.xml", "db-tabs.csv"}
+                Assert.True(File.Exists(strApp & "/versions/ver01-01-01/development/" & strFile), strFile)
+            Next
+            For Each strFile As String In {"site/roles/R0000001/product/form.xml", "site/roles/R0000001/product/info.xml", "site/roles/R0000001/menus.xml",
+                                           "site/shared/other/intra-sections.xml", "site/versions/vers-actu-list.xml", "database/roles/R0000001/dad.xml", "database/roles/existing-roles.xml"}
+                Assert.True(File.Exists(srv.DataFolder & "/" & strFile), strFile)
+            Next
+            Assert.True(File.Exists(strApp & "/app-data/history-xds.xml"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InstallThatFailsAtTheEndOfTheWizardsRunShowsItsErrorAndLeavesTheVersionOpen()
+        Dim strApp As String = NewShopApp(blnConfirmClose:=True)
+        RpTransfer.rpSettings.AppSettings.Changed = False
+        Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+        AddRoleInRolesWindow()
+        ' the install's database folder left empty
+        RpTransfer.rpSettings.AppSettings.BasicServerFoldersWebRoot = Left(strApp, InStrRev(strApp, "\")) & "srv\site"
+        RpTransfer.rpSettings.AppSettings.BasicServerFoldersDatabase = ""
+        RpTransfer.rpSettings.AppSettings.Save()
+        Dim objWizard As _CStepsCLASS = New CStepsCreateVersion
+        RunWizard(objWizard,
+                  Sub(w)
+                      w.Check1.Checked = True
+                      w.cmdNext.PerformClick()
+                  End Sub,
+                  Sub(w) w.cmdNext.PerformClick(),
+                  Sub(w) w.cmdStartDoing.PerformClick())
+        Assert.Equal({"error 500"}, mlstShown.Where(Function(m) m.StartsWith("error")).Select(Function(m) Left(m, 9)))
+        Assert.False(RpTransfer.rpFrmLdr.Wizard.Visible)
+        ' the next run stops at each page instead of repeating the install on its own
+        Assert.False(RpTransfer.rpSettings.ConfigVer.CreationAutoFinish)
+        Assert.Equal("4", RpTransfer.rpSettings.ConfigVer.CreationStatus)
+        Assert.Equal("4", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("status"))
+    End Sub
+
+End Class
