@@ -150,7 +150,7 @@ Friend Class CdatUpdater
 
     ' The version recorded is the newest one available for the area, not lngFromVersion. It is
     ' written only after every copy has succeeded.
-    lngCurrVersion = rpUpdater.GetAvailableAreaVersionNo(strFolderType, strBeta:=strBeta)
+    lngCurrVersion = GetAvailableAreaVersionNo(strFolderType, strBeta:=strBeta)
     If Not SetFusFile(strFolderType, lngCurrVersion, strToFolder) Then Exit Function
     If strWebDir <> "" Then
       If Not rpU.CheckServerLogin(False, "", strWebDir, "", False) Then
@@ -578,10 +578,10 @@ Friend Class CdatUpdater
 
   Private Function IsPathInFolder(ByVal strFolder As String, ByVal strPath As String) As Boolean
     Try
-      ' The trailing backslash stops a sibling with a longer name from matching. For example,
-      ' "C:\data" must not accept "C:\data2\x".
+      ' The trailing separator stops a sibling with a longer name from matching. For example,
+      ' "C:\data" must not accept "C:\data2\x". Under Mono GetFullPath gives "/" separators.
       Dim strBase As String = System.IO.Path.GetFullPath(strFolder & "\")
-      If Not strBase.EndsWith("\") Then strBase = strBase & "\"
+      If Not strBase.EndsWith("\") AndAlso Not strBase.EndsWith("/") Then strBase = strBase & "\"
       ' Any path that GetFullPath rejects counts as outside, so that entry is skipped.
       Return System.IO.Path.GetFullPath(strPath).StartsWith(strBase, StringComparison.OrdinalIgnoreCase)
     Catch ex As Exception
@@ -633,10 +633,11 @@ Friend Class CdatUpdater
       ' downloaded from.
       If strSourceFolder <> "" And objJoinLevelElm.baseName = "file" Then objDefLevelElm.setAttribute("update-source", strSourceFolder)
 
-      ' An entry whose remove-in is not later than this update is dropped from the merged map.
+      ' An entry whose remove-in is not later than this update stays in the merged map marked
+      ' remove-in, so it is not downloaded and goes on the remove list.
       If rpU.ConvAttrToLngLng(objJoinLevelElm, "remove-in") > 0 Then
         If Not (rpU.ConvAttrToLngLng(objJoinLevelElm, "remove-in") > lngUpdateNo) Then
-          objDefLevelElm = objDefaultMapElm.removeChild(objDefLevelElm)
+          objDefLevelElm.setAttribute("remove-in", rpU.GetAttribute(objJoinLevelElm, "remove-in"))
         End If
       End If
       ' An entry whose add-in is later than this update is not yet part of the map. Otherwise the
