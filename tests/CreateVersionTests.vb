@@ -72,6 +72,34 @@ Public Class CreateVersionTests
         End Try
     End Sub
 
+    ''' <summary>The application-server stand-in on a MariaDB database of its own; disposing it stops it and drops the database.</summary>
+    Private NotInheritable Class ShopServer
+        Implements IDisposable
+        Friend ReadOnly Srv As AppServerStandIn
+        Friend ReadOnly Db As String = "bld_cv" & Guid.NewGuid().ToString("N").Substring(0, 12)
+
+        Friend Sub New()
+            Srv = New AppServerStandIn(PORT)
+            Srv.Stop()
+            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & Db)
+            Srv.Start()
+        End Sub
+
+        ''' <summary>The tables of its database.</summary>
+        Friend Function Tables() As String
+            Dim objInfo As New Diagnostics.ProcessStartInfo("mysql", "-N -e ""SHOW TABLES"" " & Db) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(objInfo)
+                Tables = objMysql.StandardOutput.ReadToEnd()
+                objMysql.WaitForExit()
+            End Using
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Srv.Dispose()
+            Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & Db & """").WaitForExit()
+        End Sub
+    End Class
+
     ''' <summary>
     ''' Starts a wizard as frmMain does and acts on its pages, one action per page shown, with the message boxes
     ''' answered; with no action left it closes the window as a user would. Gives the kinds of the pages acted on.
@@ -237,7 +265,8 @@ Public Class CreateVersionTests
 
     <Fact>
     Public Sub InstallStepLogsInCopiesIntoTheServersFoldersAndLeavesTheVersionOpenWhenAskedSo()
-        Using srv As New AppServerStandIn(PORT)
+        Using objServer As New ShopServer
+            Dim srv As AppServerStandIn = objServer.Srv
             Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
             RpTransfer.rpSettings.AppSettings.Changed = False
             Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
@@ -334,7 +363,8 @@ Public Class CreateVersionTests
     End Sub
     <Fact>
     Public Sub WizardBuildsANewApplicationsFirstVersionFromItsXdsToItsInstallOnTheServer()
-        Using srv As New AppServerStandIn(PORT)
+        Using objServer As New ShopServer
+            Dim srv As AppServerStandIn = objServer.Srv
             Dim strApp As String = NewShopApp(strAddress:=srv.Address)
             ' the new application speaks the template's language
             Assert.Equal("cs", RpTransfer.rpSettings.AppSettings.BasicCustomerDefaultLang)
@@ -376,6 +406,8 @@ Public Class CreateVersionTests
                 Assert.True(File.Exists(srv.DataFolder & "/" & strFile), strFile)
             Next
             Assert.True(File.Exists(strApp & "/app-data/history-xds.xml"))
+            ' the server made the tables of the installed DAD
+            Assert.Contains("prdc", objServer.Tables())
         End Using
     End Sub
 
