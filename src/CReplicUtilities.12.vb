@@ -200,7 +200,7 @@ L0:
         '## Below a directories are iterated, but other types of FileSystemInfo objects can be iterated as well
         Try
             For Each dirinfo In My.Computer.FileSystem.GetDirectories(strFolder)
-                strFolderName = SubstrAfterLast(dirinfo, "\")
+                strFolderName = System.IO.Path.GetFileName(dirinfo)
                 'redim the array and assign the folder name
                 AddStringToArray(strSubfolderList, strFolderName, False, True, False)
             Next dirinfo
@@ -227,7 +227,7 @@ L0:
         AddStringToArray(strFileList, strFolder, False, False, False)
         Try
             For Each strFolderName In My.Computer.FileSystem.GetFiles(strFolder, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, files)
-                filename = SubstrAfterLast(strFolderName, "\")
+                filename = System.IO.Path.GetFileName(strFolderName)
                 'for OS buried SYSTEM (hidden) files skip
                 Select Case LCase(filename)
                     ' These shell files are skipped; LCase makes the match case-insensitive.

@@ -765,11 +765,11 @@ MarkDeleted:
             Exit Sub
         End If
 
-        If RefreshRetisterListData() = False Then
+        If SaveDoc(objReqDoc) = False Then
             Exit Sub
         End If
 
-        If SaveDoc(objReqDoc) = False Then
+        If RefreshRetisterListData() = False Then
             Exit Sub
         End If
 

@@ -35,6 +35,7 @@ Public Class AppServerTests
         Next
         mobjSeen.Clear()
         RpTransfer.rpFrmLdr.FxnClientLoaded = False
+        If mstrDb <> "" Then Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
     End Sub
 
     ''' <summary>A new application whose server is the stand-in, its web root and database the stand-in's folders.</summary>
@@ -59,6 +60,85 @@ Public Class AppServerTests
     ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
     Private Shared Sub Click(ByVal ctl As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ' the MariaDB database of the test's stand-in, dropped after the test
+    Private mstrDb As String = ""
+
+    ''' <summary>The stand-in on a MariaDB database of its own, with a DAD where an install puts a role's DAD.</summary>
+    Private Function StandInWithDatabase(Optional ByVal objDad As Xml.Linq.XElement = Nothing) As AppServerStandIn
+        StandInWithDatabase = New AppServerStandIn(PORT)
+        StandInWithDatabase.Stop()
+        mstrDb = "srv_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
+        File.WriteAllText(StandInWithDatabase.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
+        If objDad IsNot Nothing Then
+            Directory.CreateDirectory(StandInWithDatabase.DataFolder & "/database/roles/R0000001")
+            objDad.Save(StandInWithDatabase.DataFolder & "/database/roles/R0000001/dad.xml")
+        End If
+        StandInWithDatabase.Start()
+    End Function
+
+    ''' <summary>The DAD of the action register as an application's DAD step writes it (the fields the register reads and writes).</summary>
+    Private Shared Function RegisterDad() As Xml.Linq.XElement
+        Dim objDoc As Xml.Linq.XElement = <document name="x_action_register" short="xactrgs"/>
+        Dim objMain As Xml.Linq.XElement = <array id="2000" table="xactrgs" key-prev="0" basic="True" select="True">
+                                               <field name="pdk" xds-id="0" join="0" xjoin="200" d-type="num-key"/>
+                                           </array>
+        Dim intId As Integer = 200
+        For Each strField As String In {"head_name:/head/name", "head_lbl:/head/label", "head_file:/head/file", "head_dscr:/head/description", "head_cmmn:/head/comment",
+                                        "head_grp:/head/group", "sttn_trnfld:/settings/transform_folder", "mtch_envtbl:/matching/envir_table:bool", "mtch_envfrm:/matching/envir_form:bool",
+                                        "mtch_envadd:/matching/envir_addon:bool", "mtch_envsrv:/matching/envir_server:bool", "mtch_oncmx:/matching/on_brimeria:bool",
+                                        "sttn_updcon:/settings/upon_doc_only:bool", "sttn_upsgon:/settings/upon_segm_only:bool", "sttn_vldfrm:/settings/valid_from:date",
+                                        "sttn_vldt:/settings/valid_to:date", "xc_del:/x_common/deleted:bool", "xc_arch:/x_common/archived:bool"}
+            Dim astr() As String = strField.Split(":"c)
+            intId += 1
+            objMain.Add(<field name=<%= astr(0) %> xds-id=<%= intId %> join="0" xjoin="0" d-type=<%= If(astr.Length > 2, astr(2), "varc(800)") %> x-source=<%= astr(1) %>/>)
+        Next
+        objDoc.Add(objMain)
+        For Each strList As String In {"2001:xactrgs_mtch_dctp:mtch_dctp:/matching/doc_type:varc(100)", "2002:xactrgs_mtch_usrid:mtch_usrid:/matching/user_id:numb(10,0)",
+                                       "2003:xactrgs_mtch_rlid:mtch_rlid:/matching/role_id:numb(10,0)", "2004:xactrgs_head_prmt:name:/head/parameter/name:varc(100)"}
+            Dim astr() As String = strList.Split(":"c)
+            Dim strRows As String = If(astr(0) = "2004", "/head/parameter", astr(3))
+            intId += 1
+            Dim objArray As Xml.Linq.XElement = <array id=<%= astr(0) %> table=<%= astr(1) %> key-prev="2000" basic="True" select="True">
+                                                    <field name="psk" xds-id="0" join="0" xjoin=<%= intId %> d-type="num-key" x-source=<%= strRows %>/>
+                                                    <field name="tdk" xds-id="0" join="2000" xjoin=<%= intId %> d-type="num-key"/>
+                                                    <field name="tak" xds-id="0" join="2000" xjoin=<%= intId %> d-type="num-key"/>
+                                                    <field name=<%= astr(2) %> xds-id=<%= intId + 100 %> join="0" xjoin="0" d-type=<%= astr(4) %> x-source=<%= astr(3) %>/>
+                                                </array>
+            If astr(0) = "2004" Then
+                objArray.Add(<field name="lbl" xds-id="331" join="0" xjoin="0" d-type="varc(250)" x-source="/head/parameter/label"/>,
+                             <field name="type" xds-id="332" join="0" xjoin="0" d-type="varc(20)" x-source="/head/parameter/type"/>,
+                             <field name="rqrd" xds-id="333" join="0" xjoin="0" d-type="bool" x-source="/head/parameter/required"/>)
+            End If
+            objDoc.Add(objArray)
+        Next
+        Return <DAD the-biggest-id="2004"><DocumentGroup name="system"><%= objDoc %></DocumentGroup></DAD>
+    End Function
+
+    ''' <summary>
+    ''' Opens a modal window of type T with objOpen, runs objAct in it and closes it with objClose
+    ''' (else Close); an exception in objAct is raised once the window has closed.
+    ''' </summary>
+    Private Shared Sub InWindow(Of T As Form)(ByVal objOpen As Action, ByVal objAct As Action(Of T), Optional ByVal objClose As Action(Of T) = Nothing)
+        Dim exAct As Exception = Nothing
+        WhenShown(Sub()
+                      Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                      Try
+                          objAct(frm)
+                      Catch ex As Exception
+                          exAct = ex
+                      Finally
+                          If frm Is Nothing Then
+                          ElseIf objClose Is Nothing Then
+                              frm.Close()
+                          Else
+                              objClose(frm)
+                          End If
+                      End Try
+                  End Sub)
+        objOpen()
+        If exAct IsNot Nothing Then Throw New InvalidOperationException("In " & GetType(T).Name & ": " & exAct.Message, exAct)
     End Sub
 
     ''' <summary>Opens a new server client window as frmMain's button does; it logs in on loading.</summary>
@@ -97,7 +177,9 @@ Public Class AppServerTests
                 mobjSeen.Add(frm)
                 If frm.GetType().Name = "MessageBoxForm" Then
                     Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                    lstButtons.First(Function(b) b.Text.Replace("&", "") = Buttons.First(Function(n) lstButtons.Any(Function(c) c.Text.Replace("&", "") = n))).PerformClick()
+                    Dim strPick As String = Buttons.Concat({"OK"}).FirstOrDefault(Function(n) lstButtons.Any(Function(c) c.Text.Replace("&", "") = n))
+                    Dim btn As Button = If(lstButtons.FirstOrDefault(Function(c) c.Text.Replace("&", "") = strPick), lstButtons.First())
+                    btn.PerformClick()
                     Exit Sub
                 ElseIf frm.GetType() Is GetType(Form) AndAlso mobjInputs.Count > 0 Then
                     AllControls(frm).OfType(Of TextBox)().First().Text = mobjInputs.Dequeue()
@@ -153,19 +235,15 @@ Public Class AppServerTests
             OpenApp(srv)
             Dim frm As frmFxnClient = OpenClient()
             Dim strResponse As String = ""
-            WhenShown(Sub()
-                          Dim frmReq As frmRequestResponse = RpTransfer.rpFrmLdr.RequestResponse
-                          Try
-                              frmReq.txtRequest.Text = "<request><get-user/><get-versions/></request>"
-                              Click(frmReq.cmdSentRequest)
-                              strResponse = frmReq.txtResponse.Text
-                          Finally
-                              ' closing asks whether to keep the changed request: no
-                              WhenShown(Sub() Application.OpenForms.OfType(Of Form)().Last(Function(f) f.Visible).Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick())
-                              frmReq.Close()
-                          End Try
-                      End Sub)
-            Click(frm.cmdReqRespWind)
+            ' closing asks whether to keep the changed request: no
+            Using New Answerer With {.Buttons = {"No"}}
+                InWindow(Of frmRequestResponse)(Sub() Click(frm.cmdReqRespWind),
+                                                Sub(frmReq)
+                                                    frmReq.txtRequest.Text = "<request><get-user/><get-versions/></request>"
+                                                    Click(frmReq.cmdSentRequest)
+                                                    strResponse = frmReq.txtResponse.Text
+                                                End Sub)
+            End Using
             RpTransfer.rpFrmLdr.RequestResponseLoaded = False
             Assert.Matches("^<response><user-details type=""ok"" id=""1"" userid=""admin"" name=""Administrator"" .*/><get-versions master=""816081"" build=""1"" /></response>$", strResponse)
             Click(frm.cmdClose)
@@ -198,17 +276,12 @@ Public Class AppServerTests
             OpenApp(srv)
             Dim frm As frmFxnClient = OpenClient()
             Using New Answerer("promo_price")
-                WhenShown(Sub()
-                              Dim dlg As dlgVirtualXitems = Application.OpenForms.OfType(Of dlgVirtualXitems)().Single()
-                              Try
-                                  Click(dlg.cmdAdd)
-                                  dlg.txtValue.Text = "0.9"
-                                  Click(dlg.cmdUpload)
-                              Finally
-                                  dlg.Close()
-                              End Try
-                          End Sub)
-                Click(frm.cmdXVirtItems)
+                InWindow(Of dlgVirtualXitems)(Sub() Click(frm.cmdXVirtItems),
+                                              Sub(dlg)
+                                                  Click(dlg.cmdAdd)
+                                                  dlg.txtValue.Text = "0.9"
+                                                  Click(dlg.cmdUpload)
+                                              End Sub)
             End Using
             Dim objDoc As New Xml.XmlDocument
             objDoc.Load(srv.DataFolder & "/site/brimeria-custom/virtual-x-items.xml")
@@ -223,16 +296,11 @@ Public Class AppServerTests
             OpenApp(srv)
             Dim frm As frmFxnClient = OpenClient()
             Using New Answerer("shop_currency")
-                WhenShown(Sub()
-                              Dim dlg As dlgLsvRegister = Application.OpenForms.OfType(Of dlgLsvRegister)().Single()
-                              Try
-                                  Click(dlg.cmdAdd)
-                                  Click(dlg.cmdUpload)
-                              Finally
-                                  dlg.Close()
-                              End Try
-                          End Sub)
-                Click(frm.cmdLsvRegister)
+                InWindow(Of dlgLsvRegister)(Sub() Click(frm.cmdLsvRegister),
+                                            Sub(dlg)
+                                                Click(dlg.cmdAdd)
+                                                Click(dlg.cmdUpload)
+                                            End Sub)
             End Using
             Assert.Contains(":value name=""shop_currency""", File.ReadAllText(srv.DataFolder & "/site/brimeria-custom/lsv-register.xml"))
             Assert.False(RpTransfer.rpSettings.AppSettings.LsvRegsChanged)
@@ -252,22 +320,17 @@ Public Class AppServerTests
             Dim strUploaded As String = ""
             Dim frm As frmFxnClient = OpenClient()
             Using New Answerer
-                WhenShown(Sub()
-                              Dim frmFiles As frmSiteFile = Application.OpenForms.OfType(Of frmSiteFile)().Single()
-                              Try
-                                  frmFiles.txtFileRef.Text = "/shared/other/languages.xml"
-                                  Click(frmFiles.cmdAddToList)
-                                  frmFiles.chlFIleList.SetItemChecked(0, True)
-                                  Click(frmFiles.cmdUpload)
-                                  strUploaded = File.ReadAllText(strOnServer)
-                                  File.WriteAllText(strOnServer, "<languages><language code='en'/></languages>")
-                                  frmFiles.chlFIleList.SetItemChecked(0, True)
-                                  Click(frmFiles.cmdDownload)
-                              Finally
-                                  frmFiles.Close()
-                              End Try
-                          End Sub)
-                Click(frm.cmdSiteFiles)
+                InWindow(Of frmSiteFile)(Sub() Click(frm.cmdSiteFiles),
+                                         Sub(frmFiles)
+                                             frmFiles.txtFileRef.Text = "/shared/other/languages.xml"
+                                             Click(frmFiles.cmdAddToList)
+                                             frmFiles.chlFIleList.SetItemChecked(0, True)
+                                             Click(frmFiles.cmdUpload)
+                                             strUploaded = File.ReadAllText(strOnServer)
+                                             File.WriteAllText(strOnServer, "<languages><language code='en'/></languages>")
+                                             frmFiles.chlFIleList.SetItemChecked(0, True)
+                                             Click(frmFiles.cmdDownload)
+                                         End Sub)
             End Using
             Assert.Equal("<languages><language code='cs'/></languages>", strUploaded)
             Assert.Contains("code=""en""", File.ReadAllText(strLocal))
@@ -291,15 +354,7 @@ Public Class AppServerTests
             Assert.True(objTemps.Save("", "", "", 0, "", False))
             Dim frm As frmFxnClient = OpenClient()
             Using New Answerer
-                WhenShown(Sub()
-                              Dim frmTemps As frmCustomColTemps = Application.OpenForms.OfType(Of frmCustomColTemps)().Single()
-                              Try
-                                  Click(frmTemps.cmdServerUpdate)
-                              Finally
-                                  Click(frmTemps.cmdClose)
-                              End Try
-                          End Sub)
-                Click(frm.cmdCustomColTemps)
+                InWindow(Of frmCustomColTemps)(Sub() Click(frm.cmdCustomColTemps), Sub(frmTemps) Click(frmTemps.cmdServerUpdate), Sub(frmTemps) Click(frmTemps.cmdClose))
             End Using
             Dim objDoc As New Xml.XmlDocument
             objDoc.Load(strBody)
@@ -322,16 +377,12 @@ Public Class AppServerTests
             Directory.CreateDirectory(srv.DataFolder & "/site/work")
             File.WriteAllText(srv.DataFolder & "/site/work/prices.xml", "<prices><price item='tea'/></prices>")
             Dim frm As frmFxnClient = OpenClient()
-            WhenShown(Sub()
-                          Dim frmTest As frmActionTest = RpTransfer.rpFrmLdr.ActionTest
-                          Try
-                              frmTest.lstActSteps.SelectedIndex = 0
-                              Click(frmTest.cmdDoNext)
-                          Finally
-                              Click(frmTest.cmdClose)
-                          End Try
-                      End Sub)
-            Click(frm.cmdTranfProcTests)
+            InWindow(Of frmActionTest)(Sub() Click(frm.cmdTranfProcTests),
+                                       Sub(frmTest)
+                                           frmTest.lstActSteps.SelectedIndex = 0
+                                           Click(frmTest.cmdDoNext)
+                                       End Sub,
+                                       Sub(frmTest) Click(frmTest.cmdClose))
             RpTransfer.rpFrmLdr.ActionTestLoaded = False
             ' the server's answer is the step's output: the settings saved, then read back
             Assert.Equal("<response><save-settings tb-id=""prices"" user=""1"" type=""ok"" /><table-file><table><price item=""tea"" /></table></table-file></response>",
@@ -386,6 +437,38 @@ Public Class AppServerTests
             Finally
                 MySettings.Default.Reload()
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TransformsRegisterRegistersAFolderAndSendsItsFilesToTheServer()
+        Using srv As AppServerStandIn = StandInWithDatabase(RegisterDad())
+            Dim strApp As String = OpenApp(srv) & "/app"
+            Dim strFolder As String = strApp & "/actions/transforms/price-list"
+            Directory.CreateDirectory(strApp & "/actions/independent")
+            Directory.CreateDirectory(strFolder)
+            File.WriteAllText(strFolder & "/transf-setts.xml", "<transform label='Price list' notes='prices for the shop'/>")
+            File.WriteAllText(strFolder & "/step.xsl", "<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'/>")
+            Dim frm As frmFxnClient = OpenClient()
+            Assert.True(frm.Client.SendDadUpdate(True), frm.Client.sError)   ' the register's tables, as the DAD update makes them
+            Dim lstRegistered As New List(Of String)
+            Using New Answerer
+                InWindow(Of frmTransformsRegister)(Sub() Click(frm.cmdTranfProcRegister),
+                                                   Sub(frmReg)
+                                                       frmReg.lstNotRegistered.SelectedIndex = 0
+                                                       Click(frmReg.cmdAdd)
+                                                       lstRegistered.AddRange(frmReg.lstRegistered.Items.Cast(Of String)())
+                                                       frmReg.lstRegistered.SelectedIndex = 0
+                                                       Click(frmReg.cmdToServer)
+                                                   End Sub,
+                                                   Sub(frmReg) Click(frmReg.cmdClose))
+            End Using
+            RpTransfer.rpFrmLdr.TransformsRegisterLoaded = False
+            ' the new registration is listed at once, and its files are on the server
+            Assert.Matches("^price-list \(\d+\)$", lstRegistered.Single())
+            Assert.True(File.Exists(srv.DataFolder & "/site/sh-transforms/price-list/step.xsl"))
+            Assert.Contains("runTransformProcedure", File.ReadAllText(srv.DataFolder & "/site/sh-independent/price_list.actions"))
+            Click(frm.cmdClose)
         End Using
     End Sub
 
@@ -459,6 +542,19 @@ Public Class AppServerTests
             Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "7", True).selectSingleNode("get-settings/@type").text)
             Assert.True(objClient.SaveSetting_Renamed("corporate-table", "12", Nothing, False, "", True))
             Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "", True).selectSingleNode("get-settings/@type").text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ActionRunsItsSelectWithTheParamsAndAnswersItsRows()
+        Using srv As AppServerStandIn = StandInWithDatabase()
+            File.WriteAllText(srv.DataFolder & "/actions/price-of.sql", "SELECT @item AS item, 3.5 AS price")
+            Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address}
+            Assert.True(objClient.LoginToServer(True))
+            Dim objTable As MSXML2.IXMLDOMElement = objClient.GetSoapPortDataNode("price-of", "table", {"item:tea"}, "", True)
+            Assert.Equal("item,price", objTable.getAttribute("output-names"))
+            Assert.Equal("tea", objTable.selectSingleNode("*/*[local-name()='row']/@item").text)
+            Assert.True(objClient.CallSoapAction("price-of", "table", "", True))
         End Using
     End Sub
 
