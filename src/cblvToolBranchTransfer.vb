@@ -613,10 +613,10 @@ Friend Class CblvToolBranchTransfer
                 ' to-file has no target login, so the template comes from the source server.
                 If mstrTransfType = "to-file" Then
                     'Template is loaded from the source master
-                    If mobjAsNewXslDom.load(mobjSrcClient.FxnServerAddress & "/roles/r0000001/x_item_shared/as-new.xsl") = False Then Err.Raise(0)
+                    If mobjAsNewXslDom.load(mobjSrcClient.FxnServerAddress & "/roles/r0000001/x_item_shared/as-new.xml") = False Then Err.Raise(0)
                 Else
                     'Everything is local
-                    If mobjAsNewXslDom.load(ftTransfer.fTools.data.Settings.ActualServerAddress & "/roles/r0000001/x_item_shared/as-new.xsl") = False Then Err.Raise(0)
+                    If mobjAsNewXslDom.load(ftTransfer.fTools.data.Settings.ActualServerAddress & "/roles/r0000001/x_item_shared/as-new.xml") = False Then Err.Raise(0)
                 End If
             Catch ex As Exception
                 MakeError(ftLang("CblvToolBranchTransfer", 2, 9, 1, False), "PrepareTransfer", 601)
@@ -1199,7 +1199,7 @@ Friend Class CblvToolBranchTransfer
 
         AddXItemSave = False
         Try
-            ' The source item document passes through as-new.xsl to become the save document. A
+            ' The source item document passes through as-new.xml to become the save document. A
             ' failure or empty result stops the item.
             objXiDocSaveElm = Uts.ApplyTemplate(objXiDocElm, "", "", False, "", "", 0, "", False, mobjAsNewXslDom).documentElement
             If objXiDocSaveElm Is Nothing Then Err.Raise(0)

@@ -250,7 +250,8 @@ Public Class CreateVersionTests
         Next
         Dim objMatch As New MSXML2.DOMDocument60
         Assert.True(objMatch.load(strRole & "/match-docs.xml"))
-        Assert.Equal(3, objMatch.selectNodes("/role-match/role-doc-list/document[@by-version='01-01-01' and @ed-code>0]").length)
+        ' product, users and the system documents x_mail_profile, x_item_shared and x_action_register (the tools read the last two)
+        Assert.Equal(5, objMatch.selectNodes("/role-match/role-doc-list/document[@by-version='01-01-01' and @ed-code>0]").length)
         ' every labelled segment has its own text variable: areas carry ids as elements do
         Dim objLang As New MSXML2.DOMDocument60
         Assert.True(objLang.load(strRole & "/users/hr-lang.xml"))

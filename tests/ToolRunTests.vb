@@ -4,10 +4,10 @@ Imports System.Reflection
 ''' <summary>
 ''' The tools of the tools window (frmTools), each run from the window as a user runs it to its real
 ''' result against the application-server stand-in (stubs/AppServer) that the test starts, and the
-''' rules of the tools that the runs rest on. The stand-in holds a version of an application built
-''' by the create-version wizard and laid out as its install puts it (tests/tool-site: the role
-''' files in site/, the DAD in database/; documents customer and invoice, the system documents
-''' x_item_shared and x_action_register), on a MariaDB database of its own.
+''' rules of the tools that the runs rest on. The stand-in holds a version of an application as
+''' the create-version wizard installs it (tests/tool-site: the files the tools read, copied from
+''' the site/ and database/ folders its install filled for the XDS of customer and invoice, with
+''' the system documents x_item_shared and x_action_register), on a MariaDB database of its own.
 ''' </summary>
 Public Class ToolRunTests
     Implements IDisposable
@@ -529,7 +529,7 @@ Public Class ToolRunTests
             objBench.SetInput("do-intranet", "true")
             objBench.RunCommand("branch-transfer")
             Dim objList As New MSXML2.DOMDocument60
-            Assert.True(objList.load(strFolder & "/file-list.xml"))
+            Assert.True(objList.load(strFolder & "/file-list.xml"), String.Join(vbLf, objBench.Texts))
             Assert.Equal({"tf-10.xml:10:", "tf-11.xml:11:10"}, objList.selectNodes("/file-list/file").Cast(Of MSXML2.IXMLDOMElement)().Select(Function(f) f.getAttribute("name") & ":" & f.getAttribute("id") & ":" & f.getAttribute("parent-id")).ToArray())
             Assert.Empty(objBench.Rows("SELECT pdk as 'pdk' FROM dbo.xishd-!-"))
 
