@@ -166,8 +166,8 @@ Public Class CmpAreaTests
         Dim objXds As New CdatXDS
         Assert.True(objXds.Load("complete"))
         Assert.Equal(3, objXds.DOM.selectNodes("//DocumentDef[name='users']/content/area[@source='own::' and @xsource-way='none' and @short and @icon]").length)
-        ' the analysis window's counts for the version
-        Assert.Contains(RpTransfer.rpLang("CblvCmpAnalyse", 1, 1, 2) & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 1) & "3" & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 2) & "3" & vbCrLf, New CblvCmpAnalyse().CountCompleteSegments(False, "users"))
+        ' the analysis window's counts for the version: the three areas and x_common's addition area
+        Assert.Contains(RpTransfer.rpLang("CblvCmpAnalyse", 1, 1, 2) & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 1) & "4" & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 2) & "4" & vbCrLf, New CblvCmpAnalyse().CountCompleteSegments(False, "users"))
     End Sub
 
 End Class

@@ -231,9 +231,9 @@ Public Class ToolRunTests
         Using objBench As New ToolsBench
             Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
             Directory.CreateDirectory(strIn)
-            ' the id line names the fields (xds-ids of the invoice's structure), the next line heads them
+            ' the id line names the fields (xds-ids of the invoice's structure), the next line heads them; a blank line gives no document
             Dim strIds As String = CsvIds(objBench, "invoice", "/general/number", "/general/qty", "/general/price")
-            File.WriteAllText(strIn & "/a.csv", strIds & vbCrLf & "Number;Qty;Price" & vbCrLf & "F-1;3;2,50" & vbCrLf & "F-2;1;10" & vbCrLf)
+            File.WriteAllText(strIn & "/a.csv", strIds & vbCrLf & "Number;Qty;Price" & vbCrLf & "F-1;3;2,50" & vbCrLf & vbCrLf & "F-2;1;10" & vbCrLf & vbCrLf)
             objBench.PickTool("csv-import")
             objBench.SetInput("doc-name", "invoice")
             objBench.SetInput("input-folder", strIn)
