@@ -472,8 +472,8 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
             Exit Function
         End If
 
-        If objAddRes.selectNodes("response/save-result[@type='error']").length > 0 Then
-            MsgBox("Save error:  " & objAddRes.selectSingleNode("response/save-result[@type='error']").xml)
+        If objAddRes.selectNodes("/response/save-result[@type='error']").length > 0 Then
+            MsgBox("Save error:  " & objAddRes.selectSingleNode("/response/save-result[@type='error']").xml)
             Exit Function
         End If
 
@@ -517,7 +517,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
                 GoTo L0
             End If
             lngSec = rpU.RandomLng(90000, 140000)
-            ObvetroLog(CStr(lNextWt + 1) & ". wait " & CStr(CLng(lngSec / 60)) & "s")
+            ObvetroLog(CStr(lNextWt + 1) & ". wait " & CStr(CLng(lngSec / 1000)) & "s")
             rpU.WaitFor(lngSec)
         Next
         blRes = True
@@ -599,6 +599,8 @@ L0:
         If sCL <> "" Then
             sCL = "<request><save-document>" & sCL & "</save-document></request>"
             objRes = New DOMDocument60
+            objRes.loadXML(sCL)
+            If mobjClientHPr.GetXMLFromServer(objRes.documentElement, "", True, True) Is Nothing Then Exit Function
         End If
 
         ObvetroUpdateInvc = True

@@ -720,6 +720,7 @@ MarkDeleted:
             " </function></action>")
 
         ' A non-empty result is an error text; ErrorHandler shows it.
+        rpU.MakeFolderWay(IndependFolder, False, False)
         strString = rpU.SaveDOM40(objXActDoc, IndependFolder & "\" & strActName & "." & mstrSufix)
 
         If strString <> "" Then

@@ -15,7 +15,7 @@ Public Class AppServerDataTests
     ''' <summary>A role DAD as the DAD step writes it (the attributes the server reads).</summary>
     Private Shared Function Dad() As System.Xml.Linq.XElement
         Return _
-        <DAD the-biggest-id="1054">
+        <DAD the-biggest-id="1072">
             <DocumentGroup name="system">
                 <document name="x_settings" short="xstt">
                     <array id="1000" table="xstt" key-prev="0" basic="True" select="True">
@@ -44,6 +44,8 @@ Public Class AppServerDataTests
                         <field name="pdk" xds-id="0" join="0" xjoin="40" d-type="num-key"/>
                         <field name="jmatp_name" xds-id="41" join="0" xjoin="0" d-type="varc(100)" x-source="/jmeno_a_typ/name"/>
                         <field name="xc_del" xds-id="42" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
+                        <field name="jmatp_tpknt" xds-id="103" join="0" xjoin="0" d-type="varc(20)" x-source="/jmeno_a_typ/typ"/>
+                        <field name="xc_srckey" xds-id="104" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
                     </array>
                 </document>
                 <document name="faktura" short="fktr">
@@ -56,6 +58,7 @@ Public Class AppServerDataTests
                         <field name="xc_del" xds-id="56" join="0" xjoin="0" d-type="bool" default="false" x-source="/x_common/deleted"/>
                         <field name="xc_chdt" xds-id="57" join="0" xjoin="0" d-type="date" x-source="/x_common/changed_date"/>
                         <field name="xc_chtm" xds-id="58" join="0" xjoin="0" d-type="time" x-source="/x_common/changed_time"/>
+                        <field name="xc_srckey" xds-id="105" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
                     </array>
                     <array id="1021" table="kntk" key-prev="1020" basic="False" select="True" join-key="fdk1">
                         <field name="pdk" xds-id="0" join="0" xjoin="52" d-type="num-key"/>
@@ -87,6 +90,37 @@ Public Class AppServerDataTests
                         <field name="pdk" xds-id="0" join="0" xjoin="80" d-type="num-key"/>
                         <field name="nzv" xds-id="81" join="0" xjoin="0" d-type="varc(100)" x-source="/nazev"/>
                         <field name="xc_srckey" xds-id="82" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                        <field name="fdk1" xds-id="0" join="1041" xjoin="106" d-type="num-key" x-source="/odberatel"/>
+                    </array>
+                    <array id="1041" table="kntk" key-prev="1040" basic="False" select="True" join-key="fdk1">
+                        <field name="pdk" xds-id="0" join="0" xjoin="106" d-type="num-key"/>
+                        <field name="jmatp_name" xds-id="107" join="0" xjoin="0" d-type="varc(100)" x-source="/odberatel/name"/>
+                    </array>
+                </document>
+                <document name="ukol" short="ukol">
+                    <array id="1060" table="ukol" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="110" d-type="num-key"/>
+                        <field name="nzv" xds-id="111" join="0" xjoin="0" d-type="varc(100)" x-source="/nazev"/>
+                        <field name="fdk1" xds-id="0" join="1061" xjoin="112" d-type="num-key" x-source="/projekt"/>
+                        <field name="xc_srckey" xds-id="113" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                    </array>
+                    <array id="1061" table="prjk" key-prev="1060" basic="False" select="True" join-key="fdk1">
+                        <field name="pdk" xds-id="0" join="0" xjoin="112" d-type="num-key"/>
+                    </array>
+                </document>
+                <document name="vyuctovani_prace" short="vctprc">
+                    <array id="1070" table="vctprc" key-prev="0" basic="True" select="True">
+                        <field name="pdk" xds-id="0" join="0" xjoin="120" d-type="num-key"/>
+                        <field name="hdn" xds-id="121" join="0" xjoin="0" d-type="numb(6,2)" x-source="/hodiny"/>
+                        <field name="fdk1" xds-id="0" join="1071" xjoin="122" d-type="num-key" x-source="/ukol"/>
+                        <field name="fdk2" xds-id="0" join="1072" xjoin="123" d-type="num-key" x-source="/pracovnik"/>
+                        <field name="xc_srckey" xds-id="124" join="0" xjoin="0" d-type="num-key" x-source="/x_common/source_key"/>
+                    </array>
+                    <array id="1071" table="ukol" key-prev="1070" basic="False" select="True" join-key="fdk1">
+                        <field name="pdk" xds-id="0" join="0" xjoin="122" d-type="num-key"/>
+                    </array>
+                    <array id="1072" table="prcv" key-prev="1070" basic="False" select="True" join-key="fdk2">
+                        <field name="pdk" xds-id="0" join="0" xjoin="123" d-type="num-key"/>
                     </array>
                 </document>
                 <document name="financni_zaznam" short="fnnzzn">
@@ -132,8 +166,8 @@ Public Class AppServerDataTests
         Friend ReadOnly Srv As AppServerStandIn
         Private ReadOnly mstrDb As String = "dat_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
 
-        Friend Sub New(Optional ByVal objDad As System.Xml.Linq.XElement = Nothing)
-            Srv = New AppServerStandIn(PORT)
+        Friend Sub New(Optional ByVal objDad As System.Xml.Linq.XElement = Nothing, Optional ByVal intPort As Integer = PORT)
+            Srv = New AppServerStandIn(intPort)
             Srv.Stop()
             File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
             DadFile(If(objDad, Dad()))
@@ -239,7 +273,7 @@ Public Class AppServerDataTests
             Dim lstCols As List(Of String) = frm.Client.GetFxnSqlQryResultNdLst("SELECT TABLE_NAME as 'table', COLUMN_NAME as 'column' FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE()", "dad", True) _
                 .Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) CStr(r.getAttribute("table")) & "." & CStr(r.getAttribute("column"))).ToList()
             ' each basic array a table, each field a column; the foreign arrays only read other tables
-            Assert.Equal({"fktr", "fktr_pol", "fktr_pol_pozn", "fnnzzn", "fnnzzn_xc_add", "kntk", "prcv", "prjk", "xstt"}, lstCols.Select(Function(s) s.Split("."c)(0)).Distinct().OrderBy(Function(s) s).ToArray())
+            Assert.Equal({"fktr", "fktr_pol", "fktr_pol_pozn", "fnnzzn", "fnnzzn_xc_add", "kntk", "prcv", "prjk", "ukol", "vctprc", "xstt"}, lstCols.Select(Function(s) s.Split("."c)(0)).Distinct().OrderBy(Function(s) s).ToArray())
             Assert.Equal(Dad().Descendants("array").Where(Function(a) a.@basic = "True").Sum(Function(a) a.Elements("field").Count()), lstCols.Count)
             Assert.Contains("fktr_pol_pozn.tak", lstCols)
         End Using
@@ -308,39 +342,139 @@ Public Class AppServerDataTests
     End Sub
 
     ''' <summary>
-    ''' The client window's extra function for the one server address (My.Settings) logs in to the
-    ''' second server, then takes the oldest financial record still to process: its statistics list
-    ''' names the record's file additions, which go to the second server as attachments.
+    ''' The client window of objData's stand-in with its extra functions, which show for that server
+    ''' (My.Settings) and log in to the production server objProd; the DAD's tables made on both.
     ''' </summary>
-    <Fact>
-    Public Sub StatisticsListOfTheExtrasSendsTheRecordsFilesToTheSecondServer()
+    Private Shared Sub InExtrasWindow(ByVal objData As DataServer, ByVal objProd As DataServer, ByVal objAct As Action(Of frmFxnClient))
         Dim strOldSrv As String = MySettings.Default.FxnExtrasServerAddress
         Dim strOldLogin As String = MySettings.Default.FxnExtrasLoginAddress
-        Using objData As New DataServer, objSecond As New AppServerStandIn(PORT + 1)
-            Try
-                MySettings.Default.FxnExtrasServerAddress = objData.Srv.Address
-                MySettings.Default.FxnExtrasLoginAddress = objSecond.Address
-                Dim frm As frmFxnClient = OpenClientWindow(objData)
-                Assert.True(frm.cmdOBVETROSet.Visible)
-                Assert.True(frm.Client.SendDadUpdate(True))
-                Directory.CreateDirectory(objData.Srv.DataFolder & "/site/files/r1")
-                File.WriteAllText(objData.Srv.DataFolder & "/site/files/r1/invoice.pdf", "%PDF-1.4 record 1")
-                Dim intPrc As Integer = Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Eva</jmeno></pracovnik>")
-                Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><pracovnik fdk='" & intPrc & "'/><x_common><to_process_nd>52003</to_process_nd>" &
-                                         "<addition skey='#1'><type>file</type><reference>files/r1/invoice.pdf</reference><caption>Invoice</caption></addition>" &
-                                         "<addition skey='#2'><type>link</type><reference>http://example.test/</reference></addition></x_common></financni_zaznam>")
-                Using New MessageAnswerer
-                    Click(frm.cmdOBVETROSet)
-                End Using
-                Assert.Contains("FZ " & intRec, frm.lblObvetroLog.Text)
-                Dim astrSent() As String = Directory.GetFiles(objSecond.DataFolder & "/site/files", "*", SearchOption.AllDirectories)
-                Assert.Equal({"invoice.pdf"}, astrSent.Select(Function(s) Path.GetFileName(s)).ToArray())
-                Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(astrSent(0)))
-                CloseClientWindow(frm)
-            Finally
-                MySettings.Default.FxnExtrasServerAddress = strOldSrv
-                MySettings.Default.FxnExtrasLoginAddress = strOldLogin
-            End Try
+        Try
+            MySettings.Default.FxnExtrasServerAddress = objData.Srv.Address
+            MySettings.Default.FxnExtrasLoginAddress = objProd.Srv.Address
+            Dim frm As frmFxnClient = OpenClientWindow(objData)
+            Assert.True(frm.cmdOBVETRO.Visible And frm.cmdOBVETROSet.Visible)
+            Assert.True(frm.Client.SendDadUpdate(True), frm.Client.sError)
+            objAct(frm)
+            CloseClientWindow(frm)
+        Finally
+            MySettings.Default.FxnExtrasServerAddress = strOldSrv
+            MySettings.Default.FxnExtrasLoginAddress = strOldLogin
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The first extra function copies, type by type, the production documents above the highest
+    ''' source key of the local copies into new local documents: each keeps its production key as its
+    ''' source key and names the local copies of the documents it names. A second copy finds nothing new.
+    ''' </summary>
+    <Fact>
+    Public Sub ExtrasCopyTheProductionDocumentsNamingTheLocalCopies()
+        Using objData As New DataServer, objProd As New DataServer(, PORT + 1)
+            Dim objProdClient As CDatClient = Client(objProd)
+            Save(objProdClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa s.r.o.</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
+            Save(objProdClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Bob</name><typ>osoba</typ></jmeno_a_typ></kontakt>")
+            Save(objProdClient, "<pracovnik dkey='#p'><jmeno>Eva</jmeno></pracovnik>")
+            Save(objProdClient, "<projekt dkey='#j'><nazev>Web</nazev><odberatel fdk='1'/></projekt>")
+            Save(objProdClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>2026001</cislo_faktury><odberatel fdk='1'/></hlavicka>" &
+                                "<polozky><polozka skey='#1'><text>Práce</text><cena>1200.50</cena></polozka></polozky></faktura>")
+            Save(objProdClient, "<financni_zaznam dkey='#r'><pracovnik fdk='1'/><projekt fdk='1'/></financni_zaznam>")
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    ' local documents of its own: the copies get other keys
+                    Save(frm.Client, "<kontakt dkey='#k'><jmeno_a_typ><name>Local</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
+                    Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Local</jmeno></pracovnik>")
+                    Using objAnswers As New MessageAnswerer
+                        Click(frm.cmdOBVETRO)
+                        Assert.Equal({"Nyní se zalotujte jako admin do PROD systému...", "Proběhlo zalogování?", "OK!"}, objAnswers.Texts)
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"OBVETRO log:", "• kontakt: 1", "• kontakt: 1", "• kontakt: 0", "• pracovnik: 1", "• projekt: 1", "• ukol: 0", "• vyuctovani_prace: 0", "• faktura: 1", "• financni_zaznam: 1"}), frm.lblObvetroLog.Text)
+                    Assert.Equal({"1::Local", "2:1:Alfa s.r.o.", "3:2:Bob"}, frm.Client.GetFxnSqlQryResultNdLst("SELECT pdk as 'pdk', xc_srckey as 'key', jmatp_name as 'name' FROM kntk ORDER BY pdk", "kntk", True) _
+                                 .Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) r.getAttribute("pdk") & ":" & r.getAttribute("key") & ":" & r.getAttribute("name")).ToArray())
+                    Dim objFkt As MSXML2.IXMLDOMElement = frm.Client.GetSingleDocumentElm("faktura", 1, True)
+                    Assert.Equal("1", objFkt.selectSingleNode("x_common/source_key").text)
+                    Assert.Equal("2", objFkt.selectSingleNode("hlavicka/odberatel/@fdk").text)
+                    Assert.Equal("Alfa s.r.o.", objFkt.selectSingleNode("hlavicka/odberatel/name").text)
+                    Assert.Equal("Práce:1200.50", objFkt.selectSingleNode("polozky/polozka/text").text & ":" & objFkt.selectSingleNode("polozky/polozka/cena").text)
+                    Assert.Equal("2", frm.Client.GetSingleDocumentElm("projekt", 1, True).selectSingleNode("odberatel/@fdk").text)
+                    Dim objRec As MSXML2.IXMLDOMElement = frm.Client.GetSingleDocumentElm("financni_zaznam", 1, True)
+                    Assert.Equal("2:1", objRec.selectSingleNode("pracovnik/@fdk").text & ":" & objRec.selectSingleNode("projekt/@fdk").text)
+
+                    Using New MessageAnswerer
+                        Click(frm.cmdOBVETRO)
+                    End Using
+                    Assert.DoesNotContain(": 1", frm.lblObvetroLog.Text)
+                    Assert.Equal("3", frm.Client.GetFxnSqlQryResult("SELECT COUNT(*) as 'n' FROM kntk", "", True).selectSingleNode("result/row/@n").text)
+                End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>A production document that the local server refuses stops the copy with the save's error.</summary>
+    <Fact>
+    Public Sub ExtrasCopyShowsTheLocalServersSaveErrorAndStops()
+        Dim objProdDad As System.Xml.Linq.XElement = Dad()
+        objProdDad...<array>.First(Function(a) a.@table = "kntk").Elements("field").First(Function(f) f.@name = "jmatp_name").@<d-type> = "varc(200)"
+        Using objData As New DataServer, objProd As New DataServer(objProdDad, PORT + 1)
+            Save(Client(objProd), "<kontakt dkey='#k'><jmeno_a_typ><name>" & New String("x"c, 150) & "</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    Using objAnswers As New MessageAnswerer
+                        Click(frm.cmdOBVETRO)
+                        Assert.Equal(3, objAnswers.Texts.Count)
+                        Assert.StartsWith("Save error:", objAnswers.Texts(2))
+                        Assert.Contains("Data too long for column 'jmatp_name'", objAnswers.Texts(2))
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"OBVETRO log:", "• kontakt: 1"}), frm.lblObvetroLog.Text)
+                End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The other extra function, logged in to production as its back office: the local invoices paid
+    ''' within the month give their state to the production invoices of the same number; then each
+    ''' local financial record still to process goes to production as a new document naming the
+    ''' production copies of its worker and project, and its files go there as attachments that the
+    ''' document names. The record takes its production key as its source key and is processed. After
+    ''' each record the function waits 1.5 to 2.3 minutes; it ends when no record is left.
+    ''' </summary>
+    <Fact>
+    Public Sub ExtrasSendTheLocalRecordWithItsFilesAndTheInvoiceStatesToProduction()
+        Using objData As New DataServer, objProd As New DataServer(, PORT + 1)
+            Dim objProdClient As CDatClient = Client(objProd)
+            Save(objProdClient, "<pracovnik dkey='#p'><jmeno>Adam</jmeno></pracovnik>")
+            Dim intProdPrc As Integer = Save(objProdClient, "<pracovnik dkey='#p'><jmeno>Eva</jmeno></pracovnik>")
+            Save(objProdClient, "<projekt dkey='#j'><nazev>Old</nazev></projekt>")
+            Dim intProdPrj As Integer = Save(objProdClient, "<projekt dkey='#j'><nazev>Web</nazev></projekt>")
+            Dim intProdInv As Integer = Save(objProdClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>7</cislo_faktury></hlavicka><suma_a_stav><stav>n</stav></suma_a_stav></faktura>")
+            Dim intProdOther As Integer = Save(objProdClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>8</cislo_faktury></hlavicka><suma_a_stav><stav>n</stav></suma_a_stav></faktura>")
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    Directory.CreateDirectory(objData.Srv.DataFolder & "/site/files/r1")
+                    File.WriteAllText(objData.Srv.DataFolder & "/site/files/r1/invoice.pdf", "%PDF-1.4 record 1")
+                    Dim intPrc As Integer = Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Eva</jmeno><x_common><source_key>" & intProdPrc & "</source_key></x_common></pracovnik>")
+                    Dim intPrj As Integer = Save(frm.Client, "<projekt dkey='#j'><nazev>Web</nazev><x_common><source_key>" & intProdPrj & "</source_key></x_common></projekt>")
+                    Save(frm.Client, "<faktura dkey='#f'><hlavicka><cislo_faktury>7</cislo_faktury></hlavicka><suma_a_stav><stav>u</stav><datum_uhrady>2026-12-01</datum_uhrady></suma_a_stav></faktura>")
+                    Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><pracovnik fdk='" & intPrc & "'/><projekt fdk='" & intPrj & "'/><x_common><to_process_nd>52003</to_process_nd>" &
+                                                 "<addition skey='#1'><type>file</type><reference>files/r1/invoice.pdf</reference><caption>Invoice</caption></addition>" &
+                                                 "<addition skey='#2'><type>link</type><reference>http://example.test/</reference></addition></x_common></financni_zaznam>")
+                    Using objAnswers As New MessageAnswerer
+                        Click(frm.cmdOBVETROSet)
+                        Assert.Equal({"Nyní se zalotujte jako BACK-OFFICE do PROD systému...", "Proběhlo zalogování BO?", "Hotovo."}, objAnswers.Texts)
+                    End Using
+                    Dim objInv As MSXML2.IXMLDOMElement = objProdClient.GetSingleDocumentElm("faktura", intProdInv, True)
+                    Assert.Equal("u:2026-12-01", objInv.selectSingleNode("suma_a_stav/stav").text & ":" & objInv.selectSingleNode("suma_a_stav/datum_uhrady").text)
+                    Assert.Equal("n", objProdClient.GetSingleDocumentElm("faktura", intProdOther, True).selectSingleNode("suma_a_stav/stav").text)
+
+                    Dim objRec As MSXML2.IXMLDOMElement = frm.Client.GetSingleDocumentElm("financni_zaznam", intRec, True)
+                    Assert.Equal("0", objRec.selectSingleNode("x_common/to_process_nd").text)
+                    Dim strProdKey As String = objRec.selectSingleNode("x_common/source_key").text
+                    Assert.Contains("FZ " & intRec & " = " & strProdKey & " ok", frm.lblObvetroLog.Text)
+                    Dim objProdRec As MSXML2.IXMLDOMElement = objProdClient.GetSingleDocumentElm("financni_zaznam", CLng(strProdKey), True)
+                    Assert.Equal(intProdPrc & ":" & intProdPrj, objProdRec.selectSingleNode("pracovnik/@fdk").text & ":" & objProdRec.selectSingleNode("projekt/@fdk").text)
+                    Dim strFile As String = objProdRec.selectSingleNode("x_common/addition[type='file']/reference").text
+                    Assert.Matches("^files/[0-9a-f]{32}/invoice\.pdf$", strFile)
+                    Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(objProd.Srv.DataFolder & "/site/" & strFile))
+                    Assert.Equal("http://example.test/", objProdRec.selectSingleNode("x_common/addition[type='link']/reference").text)
+                End Sub)
         End Using
     End Sub
 
@@ -350,12 +484,12 @@ Public Class AppServerDataTests
             Dim objClient As CDatClient = Client(objData)
             Using objAnswers As New MessageAnswerer
                 ' as the client window's extra lists ask, with the error shown
-                Assert.Null(objClient.GetFxnSqlQryResultNdLst("SELECT TOP 10 pdk as 'pdk' FROM dbo.ukol-!- as top10 ORDER BY pdk ASC", "ukol", True, True))
+                Assert.Null(objClient.GetFxnSqlQryResultNdLst("SELECT TOP 10 pdk as 'pdk' FROM dbo.smlouva-!- as top10 ORDER BY pdk ASC", "smlouva", True, True))
                 Assert.Single(objAnswers.Texts)
                 Assert.StartsWith("Select data error: ", objAnswers.Texts(0))
-                Assert.Contains("SELECT TOP 10 pdk as 'pdk' FROM dbo.ukol-!- as top10", objAnswers.Texts(0))
+                Assert.Contains("SELECT TOP 10 pdk as 'pdk' FROM dbo.smlouva-!- as top10", objAnswers.Texts(0))
                 Assert.Contains("Table '", objAnswers.Texts(0))
-                Assert.Contains(".ukol' doesn't exist", objAnswers.Texts(0))
+                Assert.Contains(".smlouva' doesn't exist", objAnswers.Texts(0))
             End Using
         End Using
     End Sub

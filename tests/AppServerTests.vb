@@ -420,32 +420,10 @@ Public Class AppServerTests
     End Sub
 
     <Fact>
-    Public Sub ExtraFunctionsShowForTheirServerAndLogInToTheSecondServer()
-        Using srv As New AppServerStandIn(PORT), srvProd As New AppServerStandIn(PORT + 1)
-            OpenApp(srv)
-            MySettings.Default.FxnExtrasServerAddress = srv.Address
-            MySettings.Default.FxnExtrasLoginAddress = srvProd.Address
-            Try
-                Dim frm As frmFxnClient = OpenClient()
-                Assert.True(frm.cmdOBVETRO.Visible)
-                ' it asks to log in to the second server and, logged in, whether that went well: cancel
-                Using objAnswers As New Answerer With {.Buttons = {"Cancel", "OK"}}
-                    Click(frm.cmdOBVETRO)
-                    Assert.Equal({"Nyní se zalotujte jako admin do PROD systému...", "Proběhlo zalogování?"}, objAnswers.Texts)
-                End Using
-                Click(frm.cmdClose)
-            Finally
-                MySettings.Default.Reload()
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub TransformsRegisterRegistersAFolderAndSendsItsFilesToTheServer()
         Using srv As AppServerStandIn = StandInWithDatabase(RegisterDad())
             Dim strApp As String = OpenApp(srv) & "/app"
             Dim strFolder As String = strApp & "/actions/transforms/price-list"
-            Directory.CreateDirectory(strApp & "/actions/independent")
             Directory.CreateDirectory(strFolder)
             File.WriteAllText(strFolder & "/transf-setts.xml", "<transform label='Price list' notes='prices for the shop'/>")
             File.WriteAllText(strFolder & "/step.xsl", "<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'/>")
