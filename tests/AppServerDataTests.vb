@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Reflection
 
 ''' <summary>
 ''' The application-server stand-in's database part (stubs/AppServer/Database.vb, on MariaDB) as the
@@ -157,40 +156,14 @@ Public Class AppServerDataTests
         </DAD>
     End Function
 
-    ''' <summary>
-    ''' The stand-in on a MariaDB database of its own (named in its db-connection.txt), with the DAD
-    ''' where an install puts a role's DAD; disposing it stops it and drops the database.
-    ''' </summary>
-    Private NotInheritable Class DataServer
-        Implements IDisposable
-        Friend ReadOnly Srv As AppServerStandIn
-        Private ReadOnly mstrDb As String = "dat_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
-
-        Friend Sub New(Optional ByVal objDad As System.Xml.Linq.XElement = Nothing, Optional ByVal intPort As Integer = PORT)
-            Srv = New AppServerStandIn(intPort)
-            Srv.Stop()
-            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
-            DadFile(If(objDad, Dad()))
-            Srv.Start()
-        End Sub
-
-        Friend Sub DadFile(ByVal objDad As System.Xml.Linq.XElement)
-            Directory.CreateDirectory(Srv.DataFolder & "/database/roles/R0000001")
-            objDad.Save(Srv.DataFolder & "/database/roles/R0000001/dad.xml")
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Srv.Dispose()
-            Try
-                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
-            Catch ex As ComponentModel.Win32Exception
-            End Try
-        End Sub
-    End Class
+    ''' <summary>The stand-in on a MariaDB database of its own, with the DAD where an install puts a role's DAD.</summary>
+    Private Shared Function DataServer(Optional ByVal objDad As System.Xml.Linq.XElement = Nothing, Optional ByVal intPort As Integer = PORT) As AppServerStandIn
+        Return New AppServerStandIn(intPort, , "dat_t", If(objDad, Dad()))
+    End Function
 
     ''' <summary>A client of the stand-in, logged in, with the tables of the DAD made (its DAD update).</summary>
-    Private Shared Function Client(ByVal objData As DataServer) As CDatClient
-        Dim objClient As New CDatClient With {.FxnServerAddress = objData.Srv.Address}
+    Private Shared Function Client(ByVal objData As AppServerStandIn) As CDatClient
+        Dim objClient As New CDatClient With {.FxnServerAddress = objData.Address}
         Assert.True(objClient.LoginToServer(True), objClient.sError)
         Assert.True(objClient.SendDadUpdate(True), objClient.sError)
         Return objClient
@@ -205,16 +178,8 @@ Public Class AppServerDataTests
     End Function
 
     ''' <summary>A new application whose server is the stand-in, with its server client window open (logged in).</summary>
-    Private Shared Function OpenClientWindow(ByVal objData As DataServer) As frmFxnClient
-        Dim strWf As String = CopyOfWorkFolder()
-        RpTransfer.rpData.WorkFolder = strWf
-        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
-        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
-        With RpTransfer.rpSettings.AppSettings
-            .BasicReplicFoldersSystem = strWf
-            .BasicServerFoldersSrvName = objData.Srv.Address
-            .Changed = False
-        End With
+    Private Shared Function OpenClientWindow(ByVal objData As AppServerStandIn) As frmFxnClient
+        NewAppInCopy(objData.Address)
         ' no client window from an earlier test: it opens and logs in as at its first use
         If RpTransfer.rpFrmLdr.FxnClientLoaded Then RpTransfer.rpFrmLdr.FxnClient.Dispose()
         RpTransfer.rpFrmLdr.FxnClientLoaded = False
@@ -232,41 +197,13 @@ Public Class AppServerDataTests
         RpTransfer.rpFrmLdr.FxnClientLoaded = False
     End Sub
 
-    ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
-    Private Shared Sub Click(ByVal ctl As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>While it lives, answers each message box (Yes, else OK) and keeps its text.</summary>
-    Private NotInheritable Class MessageAnswerer
-        Implements IDisposable
-        Private ReadOnly mtmr As New Timer With {.Interval = 200}
-        Friend ReadOnly Texts As New List(Of String)
-
-        Friend Sub New()
-            AddHandler mtmr.Tick, Sub(s, e)
-                                      For Each frm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm").ToList()
-                                          Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                                          Dim lstButtons As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
-                                          Dim btn As Button = If(lstButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK"))
-                                          btn.PerformClick()
-                                      Next
-                                  End Sub
-            mtmr.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mtmr.Stop()
-        End Sub
-    End Class
-
     ' ---- the jobs
 
     <Fact>
     Public Sub DadUpdateOfTheClientWindowMakesTheTablesOfTheInstalledDad()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim frm As frmFxnClient = OpenClientWindow(objData)
-            Using objAnswers As New MessageAnswerer
+            Using objAnswers As New Answerer
                 Click(frm.cmdSendDadUpdate)
                 Assert.Equal(2, objAnswers.Texts.Count)   ' "do it?" and "done"
             End Using
@@ -281,7 +218,7 @@ Public Class AppServerDataTests
 
     <Fact>
     Public Sub RequestTesterSavesADocumentAndReadsItBackWithItsRowsAndForeignName()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim frm As frmFxnClient = OpenClientWindow(objData)
             Assert.True(frm.Client.SendDadUpdate(True))
             Dim strSaved As String = "", strRead As String = ""
@@ -322,7 +259,7 @@ Public Class AppServerDataTests
 
     <Fact>
     Public Sub XSettingsListOfTheClientWindowShowsTheUndeletedSettingsOfGroupZero()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim frm As frmFxnClient = OpenClientWindow(objData)
             Assert.True(frm.Client.SendDadUpdate(True))
             Save(frm.Client, "<x_settings dkey='#1'><identification><label>Rows</label><name>max_rows</name><group>0</group></identification><setting><data_type>numb</data_type><number_value>1000</number_value></setting></x_settings>")
@@ -345,12 +282,12 @@ Public Class AppServerDataTests
     ''' The client window of objData's stand-in with its extra functions, which show for that server
     ''' (My.Settings) and log in to the production server objProd; the DAD's tables made on both.
     ''' </summary>
-    Private Shared Sub InExtrasWindow(ByVal objData As DataServer, ByVal objProd As DataServer, ByVal objAct As Action(Of frmFxnClient))
+    Private Shared Sub InExtrasWindow(ByVal objData As AppServerStandIn, ByVal objProd As AppServerStandIn, ByVal objAct As Action(Of frmFxnClient))
         Dim strOldSrv As String = MySettings.Default.FxnExtrasServerAddress
         Dim strOldLogin As String = MySettings.Default.FxnExtrasLoginAddress
         Try
-            MySettings.Default.FxnExtrasServerAddress = objData.Srv.Address
-            MySettings.Default.FxnExtrasLoginAddress = objProd.Srv.Address
+            MySettings.Default.FxnExtrasServerAddress = objData.Address
+            MySettings.Default.FxnExtrasLoginAddress = objProd.Address
             Dim frm As frmFxnClient = OpenClientWindow(objData)
             Assert.True(frm.cmdOBVETRO.Visible And frm.cmdOBVETROSet.Visible)
             Assert.True(frm.Client.SendDadUpdate(True), frm.Client.sError)
@@ -369,7 +306,7 @@ Public Class AppServerDataTests
     ''' </summary>
     <Fact>
     Public Sub ExtrasCopyTheProductionDocumentsNamingTheLocalCopies()
-        Using objData As New DataServer, objProd As New DataServer(, PORT + 1)
+        Using objData As AppServerStandIn = DataServer(), objProd As AppServerStandIn = DataServer(, PORT + 1)
             Dim objProdClient As CDatClient = Client(objProd)
             Save(objProdClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa s.r.o.</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
             Save(objProdClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Bob</name><typ>osoba</typ></jmeno_a_typ></kontakt>")
@@ -383,7 +320,7 @@ Public Class AppServerDataTests
                     ' local documents of its own: the copies get other keys
                     Save(frm.Client, "<kontakt dkey='#k'><jmeno_a_typ><name>Local</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
                     Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Local</jmeno></pracovnik>")
-                    Using objAnswers As New MessageAnswerer
+                    Using objAnswers As New Answerer
                         Click(frm.cmdOBVETRO)
                         Assert.Equal({"Nyní se zalotujte jako admin do PROD systému...", "Proběhlo zalogování?", "OK!"}, objAnswers.Texts)
                     End Using
@@ -399,7 +336,7 @@ Public Class AppServerDataTests
                     Dim objRec As MSXML2.IXMLDOMElement = frm.Client.GetSingleDocumentElm("financni_zaznam", 1, True)
                     Assert.Equal("2:1", objRec.selectSingleNode("pracovnik/@fdk").text & ":" & objRec.selectSingleNode("projekt/@fdk").text)
 
-                    Using New MessageAnswerer
+                    Using New Answerer
                         Click(frm.cmdOBVETRO)
                     End Using
                     Assert.DoesNotContain(": 1", frm.lblObvetroLog.Text)
@@ -413,11 +350,11 @@ Public Class AppServerDataTests
     Public Sub ExtrasCopyShowsTheLocalServersSaveErrorAndStops()
         Dim objProdDad As System.Xml.Linq.XElement = Dad()
         objProdDad...<array>.First(Function(a) a.@table = "kntk").Elements("field").First(Function(f) f.@name = "jmatp_name").@<d-type> = "varc(200)"
-        Using objData As New DataServer, objProd As New DataServer(objProdDad, PORT + 1)
+        Using objData As AppServerStandIn = DataServer(), objProd As AppServerStandIn = DataServer(objProdDad, PORT + 1)
             Save(Client(objProd), "<kontakt dkey='#k'><jmeno_a_typ><name>" & New String("x"c, 150) & "</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
             InExtrasWindow(objData, objProd,
                 Sub(frm)
-                    Using objAnswers As New MessageAnswerer
+                    Using objAnswers As New Answerer
                         Click(frm.cmdOBVETRO)
                         Assert.Equal(3, objAnswers.Texts.Count)
                         Assert.StartsWith("Save error:", objAnswers.Texts(2))
@@ -438,7 +375,7 @@ Public Class AppServerDataTests
     ''' </summary>
     <Fact>
     Public Sub ExtrasSendTheLocalRecordWithItsFilesAndTheInvoiceStatesToProduction()
-        Using objData As New DataServer, objProd As New DataServer(, PORT + 1)
+        Using objData As AppServerStandIn = DataServer(), objProd As AppServerStandIn = DataServer(, PORT + 1)
             Dim objProdClient As CDatClient = Client(objProd)
             Save(objProdClient, "<pracovnik dkey='#p'><jmeno>Adam</jmeno></pracovnik>")
             Dim intProdPrc As Integer = Save(objProdClient, "<pracovnik dkey='#p'><jmeno>Eva</jmeno></pracovnik>")
@@ -448,15 +385,15 @@ Public Class AppServerDataTests
             Dim intProdOther As Integer = Save(objProdClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>8</cislo_faktury></hlavicka><suma_a_stav><stav>n</stav></suma_a_stav></faktura>")
             InExtrasWindow(objData, objProd,
                 Sub(frm)
-                    Directory.CreateDirectory(objData.Srv.DataFolder & "/site/files/r1")
-                    File.WriteAllText(objData.Srv.DataFolder & "/site/files/r1/invoice.pdf", "%PDF-1.4 record 1")
+                    Directory.CreateDirectory(objData.DataFolder & "/site/files/r1")
+                    File.WriteAllText(objData.DataFolder & "/site/files/r1/invoice.pdf", "%PDF-1.4 record 1")
                     Dim intPrc As Integer = Save(frm.Client, "<pracovnik dkey='#p'><jmeno>Eva</jmeno><x_common><source_key>" & intProdPrc & "</source_key></x_common></pracovnik>")
                     Dim intPrj As Integer = Save(frm.Client, "<projekt dkey='#j'><nazev>Web</nazev><x_common><source_key>" & intProdPrj & "</source_key></x_common></projekt>")
                     Save(frm.Client, "<faktura dkey='#f'><hlavicka><cislo_faktury>7</cislo_faktury></hlavicka><suma_a_stav><stav>u</stav><datum_uhrady>2026-12-01</datum_uhrady></suma_a_stav></faktura>")
                     Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><pracovnik fdk='" & intPrc & "'/><projekt fdk='" & intPrj & "'/><x_common><to_process_nd>52003</to_process_nd>" &
                                                  "<addition skey='#1'><type>file</type><reference>files/r1/invoice.pdf</reference><caption>Invoice</caption></addition>" &
                                                  "<addition skey='#2'><type>link</type><reference>http://example.test/</reference></addition></x_common></financni_zaznam>")
-                    Using objAnswers As New MessageAnswerer
+                    Using objAnswers As New Answerer
                         Click(frm.cmdOBVETROSet)
                         Assert.Equal({"Nyní se zalotujte jako BACK-OFFICE do PROD systému...", "Proběhlo zalogování BO?", "Hotovo."}, objAnswers.Texts)
                     End Using
@@ -472,7 +409,7 @@ Public Class AppServerDataTests
                     Assert.Equal(intProdPrc & ":" & intProdPrj, objProdRec.selectSingleNode("pracovnik/@fdk").text & ":" & objProdRec.selectSingleNode("projekt/@fdk").text)
                     Dim strFile As String = objProdRec.selectSingleNode("x_common/addition[type='file']/reference").text
                     Assert.Matches("^files/[0-9a-f]{32}/invoice\.pdf$", strFile)
-                    Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(objProd.Srv.DataFolder & "/site/" & strFile))
+                    Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(objProd.DataFolder & "/site/" & strFile))
                     Assert.Equal("http://example.test/", objProdRec.selectSingleNode("x_common/addition[type='link']/reference").text)
                 End Sub)
         End Using
@@ -480,9 +417,9 @@ Public Class AppServerDataTests
 
     <Fact>
     Public Sub SqlErrorIsShownWithTheQueryAndTheDatabasesDetail()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim objClient As CDatClient = Client(objData)
-            Using objAnswers As New MessageAnswerer
+            Using objAnswers As New Answerer
                 ' as the client window's extra lists ask, with the error shown
                 Assert.Null(objClient.GetFxnSqlQryResultNdLst("SELECT TOP 10 pdk as 'pdk' FROM dbo.smlouva-!- as top10 ORDER BY pdk ASC", "smlouva", True, True))
                 Assert.Single(objAnswers.Texts)
@@ -498,7 +435,7 @@ Public Class AppServerDataTests
 
     <Fact>
     Public Sub DadUpdateAltersTheTablesOfAChangedDadAndKeepsTheirRows()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim objClient As CDatClient = Client(objData)
             Save(objClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa</name></jmeno_a_typ></kontakt>")
             ' the next version's DAD: a new field, a longer text, a new sub-array
@@ -512,7 +449,7 @@ Public Class AppServerDataTests
                                      <field name="tak" xds-id="0" join="1010" xjoin="44" d-type="num-key"/>
                                      <field name="tlf" xds-id="44" join="0" xjoin="0" d-type="varc(20)" x-source="/telefony/telefon"/>
                                  </array>)
-            objData.DadFile(objDad)
+            objData.RoleDad(objDad)
             Assert.True(objClient.SendDadUpdate(True), objClient.sError)
             Dim strName As String = New String("x"c, 150)
             Save(objClient, "<kontakt dkey='1'><jmeno_a_typ><name changed='true'>" & strName & "</name><ico changed='true'>12345678</ico></jmeno_a_typ><telefony><telefon skey='#t'>+420 1</telefon></telefony></kontakt>")
@@ -531,7 +468,7 @@ Public Class AppServerDataTests
     ''' </summary>
     <Fact>
     Public Sub SavedDocumentWritesChangedFieldsAndMarkedRowsOnly()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim objClient As CDatClient = Client(objData)
             Save(objClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>1</cislo_faktury></hlavicka><suma_a_stav><stav>u</stav></suma_a_stav><polozky>" &
                             "<polozka skey='#1'><text>A</text><poznamka skey='#a'>a1</poznamka><poznamka skey='#b'>a2</poznamka></polozka>" &
@@ -579,7 +516,7 @@ Public Class AppServerDataTests
     ''' </summary>
     <Fact>
     Public Sub SqlInMsSqlServerFormsRunsAsTheProgramSendsIt()
-        Using objData As New DataServer
+        Using objData As AppServerStandIn = DataServer()
             Dim objClient As CDatClient = Client(objData)
             For intI As Integer = 1 To 4
                 Save(objClient, "<pracovnik dkey='#p'><jmeno>P" & intI & "</jmeno><x_common><source_key>" & (intI * 10) & "</source_key></x_common></pracovnik>")

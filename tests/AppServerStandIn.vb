@@ -2,7 +2,9 @@
 ''' The application-server stand-in (stubs/AppServer, built by tests/run) started for a test: the
 ''' process listens on a port of this machine and works on a copy of a data folder (by default the
 ''' shipped stubs/AppServer/data). Address is http://127.0.1:port, an address the new-application
-''' wizard accepts. Dispose stops the process and removes the copy.
+''' wizard accepts. Given a database prefix, it works on a MariaDB database of its own, named by
+''' the prefix and a random part (its db-connection.txt). Dispose stops the process, drops that
+''' database and removes the copy.
 ''' </summary>
 Friend Class AppServerStandIn
     Implements IDisposable
@@ -12,8 +14,10 @@ Friend Class AppServerStandIn
 
     Friend ReadOnly Port As Integer
     Friend ReadOnly DataFolder As String
+    Friend ReadOnly Database As String = ""
 
-    Friend Sub New(ByVal intPort As Integer, Optional ByVal strDataFrom As String = "")
+    ''' <summary>Starts the stand-in; objRoleDad, if given, stands where an install puts a role's DAD.</summary>
+    Friend Sub New(ByVal intPort As Integer, Optional ByVal strDataFrom As String = "", Optional ByVal strDbPrefix As String = "", Optional ByVal objRoleDad As Xml.Linq.XElement = Nothing)
         If strDataFrom = "" Then strDataFrom = Path.Combine(RepoFolder(), "stubs", "AppServer", "data")
         Port = intPort
         DataFolder = Path.Combine(Path.GetTempPath(), "sv-srv-" & Guid.NewGuid().ToString("N"))
@@ -22,7 +26,18 @@ Friend Class AppServerStandIn
             Directory.CreateDirectory(Path.GetDirectoryName(strTo))
             File.Copy(strFile, strTo)
         Next
+        If strDbPrefix <> "" Then
+            Database = strDbPrefix & Guid.NewGuid().ToString("N").Substring(0, 12)
+            File.WriteAllText(DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & Database)
+        End If
+        If objRoleDad IsNot Nothing Then RoleDad(objRoleDad)
         Start()
+    End Sub
+
+    ''' <summary>Puts objDad where an install puts the DAD of the role R0000001.</summary>
+    Friend Sub RoleDad(ByVal objDad As Xml.Linq.XElement)
+        Directory.CreateDirectory(DataFolder & "/database/roles/R0000001")
+        objDad.Save(DataFolder & "/database/roles/R0000001/dad.xml")
     End Sub
 
     Friend ReadOnly Property Address As String
@@ -73,6 +88,12 @@ Friend Class AppServerStandIn
 
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
+        If Database <> "" Then
+            Try
+                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & Database & """").WaitForExit()
+            Catch ex As ComponentModel.Win32Exception
+            End Try
+        End If
         Directory.Delete(DataFolder, True)
     End Sub
 

@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Reflection
 
 ''' <summary>
 ''' The jobs that log in to the application server, run through the program's own forms and
@@ -11,44 +10,20 @@ Public Class AppServerTests
 
     Private Const PORT As Integer = 18100
 
-    ' every window seen during a test: disposed after it (left to the finalizer, an owned dialog
-    ' would reach for its owner's layout after the test run has shut the drawing down)
-    Private Shared ReadOnly mobjSeen As New HashSet(Of Form)
-    Private ReadOnly mtmrSee As New Timer With {.Interval = 100}
-
-    Public Sub New()
-        AddHandler mtmrSee.Tick, Sub(s, e) SeeWindows()
-        mtmrSee.Start()
-    End Sub
-
-    Private Shared Sub SeeWindows()
-        For Each frm As Form In Application.OpenForms
-            mobjSeen.Add(frm)
-        Next
-    End Sub
+    ' every window seen during a test: disposed after it
+    Private ReadOnly mobjWindows As New WindowsSeen
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mtmrSee.Stop()
-        SeeWindows()
-        For Each frm As Form In mobjSeen
-            If Not frm.IsDisposed Then frm.Dispose()
-        Next
-        mobjSeen.Clear()
+        mobjWindows.Dispose()
         RpTransfer.rpFrmLdr.FxnClientLoaded = False
-        If mstrDb <> "" Then Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & """").WaitForExit()
     End Sub
 
     ''' <summary>A new application whose server is the stand-in, its web root and database the stand-in's folders.</summary>
     Private Shared Function OpenApp(ByVal srv As AppServerStandIn) As String
         RpTransfer.rpU = New CReplicUtilities   ' as at a start: no client of an earlier server is kept
-        Dim strWf As String = CopyOfWorkFolder()
-        RpTransfer.rpData.WorkFolder = strWf
-        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
-        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+        Dim strWf As String = NewAppInCopy(srv.Address)
         With RpTransfer.rpSettings.AppSettings
-            .BasicReplicFoldersSystem = strWf
             .BasicReplicFoldersAppSyst = strWf & "/app"
-            .BasicServerFoldersSrvName = srv.Address
             .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
             .BasicServerFoldersDatabase = srv.DataFolder & "/database"
             .BasicServerFoldersIsOnLine = True
@@ -57,25 +32,9 @@ Public Class AppServerTests
         Return strWf
     End Function
 
-    ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
-    Private Shared Sub Click(ByVal ctl As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
-    ' the MariaDB database of the test's stand-in, dropped after the test
-    Private mstrDb As String = ""
-
     ''' <summary>The stand-in on a MariaDB database of its own, with a DAD where an install puts a role's DAD.</summary>
-    Private Function StandInWithDatabase(Optional ByVal objDad As Xml.Linq.XElement = Nothing) As AppServerStandIn
-        StandInWithDatabase = New AppServerStandIn(PORT)
-        StandInWithDatabase.Stop()
-        mstrDb = "srv_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
-        File.WriteAllText(StandInWithDatabase.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
-        If objDad IsNot Nothing Then
-            Directory.CreateDirectory(StandInWithDatabase.DataFolder & "/database/roles/R0000001")
-            objDad.Save(StandInWithDatabase.DataFolder & "/database/roles/R0000001/dad.xml")
-        End If
-        StandInWithDatabase.Start()
+    Private Shared Function StandInWithDatabase(Optional ByVal objDad As Xml.Linq.XElement = Nothing) As AppServerStandIn
+        Return New AppServerStandIn(PORT, , "srv_t", objDad)
     End Function
 
     ''' <summary>The DAD of the action register as an application's DAD step writes it (the fields the register reads and writes).</summary>
@@ -149,54 +108,6 @@ Public Class AppServerTests
         End Using
         Return RpTransfer.rpFrmLdr.FxnClient
     End Function
-
-
-    ''' <summary>
-    ''' While it lives, answers each message box the program shows with the first of Buttons it has
-    ''' (Yes, else OK) and keeps its text, and fills each input box with the next of the given values.
-    ''' </summary>
-    Private NotInheritable Class Answerer
-        Implements IDisposable
-        Private ReadOnly mtmr As New Timer With {.Interval = 200}
-        Private ReadOnly mobjInputs As New Queue(Of String)
-        Friend ReadOnly Texts As New List(Of String)
-        Friend Buttons As String() = {"Yes", "OK"}
-
-        Friend Sub New(ByVal ParamArray astrInputs() As String)
-            For Each strInput As String In astrInputs
-                mobjInputs.Enqueue(strInput)
-            Next
-            AddHandler mtmr.Tick, AddressOf Answer
-            mtmr.Start()
-        End Sub
-
-        Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
-            For Each frm As Form In Application.OpenForms.Cast(Of Form)().Reverse()
-                If Not frm.Visible Then Continue For
-                Dim lstButtons As List(Of Button) = AllControls(frm).OfType(Of Button)().ToList()
-                mobjSeen.Add(frm)
-                If frm.GetType().Name = "MessageBoxForm" Then
-                    Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                    Dim strPick As String = Buttons.Concat({"OK"}).FirstOrDefault(Function(n) lstButtons.Any(Function(c) c.Text.Replace("&", "") = n))
-                    Dim btn As Button = If(lstButtons.FirstOrDefault(Function(c) c.Text.Replace("&", "") = strPick), lstButtons.First())
-                    btn.PerformClick()
-                    Exit Sub
-                ElseIf frm.GetType() Is GetType(Form) AndAlso mobjInputs.Count > 0 Then
-                    AllControls(frm).OfType(Of TextBox)().First().Text = mobjInputs.Dequeue()
-                    lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
-                    Exit Sub
-                End If
-            Next
-        End Sub
-
-        Private Shared Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
-            Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mtmr.Stop()
-        End Sub
-    End Class
 
     ' ---- the jobs
 

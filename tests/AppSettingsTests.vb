@@ -67,7 +67,7 @@ Public Class AppSettingsTests
                 If frm IsNot frmSeen Then
                     frmSeen = frm
                     intWaited = 0
-                    If frm.GetType().Name = "MessageBoxForm" Then lstSaid.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                    If frm.GetType().Name = "MessageBoxForm" Then lstSaid.Add(MessageBoxText(frm))
                 End If
                 If intAnswer < aobjAnswers.Length AndAlso aobjAnswers(intAnswer)(frm) Then
                     intAnswer += 1
@@ -112,7 +112,7 @@ Public Class AppSettingsTests
 
     ''' <summary>Clicks the caption label that shows a page of the window.</summary>
     Private Shared Function Page(ByVal fnLabel As Func(Of frmAppSettsDetail, Label)) As Action(Of frmAppSettsDetail)
-        Return Sub(f) GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fnLabel(f), {EventArgs.Empty})
+        Return Sub(f) TestFolders.Click(fnLabel(f))
     End Function
 
     ''' <summary>Answers a choice window with the item whose text starts with strStart.</summary>
@@ -409,7 +409,7 @@ Public Class AppSettingsTests
             {Page(Function(f) f.lblCaptionF3), Sub(f) f.cmdActionAreas.PerformClick()},
             Within(Of dlgActionsSorting)(Sub(d)
                                              ' activated, as a window manager does it (the dialog reads its list then)
-                                             GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {EventArgs.Empty})
+                                             RaiseActivated(d)
                                              d.cmdAddItem.PerformClick()
                                          End Sub), Typed("hall"),
             Within(Of dlgActionsSorting)(Sub(d)

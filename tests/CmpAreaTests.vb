@@ -144,20 +144,9 @@ Public Class CmpAreaTests
                           "<area name='person'><element name='displayname' data='type:varchar' mapp-to-user='displayname'/><element name='email' data='type:varchar' mapp-to-user='email'/><element name='lang' data='type:varchar' mapp-to-user='lang'/>" &
                           "<element name='mail_profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/></area></content></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         RpTransfer.rpData.WorkFolder = strWf
-        With RpTransfer.rpSettings
-            Assert.True(.LoadSystemAndLanguage())
-            Assert.True(.NewClientApp(True))
-            .AppSettings.BasicReplicFoldersAppSyst = strWf & "\app"
-            .AppSettings.BasicReplicFoldersVersions = strWf & "\app\vers"
-            .AppSettings.BasicCustomerDefaultLang = "cs"
-            .AppSettings.VersionsAddVersion("first", "01", "00", "00", "", "0", "ver01-00-00")
-            .AppSettings.Save(strWf & "\app\app.xcf")
-            .ConfigVer.SetAsNew()
-            Assert.True(.IsPossibleToStartCreation(False), .RpError.Description)
-            .ConfigVer.CreationInputsXDSMain = strWf & "\app\shop.xds"
-            .ConfigVer.CreationInputsXDSOnlyMain = True
-        End With
-        RpTransfer.rpFrmLdr.Wizard.FormDoing.Create()
+        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
+        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+        FirstVersionToComplete(strWf & "\app", strWf & "\app\app.xcf", strWf & "\app\shop.xds")
         Dim objMaster As New CblvCmpMaster
         objMaster.CompleteXDS()
         Assert.True(objMaster.RpError.Number = 0, objMaster.RpError.Description)

@@ -43,8 +43,7 @@ Public Class CreateVersionTests
                         Dim strWant As String = If(mqueAnswers.Count > 0, mqueAnswers.Dequeue(), "Yes")
                         Dim lstBtns = frm.Controls.OfType(Of Button)().ToList()
                         mlstShown.Add(String.Join("|", lstBtns.Select(Function(b) b.Text.Replace("&", ""))) & " -> " & strWant)
-                        Dim btn = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = strWant), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
-                        btn.PerformClick()
+                        Press(frm, strWant, "OK")
                         Exit Sub
                     ElseIf TypeOf frm Is frmErrorView Then
                         mlstShown.Add("error " & DirectCast(frm, frmErrorView).lblNumber.Text & ": " & DirectCast(frm, frmErrorView).txtError.Text)
@@ -72,33 +71,14 @@ Public Class CreateVersionTests
         End Try
     End Sub
 
-    ''' <summary>The application-server stand-in on a MariaDB database of its own; disposing it stops it and drops the database.</summary>
-    Private NotInheritable Class ShopServer
-        Implements IDisposable
-        Friend ReadOnly Srv As AppServerStandIn
-        Friend ReadOnly Db As String = "bld_cv" & Guid.NewGuid().ToString("N").Substring(0, 12)
-
-        Friend Sub New()
-            Srv = New AppServerStandIn(PORT)
-            Srv.Stop()
-            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & Db)
-            Srv.Start()
-        End Sub
-
-        ''' <summary>The tables of its database.</summary>
-        Friend Function Tables() As String
-            Dim objInfo As New Diagnostics.ProcessStartInfo("mysql", "-N -e ""SHOW TABLES"" " & Db) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-            Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(objInfo)
-                Tables = objMysql.StandardOutput.ReadToEnd()
-                objMysql.WaitForExit()
-            End Using
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Srv.Dispose()
-            Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & Db & """").WaitForExit()
-        End Sub
-    End Class
+    ''' <summary>The tables of the stand-in's database.</summary>
+    Private Shared Function Tables(ByVal srv As AppServerStandIn) As String
+        Dim objInfo As New Diagnostics.ProcessStartInfo("mysql", "-N -e ""SHOW TABLES"" " & srv.Database) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(objInfo)
+            Tables = objMysql.StandardOutput.ReadToEnd()
+            objMysql.WaitForExit()
+        End Using
+    End Function
 
     ''' <summary>
     ''' Starts a wizard as frmMain does and acts on its pages, one action per page shown, with the message boxes
@@ -122,6 +102,20 @@ Public Class CreateVersionTests
                     End Sub)
         tmrAct.Stop()
         Return lstPages
+    End Function
+
+    ''' <summary>
+    ''' Runs the create-version wizard as frmMain.cmdAppReplicWizard starts it, acting on its pages: the first with
+    ''' "finish on its own", the main XDS, Start. Gives the kinds of the pages acted on.
+    ''' </summary>
+    Private Shared Function RunCreateVersionWizard(ByVal objWizard As _CStepsCLASS) As List(Of String)
+        Return RunWizard(objWizard,
+                         Sub(w)
+                             w.Check1.Checked = True
+                             w.cmdNext.PerformClick()
+                         End Sub,
+                         Sub(w) w.cmdNext.PerformClick(),
+                         Sub(w) w.cmdStartDoing.PerformClick())
     End Function
 
     ''' <summary>
@@ -266,8 +260,7 @@ Public Class CreateVersionTests
 
     <Fact>
     Public Sub InstallStepLogsInCopiesIntoTheServersFoldersAndLeavesTheVersionOpenWhenAskedSo()
-        Using objServer As New ShopServer
-            Dim srv As AppServerStandIn = objServer.Srv
+        Using srv As New AppServerStandIn(PORT, , "bld_cv")
             Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
             RpTransfer.rpSettings.AppSettings.Changed = False
             Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
@@ -364,8 +357,7 @@ Public Class CreateVersionTests
     End Sub
     <Fact>
     Public Sub WizardBuildsANewApplicationsFirstVersionFromItsXdsToItsInstallOnTheServer()
-        Using objServer As New ShopServer
-            Dim srv As AppServerStandIn = objServer.Srv
+        Using srv As New AppServerStandIn(PORT, , "bld_cv")
             Dim strApp As String = NewShopApp(strAddress:=srv.Address)
             ' the new application speaks the template's language
             Assert.Equal("cs", RpTransfer.rpSettings.AppSettings.BasicCustomerDefaultLang)
@@ -381,15 +373,8 @@ Public Class CreateVersionTests
                 .BasicServerFoldersDadDirVal = srv.DataFolder & "/database"
                 .Save()
             End With
-            ' frmMain.cmdAppReplicWizard: the first page with "finish on its own", the main XDS, Start
             Dim objWizard As _CStepsCLASS = New CStepsCreateVersion
-            Dim lstPages As List(Of String) = RunWizard(objWizard,
-                                                        Sub(w)
-                                                            w.Check1.Checked = True
-                                                            w.cmdNext.PerformClick()
-                                                        End Sub,
-                                                        Sub(w) w.cmdNext.PerformClick(),
-                                                        Sub(w) w.cmdStartDoing.PerformClick())
+            Dim lstPages As List(Of String) = RunCreateVersionWizard(objWizard)
             ' no error on the way; the window closed by the user at the end gives -1, as its close button does
             Assert.Empty(mlstShown.Where(Function(m) m.StartsWith("error")))
             Assert.Equal(-1, CInt(objWizard.RpError.Number))
@@ -408,7 +393,7 @@ Public Class CreateVersionTests
             Next
             Assert.True(File.Exists(strApp & "/app-data/history-xds.xml"))
             ' the server made the tables of the installed DAD
-            Assert.Contains("prdc", objServer.Tables())
+            Assert.Contains("prdc", Tables(srv))
         End Using
     End Sub
 
@@ -423,13 +408,7 @@ Public Class CreateVersionTests
         RpTransfer.rpSettings.AppSettings.BasicServerFoldersDatabase = ""
         RpTransfer.rpSettings.AppSettings.Save()
         Dim objWizard As _CStepsCLASS = New CStepsCreateVersion
-        RunWizard(objWizard,
-                  Sub(w)
-                      w.Check1.Checked = True
-                      w.cmdNext.PerformClick()
-                  End Sub,
-                  Sub(w) w.cmdNext.PerformClick(),
-                  Sub(w) w.cmdStartDoing.PerformClick())
+        RunCreateVersionWizard(objWizard)
         Assert.Equal({"error 500"}, mlstShown.Where(Function(m) m.StartsWith("error")).Select(Function(m) Left(m, 9)))
         Assert.False(RpTransfer.rpFrmLdr.Wizard.Visible)
         ' the next run stops at each page instead of repeating the install on its own

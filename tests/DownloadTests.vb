@@ -97,10 +97,8 @@ Public Class DownloadTests
                 Exit Sub
             End If
             If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                mlstMessages.Add(CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
-                Dim lstBtns As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
-                Dim btn As Button = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
-                btn.PerformClick()
+                mlstMessages.Add(MessageBoxText(frm))
+                Press(frm, "Yes", "OK")
                 Exit Sub
             End If
         Next
@@ -113,7 +111,7 @@ Public Class DownloadTests
                 If Not mlstHooked.Contains(frm) Then AddHandler frm.VisibleChanged, Sub(s, e) If Not frm.Visible Then mlstActivated.Remove(frm)
                 mlstHooked.Add(frm)
                 mlstActivated.Add(frm)
-                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {EventArgs.Empty})
+                RaiseActivated(frm)
             End If
         Next
     End Sub
@@ -356,7 +354,7 @@ Public Class DownloadTests
                                          frmPage.Close()
                                      End Sub
             tmrPage.Start()
-            Dim lstPages As List(Of String) = RunWizard(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMainWnd.cmdAppIconDownload, New Object() {EventArgs.Empty}))
+            Dim lstPages As List(Of String) = RunWizard(Sub() Click(frmMainWnd.cmdAppIconDownload))
             tmrPage.Stop()
             Assert.Equal(objAdmin.Address & "/icon-selector-g-88.htm", strPage)
             Assert.Equal("doing", lstPages.Last())

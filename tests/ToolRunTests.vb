@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Reflection
 
 ''' <summary>
 ''' The tools of the tools window (frmTools), each run from the window as a user runs it to its real
@@ -15,32 +14,10 @@ Public Class ToolRunTests
     Private Const PORT As Integer = 18180
 
     ' every window seen during a test: disposed after it
-    Private Shared ReadOnly mobjSeen As New HashSet(Of Form)
-    Private ReadOnly mtmrSee As New Timer With {.Interval = 100}
-
-    Public Sub New()
-        AddHandler mtmrSee.Tick, Sub(s, e) SeeWindows()
-        mtmrSee.Start()
-    End Sub
-
-    Private Shared Sub SeeWindows()
-        For Each frm As Form In Application.OpenForms
-            mobjSeen.Add(frm)
-        Next
-    End Sub
+    Private ReadOnly mobjWindows As New WindowsSeen
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mtmrSee.Stop()
-        SeeWindows()
-        For Each frm As Form In mobjSeen
-            If Not frm.IsDisposed Then frm.Dispose()
-        Next
-        mobjSeen.Clear()
-    End Sub
-
-    ''' <summary>Clicks a control as the user does: its Click event runs its handler, shown or not.</summary>
-    Private Shared Sub Click(ByVal ctl As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+        mobjWindows.Dispose()
     End Sub
 
     ''' <summary>
@@ -54,27 +31,17 @@ Public Class ToolRunTests
         Friend ReadOnly Srv As AppServerStandIn
         Friend ReadOnly Wf As String
         Friend ReadOnly Client As CDatClient
-        Friend ReadOnly Texts As New List(Of String)
-        Private ReadOnly mstrDb As String = "tls_t" & Guid.NewGuid().ToString("N").Substring(0, 12)
-        Private ReadOnly mtmr As New Timer With {.Interval = 200}
+        Private mobjAnswers As Answerer
         Private ReadOnly mlstOthers As New List(Of AppServerStandIn)
         Private ReadOnly mobjCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
         Friend Sub New()
             ' the program counts on a Czech system: numbers with a decimal comma
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("cs-CZ")
-            Srv = New AppServerStandIn(PORT, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"))
-            Srv.Stop()
-            File.WriteAllText(Srv.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb)
-            Srv.Start()
+            Srv = New AppServerStandIn(PORT, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"), "tls_t")
             RpTransfer.rpU = New CReplicUtilities
-            Wf = CopyOfWorkFolder()
-            RpTransfer.rpData.WorkFolder = Wf
-            Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
-            Assert.True(RpTransfer.rpSettings.NewClientApp(True))
+            Wf = NewAppInCopy(Srv.Address)
             With RpTransfer.rpSettings.AppSettings
-                .BasicReplicFoldersSystem = Wf
-                .BasicServerFoldersSrvName = Srv.Address
                 .BasicServerFoldersWebRoot = Srv.DataFolder & "/site"
                 .BasicServerFoldersDatabase = Srv.DataFolder & "/database"
                 .Changed = False
@@ -82,30 +49,20 @@ Public Class ToolRunTests
             Client = New CDatClient With {.FxnServerAddress = Srv.Address}
             Assert.True(Client.LoginToServer(True), Client.sError)
             Assert.True(Client.SendDadUpdate(True), Client.sError)
-            AddHandler mtmr.Tick, AddressOf Answer
-            mtmr.Start()
+            mobjAnswers = New Answerer
             Using frm As New frmMain
                 Click(frm.cmdAppQuavarelTools)
             End Using
             ' the window's first activation starts the tools (Mono raises it only under a window manager)
-            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tools, {EventArgs.Empty})
+            RaiseActivated(Tools)
         End Sub
 
-        Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
-            For Each frm As Form In Application.OpenForms.Cast(Of Form)().Reverse()
-                If frm.Visible AndAlso frm.GetType().Name = "MessageBoxForm" Then
-                    Texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
-                    Dim lstButtons As List(Of Button) = frm.Controls.OfType(Of Button)().ToList()
-                    Dim btn As Button = If(lstButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstButtons.First(Function(b) b.Text.Replace("&", "") = "OK"))
-                    btn.PerformClick()
-                    Exit Sub
-                ElseIf frm.Visible AndAlso TypeOf frm Is frmErrorView Then
-                    Texts.Add("error " & DirectCast(frm, frmErrorView).lblNumber.Text & ": " & DirectCast(frm, frmErrorView).txtError.Text)
-                    frm.Close()
-                    Exit Sub
-                End If
-            Next
-        End Sub
+        ''' <summary>The texts of the message boxes and error windows shown.</summary>
+        Friend ReadOnly Property Texts As List(Of String)
+            Get
+                Return mobjAnswers.Texts
+            End Get
+        End Property
 
         ''' <summary>The tools window (the program's one instance of it).</summary>
         Friend ReadOnly Property Tools As frmTools
@@ -151,11 +108,8 @@ Public Class ToolRunTests
         ''' branch; stopped with the bench.
         ''' </summary>
         Friend Function SourceServer() As CDatClient
-            Dim objSrc As New AppServerStandIn(PORT + 1, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"))
+            Dim objSrc As New AppServerStandIn(PORT + 1, Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "tests", "tool-site"), "tls_t")
             mlstOthers.Add(objSrc)
-            objSrc.Stop()
-            File.WriteAllText(objSrc.DataFolder & "/db-connection.txt", "Server=/run/mysqld/mysqld.sock;Protocol=Unix;User ID=root;Database=" & mstrDb & "s")
-            objSrc.Start()
             SourceServer = New CDatClient With {.FxnServerAddress = objSrc.Address}
             Assert.True(SourceServer.LoginToServer(True), SourceServer.sError)
             Assert.True(SourceServer.SendDadUpdate(True), SourceServer.sError)
@@ -193,7 +147,7 @@ Public Class ToolRunTests
 
         ''' <summary>Runs a statement on the stand-in's database as its administrator would.</summary>
         Friend Sub Sql(ByVal strStatement As String)
-            Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mysql", "-D " & mstrDb) With {.UseShellExecute = False, .RedirectStandardInput = True})
+            Using objMysql As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mysql", "-D " & Srv.Database) With {.UseShellExecute = False, .RedirectStandardInput = True})
                 objMysql.StandardInput.WriteLine(strStatement)
                 objMysql.StandardInput.Close()
                 objMysql.WaitForExit()
@@ -210,17 +164,13 @@ Public Class ToolRunTests
         End Property
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            mtmr.Stop()
+            mobjAnswers.Dispose()
             Threading.Thread.CurrentThread.CurrentCulture = mobjCulture
             Tools.Dispose()
             Srv.Dispose()
             For Each objSrv As AppServerStandIn In mlstOthers
                 objSrv.Dispose()
             Next
-            Try
-                Diagnostics.Process.Start("mysql", "-e ""DROP DATABASE IF EXISTS " & mstrDb & "; DROP DATABASE IF EXISTS " & mstrDb & "s""").WaitForExit()
-            Catch ex As ComponentModel.Win32Exception
-            End Try
         End Sub
     End Class
 

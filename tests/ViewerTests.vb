@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
@@ -61,11 +60,6 @@ Public Class ViewerTests
         File.WriteAllText(strVer & "/roles/admin/orders/form.xml", "<form/>")
     End Sub
 
-    ''' <summary>A click on the button as a user's click runs it, the window shown or not.</summary>
-    Private Shared Sub Click(ByVal btn As Button)
-        GetType(Button).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(btn, New Object() {EventArgs.Empty})
-    End Sub
-
     ''' <summary>
     ''' Runs objAct, which ends in the help window, and gives back the file of the page the help
     ''' window was opened on (closing it), or "message:" when a message box came instead.
@@ -79,7 +73,7 @@ Public Class ViewerTests
                     If frm.Visible AndAlso frm.GetType().Name = "MessageBoxForm" Then
                         tmr.Stop()
                         strShown = "message:"
-                        frm.Controls.OfType(Of Button)().First().PerformClick()
+                        Press(frm)
                         Exit Sub
                     End If
                 Next

@@ -21,9 +21,7 @@ Public Class WizardTests
             Sub(s, e)
                 For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                     If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                        Dim lstBtns = frm.Controls.OfType(Of Button)().ToList()
-                        Dim btn = If(lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes"), lstBtns.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"))
-                        btn.PerformClick()
+                        Press(frm, "Yes", "OK")
                         Exit Sub
                     End If
                 Next

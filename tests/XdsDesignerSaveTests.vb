@@ -14,12 +14,7 @@ Public Class XdsDesignerSaveTests
 
     ''' <summary>The designer as the form starts it (InitWork), with the shipped schema, on a version folder in the work folder copy.</summary>
     Private Function StartDesigner() As CblvDesignXDS
-        mstrWf = CopyOfWorkFolder()
-        RpTransfer.rpData.WorkFolder = mstrWf
-        Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
-        Assert.True(RpTransfer.rpSettings.NewClientApp(True))
-        RpTransfer.rpSettings.AppSettings.BasicReplicFoldersSystem = mstrWf
-        RpTransfer.rpSettings.AppSettings.Changed = False
+        mstrWf = NewAppInCopy()
         Directory.CreateDirectory(mstrWf & "/dev")
         File.WriteAllText(mstrWf & "/dev/config-version.xml", "<config-version><folders><system>" & mstrWf & "</system><version>" & mstrWf & "</version></folders></config-version>")
         Assert.True(RpTransfer.rpSettings.ConfigVer.Load(mstrWf & "\dev"))
@@ -48,10 +43,8 @@ Public Class XdsDesignerSaveTests
         WhenShown(Sub()
                       Dim frm As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
                       If frm Is Nothing Then Exit Sub
-                      ' Mono's message box draws its text itself and keeps it in a field
-                      Dim objField = frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                      objAct(If(objField Is Nothing, frm.Text, CStr(objField.GetValue(frm))))
-                      frm.Controls.OfType(Of Button)().First().PerformClick()
+                      objAct(MessageBoxText(frm))
+                      Press(frm)
                   End Sub)
     End Sub
 
@@ -121,19 +114,8 @@ Public Class XdsDesignerSaveTests
         Assert.True(objDsg.XdsSaveActual(), objDsg.RpError)
 
         ' the version's completion (create-version wizard, first step) on the saved XDS
-        With RpTransfer.rpSettings
-            Directory.CreateDirectory(mstrWf & "/vers")
-            .AppSettings.BasicReplicFoldersAppSyst = mstrWf
-            .AppSettings.BasicReplicFoldersVersions = mstrWf & "\vers"
-            .AppSettings.BasicCustomerDefaultLang = "cs"
-            .AppSettings.VersionsAddVersion("first", "01", "00", "00", "", "0", "ver01-00-00")
-            .AppSettings.Save(mstrWf & "\shop.xcf")
-            .ConfigVer.SetAsNew()
-            Assert.True(.IsPossibleToStartCreation(False), .RpError.Description)
-            .ConfigVer.CreationInputsXDSMain = strXds
-            .ConfigVer.CreationInputsXDSOnlyMain = True
-        End With
-        RpTransfer.rpFrmLdr.Wizard.FormDoing.Create()
+        Directory.CreateDirectory(mstrWf & "/vers")
+        FirstVersionToComplete(mstrWf, mstrWf & "\shop.xcf", strXds)
         Dim objMaster As New CblvCmpMaster
         objMaster.CompleteXDS()
         Assert.True(objMaster.RpError.Number = 0, objMaster.RpError.Description & objMaster.RpError.Reference)
