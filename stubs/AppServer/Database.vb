@@ -218,17 +218,12 @@ Public Module Database
             objMatch = System.Text.RegularExpressions.Regex.Match(strMask, "\bDATEADD\s*\(", RX)
         Loop
 
-        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "-!-|\bdbo\.", RX)
-            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "")
-        Next
-        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bGETDATE\s*\(\s*\)", RX)
-            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "NOW()")
-        Next
-        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bAS\s+N?VARCHAR\s*\)", RX)
-            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "AS CHAR)")
-        Next
-        For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bAS\s+BIGINT\s*\)", RX)
-            objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, "AS SIGNED)")
+        ' The forms that are replaced whole: MS SQL Server's pattern, MariaDB's text.
+        For Each astrForm As String() In {New String() {"-!-|\bdbo\.", ""}, New String() {"\bGETDATE\s*\(\s*\)", "NOW()"},
+                                          New String() {"\bAS\s+N?VARCHAR\s*\)", "AS CHAR)"}, New String() {"\bAS\s+BIGINT\s*\)", "AS SIGNED)"}}
+            For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, astrForm(0), RX)
+                objEdits(objMatch.Index) = New KeyValuePair(Of Integer, String)(objMatch.Length, astrForm(1))
+            Next
         Next
         ' CHARINDEX(find, text, start) searches from 1 for a start up to 1; LOCATE(find, text, 0) finds nothing
         For Each objMatch In System.Text.RegularExpressions.Regex.Matches(strMask, "\bCHARINDEX\s*\(([^()]*),\s*(\d+)\s*\)", RX)
