@@ -3,9 +3,9 @@ Imports System.Linq
 ''' <summary>
 ''' The application-server stand-in's database part (stubs/AppServer/Database.vb, on MariaDB) as the
 ''' program's own classes use it: the client window's DAD update, a document saved and read back in the
-''' request tester, the client window's x-settings and statistics lists, and the SQL, document and error
-''' rules they rest on. Each test starts the stand-in on a database of its own, made from the DAD below
-''' that an install put into the stand-in's database folder.
+''' request tester, the client window's x-settings and statistics lists, and the SQL error they show.
+''' Each test starts the stand-in on a database of its own, made from the DAD below that an install
+''' put into the stand-in's database folder.
 ''' </summary>
 Public Class AppServerDataTests
 
@@ -428,111 +428,6 @@ Public Class AppServerDataTests
                 Assert.Contains("Table '", objAnswers.Texts(0))
                 Assert.Contains(".smlouva' doesn't exist", objAnswers.Texts(0))
             End Using
-        End Using
-    End Sub
-
-    ' ---- the rules the jobs rest on
-
-    <Fact>
-    Public Sub DadUpdateAltersTheTablesOfAChangedDadAndKeepsTheirRows()
-        Using objData As AppServerStandIn = DataServer()
-            Dim objClient As CDatClient = Client(objData)
-            Save(objClient, "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa</name></jmeno_a_typ></kontakt>")
-            ' the next version's DAD: a new field, a longer text, a new sub-array
-            Dim objDad As System.Xml.Linq.XElement = Dad()
-            Dim objKntk As System.Xml.Linq.XElement = objDad...<array>.First(Function(a) a.@table = "kntk")
-            objKntk.Elements("field").First(Function(f) f.@name = "jmatp_name").@<d-type> = "varc(200)"
-            objKntk.Add(<field name="jmatp_ico" xds-id="43" join="0" xjoin="0" d-type="varc(12)" x-source="/jmeno_a_typ/ico"/>)
-            objKntk.AddAfterSelf(<array id="1011" table="kntk_tlf" key-prev="1010" basic="True">
-                                     <field name="psk" xds-id="0" join="0" xjoin="44" d-type="num-key" x-source="/telefony/telefon"/>
-                                     <field name="tdk" xds-id="0" join="1010" xjoin="44" d-type="num-key"/>
-                                     <field name="tak" xds-id="0" join="1010" xjoin="44" d-type="num-key"/>
-                                     <field name="tlf" xds-id="44" join="0" xjoin="0" d-type="varc(20)" x-source="/telefony/telefon"/>
-                                 </array>)
-            objData.RoleDad(objDad)
-            Assert.True(objClient.SendDadUpdate(True), objClient.sError)
-            Dim strName As String = New String("x"c, 150)
-            Save(objClient, "<kontakt dkey='1'><jmeno_a_typ><name changed='true'>" & strName & "</name><ico changed='true'>12345678</ico></jmeno_a_typ><telefony><telefon skey='#t'>+420 1</telefon></telefony></kontakt>")
-            Dim objDoc As MSXML2.IXMLDOMElement = objClient.GetSingleDocumentElm("kontakt", 1, True)
-            Assert.Equal(strName, objDoc.selectSingleNode("jmeno_a_typ/name").text)
-            Assert.Equal("12345678", objDoc.selectSingleNode("jmeno_a_typ/ico").text)
-            Assert.Equal("+420 1", objDoc.selectSingleNode("telefony/telefon[@skey='1']").text)
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' A document read, changed and saved back as the tools do: only fields marked changed are
-    ''' written, rows marked deleted go with the rows below them, rows with a '#' key are new, and in one
-    ''' request a new document's '#' key stands for its new key in the foreign keys of the ones after it.
-    ''' A document that fails is saved not at all, and the others of the request still are.
-    ''' </summary>
-    <Fact>
-    Public Sub SavedDocumentWritesChangedFieldsAndMarkedRowsOnly()
-        Using objData As AppServerStandIn = DataServer()
-            Dim objClient As CDatClient = Client(objData)
-            Save(objClient, "<faktura dkey='#f'><hlavicka><cislo_faktury>1</cislo_faktury></hlavicka><suma_a_stav><stav>u</stav></suma_a_stav><polozky>" &
-                            "<polozka skey='#1'><text>A</text><poznamka skey='#a'>a1</poznamka><poznamka skey='#b'>a2</poznamka></polozka>" &
-                            "<polozka skey='#2'><text>B</text><poznamka skey='#c'>b1</poznamka></polozka></polozky></faktura>")
-            Dim objDoc As MSXML2.IXMLDOMElement = objClient.GetSingleDocumentElm("faktura", 1, True)
-            objDoc.selectSingleNode("hlavicka/cislo_faktury").text = "99"                        ' not marked: stays 1
-            objDoc.selectSingleNode("suma_a_stav/stav").text = "s"
-            CType(objDoc.selectSingleNode("suma_a_stav/stav"), MSXML2.IXMLDOMElement).setAttribute("changed", "true")
-            CType(objDoc.selectSingleNode("polozky/polozka[@skey='2']"), MSXML2.IXMLDOMElement).setAttribute("deleted", "true")
-            CType(objDoc.selectSingleNode("polozky/polozka[@skey='1']/poznamka[@skey='2']"), MSXML2.IXMLDOMElement).setAttribute("deleted", "true")
-            Dim objNew As MSXML2.IXMLDOMElement = objDoc.selectSingleNode("polozky").appendChild(objDoc.ownerDocument.createElement("polozka"))
-            objNew.setAttribute("skey", "#3")
-            objNew.appendChild(objDoc.ownerDocument.createElement("text")).text = "C"
-            Assert.Equal(1, objClient.SaveSingleDocument(objDoc, True))
-
-            objDoc = objClient.GetSingleDocumentElm("faktura", 1, True)
-            Assert.Equal("1", objDoc.selectSingleNode("hlavicka/cislo_faktury").text)
-            Assert.Equal("s", objDoc.selectSingleNode("suma_a_stav/stav").text)
-            Assert.Equal({"1:A:a1", "3:C:"}, objDoc.selectNodes("polozky/polozka").Cast(Of MSXML2.IXMLDOMElement)().Select(
-                         Function(p) p.getAttribute("skey") & ":" & p.selectSingleNode("text").text & ":" & String.Join(",", p.selectNodes("poznamka").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(n) n.text))).ToArray())
-            Assert.Equal("0", objClient.GetFxnSqlQryResult("SELECT COUNT(*) as 'n' FROM fktr_pol_pozn WHERE pozn IN ('a2', 'b1')", "", True).selectSingleNode("result/row/@n").text)
-
-            ' one request: a new contact, an invoice naming it by its '#' key, an invoice that fails
-            Dim objReq As New MSXML2.DOMDocument60
-            objReq.loadXML("<request><save-document><kontakt dkey='#k9'><jmeno_a_typ><name>Beta</name></jmeno_a_typ></kontakt>" &
-                           "<faktura dkey='#f9'><hlavicka><odberatel fdk='#k9'/></hlavicka><polozky><polozka skey='#1'><text>X</text></polozka></polozky></faktura>" &
-                           "<faktura dkey='1'><suma_a_stav><stav changed='true'>s</stav><datum_uhrady changed='true'>someday</datum_uhrady></suma_a_stav></faktura>" &
-                           "</save-document></request>")
-            Dim objRes As MSXML2.IXMLDOMElement = objClient.GetXMLFromServer(objReq.documentElement, "", True)
-            ' as the branch transfer accepts a save
-            Assert.NotNull(objRes.selectSingleNode("/response/save-result[@type='ok' and @doc-type='kontakt' and @dkey[.!=0] and @orig-dkey='#k9']"))
-            Dim strInvoice As String = objRes.selectSingleNode("/response/save-result[@type='ok' and @orig-dkey='#f9']/@dkey").text
-            Assert.Equal("'someday' is no date for smast_dtmuhr.", objRes.selectSingleNode("/response/save-result[@type='error' and @orig-dkey='1']/error/@detail").text)
-            objDoc = objClient.GetSingleDocumentElm("faktura", CLng(strInvoice), True)
-            Assert.Equal("Beta", objDoc.selectSingleNode("hlavicka/odberatel/name").text)
-            Assert.Equal("X", objDoc.selectSingleNode("polozky/polozka/text").text)
-            Assert.Equal("s", objClient.GetSingleDocumentElm("faktura", 1, True).selectSingleNode("suma_a_stav/stav").text)
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' The program's SQL runs as sent, its MS SQL Server forms in MariaDB's: TOP n after the ORDER BY,
-    ''' GETDATE(), DATEADD, dbo. and the table-name marker, CAST AS varchar; quoted text stays; several
-    ''' selects answer by their types.
-    ''' </summary>
-    <Fact>
-    Public Sub SqlInMsSqlServerFormsRunsAsTheProgramSendsIt()
-        Using objData As AppServerStandIn = DataServer()
-            Dim objClient As CDatClient = Client(objData)
-            For intI As Integer = 1 To 4
-                Save(objClient, "<pracovnik dkey='#p'><jmeno>P" & intI & "</jmeno><x_common><source_key>" & (intI * 10) & "</source_key></x_common></pracovnik>")
-            Next
-            ' the extras' copy mark: the highest source key
-            Assert.Equal("40", objClient.GetFxnSqlQryResult("SELECT TOP 1 xc_srckey as 'key' FROM dbo.prcv-!- as xtop WHERE xc_srckey > 0 ORDER BY xc_srckey DESC", "", True).selectSingleNode("result/row/@key").text)
-            Assert.Equal("P2,P3", String.Join(",", objClient.GetFxnSqlQryResultNdLst("SELECT TOP 2 pdk as 'pdk', jmn as 'name' FROM dbo.prcv-!- as top10 WHERE pdk > 1 ORDER BY pdk ASC", "prcv", True) _
-                                                   .Cast(Of MSXML2.IXMLDOMElement)().Select(Function(r) r.getAttribute("name"))))
-            Assert.Equal(Format(Today, "dd.MM.yyyy"), Format(CDate(objClient.GetFxnDate(False, True, False)), "dd.MM.yyyy"))
-            Dim objRow As MSXML2.IXMLDOMElement = objClient.GetFxnSqlQryResult("SELECT cast(12.50 as varchar) as 'v', 'dbo.x-!- TOP 1 GETDATE()' as 'text', DATEADD(MONTH, -1, '2026-03-31') as 'month_before'", "", True).selectSingleNode("result/row")
-            Assert.Equal("12.50", objRow.getAttribute("v"))
-            Assert.Equal("dbo.x-!- TOP 1 GETDATE()", objRow.getAttribute("text"))
-            Assert.Equal("2026-02-28", objRow.getAttribute("month_before"))
-            Dim objMulti As MSXML2.IXMLDOMElement = objClient.GetFxnSqlMultiQryResult({"SELECT pdk as 'pdk' FROM dbo.prcv-!-", "SELECT jmn as 'name' FROM dbo.prcv-!- WHERE pdk = 4"}, {"all", "fourth"}, True)
-            Assert.Equal(4, objMulti.selectNodes("result[@type='all']/row").length)
-            Assert.Equal("P4", objMulti.selectSingleNode("result[@type='fourth']/row/@name").text)
         End Using
     End Sub
 

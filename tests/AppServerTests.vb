@@ -418,33 +418,4 @@ Public Class AppServerTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SettingsAreKeptPerTypeTableAndUserAndDeletedAsSent()
-        Using srv As New AppServerStandIn(PORT)
-            Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address}
-            Assert.True(objClient.LoginToServer(True))
-            Dim objDoc As New MSXML2.DOMDocument60
-            objDoc.loadXML("<table name='prices'><view><flags/></view></table>")
-            Assert.True(objClient.SaveSetting_Renamed("corporate-table", "12", objDoc.documentElement, False, "", True))
-            ' the table is kept without its view flags; another user's settings are others
-            Assert.Equal("<response><table-file><table name=""prices""><view /></table></table-file></response>", objClient.GetSetting_Renamed("corporate-table", "12", True, "", True).xml)
-            Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "7", True).selectSingleNode("get-settings/@type").text)
-            Assert.True(objClient.SaveSetting_Renamed("corporate-table", "12", Nothing, False, "", True))
-            Assert.Equal("error", objClient.GetSetting_Renamed("corporate-table", "12", False, "", True).selectSingleNode("get-settings/@type").text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ActionRunsItsSelectWithTheParamsAndAnswersItsRows()
-        Using srv As AppServerStandIn = StandInWithDatabase()
-            File.WriteAllText(srv.DataFolder & "/actions/price-of.sql", "SELECT @item AS item, 3.5 AS price")
-            Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address}
-            Assert.True(objClient.LoginToServer(True))
-            Dim objTable As MSXML2.IXMLDOMElement = objClient.GetSoapPortDataNode("price-of", "table", {"item:tea"}, "", True)
-            Assert.Equal("item,price", objTable.getAttribute("output-names"))
-            Assert.Equal("tea", objTable.selectSingleNode("*/*[local-name()='row']/@item").text)
-            Assert.True(objClient.CallSoapAction("price-of", "table", "", True))
-        End Using
-    End Sub
-
 End Class

@@ -55,7 +55,10 @@ Public Class ViewerTests
         File.WriteAllText(strVer & "/development/config-version.xml", "<config-version><creation><status>0</status></creation></config-version>")
         File.WriteAllText(strVer & "/development/xds.xml", "<XDS><Final_Definitions><Definition_Group><DocumentDef><name>orders</name><content><area name='head'/></content></DocumentDef><DocumentDef><name>invoices</name><content/></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         File.WriteAllText(strVer & "/roles/admin/doc-list.xml", "<document-list><document name='orders'/><document name='invoices'/></document-list>")
-        File.WriteAllText(strVer & "/roles/admin/role.xds", "<XDS><Final_Definitions><Definition_Group><DocumentDef><name>orders</name></DocumentDef></Definition_Group></Final_Definitions></XDS>")
+        ' the role's XDS under the name the pages step gives it (system.xcf's output/roles/xds)
+        Dim docSystem As New Xml.XmlDocument
+        docSystem.Load(mstrRootIO & "/wf/system.xcf")
+        File.WriteAllText(strVer & "/roles/admin/" & docSystem.SelectSingleNode("/system_settings/files/output/roles/xds").InnerText, "<XDS><Final_Definitions><Definition_Group><DocumentDef><name>orders</name></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         File.WriteAllText(strVer & "/roles/admin/orders/structure.xml", "<structure/>")
         File.WriteAllText(strVer & "/roles/admin/orders/form.xml", "<form/>")
     End Sub
