@@ -315,7 +315,7 @@ Friend Class CblvToolCsvExport : Implements _CblvToolCLASS
             RpTransfer.rpU.AddStringToArray(strParams, mobjPrmsCsv.GetFirstLineItem(lngI) & ":" & mobjPrmsCsv.Items(lngI), False, False, False)
          Next
       End If
-      sortTabElm = ftTransfer.fTools.Client.GetSoapPortDataNode(mstrPortName, "table", strParams, "", False, True)
+      sortTabElm = ftTransfer.fTools.Client.GetSoapPortDataNode(mstrPortName, "table", strParams, "", True, True)
       'now writing:
       If sortTabElm Is Nothing Then
          ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolCsvExport", 2, 7, 1, False) & InpValue("port-name") & ftTransfer.ftLang("CblvToolCsvExport", 2, 7, 2, False), False)

@@ -399,7 +399,7 @@ Class CblvToolLookForXdsIds
 				Call objTgtElm.setAttribute("i:in", strTabId & ":" & strSettId & ";")
 			Else
 				Call objTgtElm.setAttribute("i:cnt", CStr(CLng(objTgtElm.getAttribute("i:cnt")) + 1))
-				Call objTgtElm.setAttribute("i:in", RpTransfer.rpU.SubstrBefore(objTgtElm.getAttribute("i:in"), ";") & ";" & strTabId & ":" & strSettId)
+				Call objTgtElm.setAttribute("i:in", objTgtElm.getAttribute("i:in") & strTabId & ":" & strSettId & ";")
 			End If
 			' Once a make-document element is passed, the flag stays on for its whole subtree.
 			Call CollectOneNode(objTgtElm, objSettElm, strTabId, (blnMakeDocPar Or (strSettType = "make-document")))

@@ -308,6 +308,33 @@ Public Class ToolRunTests
     End Sub
 
 
+    ''' <summary>
+    ''' CSV export through a port the server doesn't hold: the tool says so, and Run (shared by all
+    ''' the tools) is enabled again for the next run.
+    ''' </summary>
+    <Fact>
+    Public Sub CsvExportOfAnUnknownPortSaysSoAndRunWorksAgain()
+        Using objBench As New ToolsBench
+            objBench.Save("<invoice dkey='#1'><general><number>F-1</number></general></invoice>")
+            File.WriteAllText(objBench.Srv.DataFolder & "/actions/invoices.sql", "SELECT gnrl_nmbr as 'number' FROM invc WHERE xc_del = 0")
+            Dim strOut As String = Path.Combine(objBench.Wf, "csv-out")
+            Directory.CreateDirectory(strOut)
+            objBench.PickTool("csv-export")
+            objBench.SetInput("export-type", "port")
+            objBench.SetInput("output-folder", strOut)
+            objBench.SetInput("output-file", "invoices.csv")
+            objBench.SetInput("port-name", "no-such-port")
+            objBench.RunCommand("export-data")
+            Assert.Contains("no-such-port", objBench.Info)
+            Assert.True(objBench.Tools.cmdOption01.Enabled)
+
+            objBench.SetInput("port-name", "invoices")
+            objBench.RunCommand("export-data")
+            Assert.Equal({"F-1"}, File.ReadAllLines(strOut & "/invoices.csv"))
+        End Using
+    End Sub
+
+
     <Fact>
     Public Sub AddAttachsUploadsTheFilesAsAdditionsOfTheDocumentsTheirNamesNumber()
         Using objBench As New ToolsBench
@@ -400,6 +427,30 @@ Public Class ToolRunTests
             Assert.Equal("5", CStr(objFound.selectSingleNode("/found-ids/table/@id").text))
             Assert.Equal(1, objFound.selectNodes("/found-ids/table").length)
             Assert.Equal(1, objFound.selectNodes("/found-ids/table/id[@value='" & strTotal & "']/occurre/column").length)
+        End Using
+    End Sub
+
+
+    ''' <summary>
+    ''' With no ids the tool writes a summary: each element of the tables' settings lists, in its
+    ''' i:in, every table that has it.
+    ''' </summary>
+    <Fact>
+    Public Sub LookForXdsIdsSummaryListsEveryTableWhoseSettingsNameTheElement()
+        Using objBench As New ToolsBench
+            For Each strId As String In {"5", "6", "7"}
+                objBench.Save("<x_item_shared dkey='#1'><general><auto_id>" & strId & "</auto_id><root_type>corporate</root_type><item_type>t</item_type></general></x_item_shared>")
+                objBench.SaveSettings("corporate-table", strId, "<table-file><table id='" & strId & "'><view><sorting/></view></table></table-file>")
+            Next
+            Dim strTarget As String = Path.Combine(objBench.Wf, "summary.xml")
+            objBench.PickTool("look-for-xds-ids")
+            objBench.SetInput("root-type", "corporate")
+            objBench.SetInput("id-list", "")
+            objBench.SetInput("target-file", strTarget)
+            objBench.RunCommand("look-for-xds-ids")
+            Dim objSummary As New MSXML2.DOMDocument60
+            Assert.True(objSummary.load(strTarget))
+            Assert.Equal("5:;6:;7:;", CStr(CType(objSummary.selectSingleNode("/table/view"), MSXML2.IXMLDOMElement).getAttribute("i:in")))
         End Using
     End Sub
 
