@@ -456,13 +456,14 @@ Partial Friend Class CblvCrpSelectNode
                         strJoinName = strJoinName & strFlJnArrNm & ".tak = " & strLefJoin & ".psk" & varLogTabStrng
                     End If
                 Else
-                    '--- if the "to" array is the foreign table, then the join name is made with the "from" table pdk and the "from" array join-key    
+                    '--- if the "to" array is the foreign table, then the join name is made with the "to" table pdk and the "to" array join-key (else the "from" array's)
                     If objToArrNd.getAttribute("foreign-main") = "True" Then
                         ' A foreign-main array joins on its pdk, other arrays on psk. Both match
-                        ' the previous array's join-key column.
-                        strJoinName = strJoinName & strFlJnArrNm & ".pdk = " & strLefJoin & ("." + objFlArrNd.getAttribute("join-key"))
+                        ' the column named by the joined array's join-key (where the DAD writes it),
+                        ' else by the previous array's.
+                        strJoinName = strJoinName & strFlJnArrNm & ".pdk = " & strLefJoin & ("." + IIf(IsDBNull(objToArrNd.getAttribute("join-key")), objFlArrNd.getAttribute("join-key"), objToArrNd.getAttribute("join-key")))
                     Else
-                        strJoinName = strJoinName & strFlJnArrNm & ".psk = " & strLefJoin & ("." + objFlArrNd.getAttribute("join-key"))
+                        strJoinName = strJoinName & strFlJnArrNm & ".psk = " & strLefJoin & ("." + IIf(IsDBNull(objToArrNd.getAttribute("join-key")), objFlArrNd.getAttribute("join-key"), objToArrNd.getAttribute("join-key")))
                     End If
                 End If
             End If

@@ -397,6 +397,52 @@ Public Class CreateVersionTests
         End Using
     End Sub
 
+    ''' <summary>In the complete-XDS window that objOpen opens: the path typed and applied (Enter), then "use".</summary>
+    Private Shared Sub PickPath(ByVal objOpen As Control, ByVal strPath As String)
+        WhenShown(Sub()
+                      RpTransfer.rpFrmLdr.ViewComplXDS.txtPath.Text = strPath
+                      RpTransfer.rpFrmLdr.ViewComplXDS.SetViewByPath()
+                      Click(RpTransfer.rpFrmLdr.ViewComplXDS.cmdUseRef)
+                  End Sub)
+        Click(objOpen)
+    End Sub
+
+    <Fact>
+    Public Sub SqlSelectMakerJoinsAForeignDocumentOnTheKeyColumnTheDadNames()
+        Using srv As New AppServerStandIn(PORT, , "bld_cv")
+            Dim strApp As String = NewShopApp(strAddress:=srv.Address)
+            StartVersion(strApp)
+            AddRoleInRolesWindow()
+            BuildUpToPages()
+            RpTransfer.rpData.SubfldOfSelectVers = "ver01-01-01"
+            ' frmMain.cmdAppSQL: userid and mail_profile of users, the latter joined to x_mail_profile's name; make the query; close (save? No)
+            Dim strSql As String = ""
+            WhenShown(Sub()
+                          With Global.sellaVan.My.MyProject.Forms.frmSqlSelectMaker
+                              PickPath(.cmdAdd, "users/login/userid")
+                              PickPath(.cmdAdd, "users/person/mail_profile")
+                              PickPath(.cmdJoinFrgn, "x_mail_profile/general/name")
+                              Click(.cmdMakeQry)
+                              strSql = .txtResultSelect.Text
+                              Click(.cmdClose)
+                          End With
+                      End Sub)
+            mqueAnswers.Enqueue("No")
+            Using objWindows As New WindowsSeen, frm As New frmMain
+                WithAnswers(Sub() Click(frm.cmdAppSQL))
+            End Using
+            RpTransfer.rpFrmLdr.ViewComplXDSLoaded = False   ' disposed with the windows seen
+            Dim strKey As String = DevFile(strApp, "ver01-01-01", "dad.xml").selectSingleNode("//document[@name='users']/array[@foreign-main='True']/@join-key").text
+            Assert.Matches("ON T\w+\.pdk = T\w+\." & strKey & "\s*$", strSql)
+            ' the query runs on the server's tables made by the DAD update of the role's DAD
+            srv.RoleDad(Xml.Linq.XElement.Load(strApp & "/versions/ver01-01-01/roles/R0000001/dad.xml"))
+            Dim objClient As New CDatClient With {.FxnServerAddress = srv.Address}
+            Assert.True(objClient.SendDadUpdate(True), objClient.sError)
+            Assert.NotNull(objClient.GetFxnSqlQryResult(strSql, , True))
+            Assert.Equal("", objClient.sError)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub InstallThatFailsAtTheEndOfTheWizardsRunShowsItsErrorAndLeavesTheVersionOpen()
         Dim strApp As String = NewShopApp(blnConfirmClose:=True)
