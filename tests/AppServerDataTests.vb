@@ -3,9 +3,10 @@ Imports System.Linq
 ''' <summary>
 ''' The application-server stand-in's database part (stubs/AppServer/Database.vb, on MariaDB) as the
 ''' program's own classes use it: the client window's DAD update, a document saved and read back in the
-''' request tester, the client window's x-settings and statistics lists, and the SQL error they show.
-''' Each test starts the stand-in on a database of its own, made from the DAD below that an install
-''' put into the stand-in's database folder.
+''' request tester, the client window's x-settings and statistics lists, its x-settings transfer, and the
+''' SQL error they show.
+''' Each test starts the stand-in on a database of its own, made from the DAD below (the x-settings
+''' transfer: the DAD a version build makes) that an install put into the stand-in's database folder.
 ''' </summary>
 Public Class AppServerDataTests
 
@@ -274,6 +275,58 @@ Public Class AppServerDataTests
                       End Sub)
             Click(frm.cmdXSettings)
             Assert.Equal({"max_rows (numb): 1000", "title (varc): Shop"}, astrItems)
+            CloseClientWindow(frm)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The client window's x-settings transfer, on the x_settings table of the DAD that a version build makes
+    ''' from the shipped system XDS: from a second server, the settings the target lacks are added, without
+    ''' their values when the values are not taken (No), and taking them (Yes) updates a differing value. The
+    ''' transfer window shows the target's list, then the source's.
+    ''' </summary>
+    <Fact>
+    Public Sub XSettingsTransferAddsTheMissingSettingsAndWithTheValuesUpdatesADifferingOne()
+        Dim strApp As String = CreateVersionTests.NewShopApp()
+        CreateVersionTests.StartVersion(strApp)
+        CreateVersionTests.AssertDone(CreateVersionTests.RunStep(New CblvCmpMaster))
+        CreateVersionTests.AssertDone(CreateVersionTests.RunStep(New CblvCrdMaster))
+        Dim objDad As System.Xml.Linq.XElement = System.Xml.Linq.XElement.Load(strApp & "/versions/ver01-01-01/development/dad.xml")
+        Dim Setting As Func(Of String, String, String, String, String) =
+            Function(strName, strType, strElm, strValue) "<x_settings dkey='#1'><identification><label>" & strName & "</label><name>" & strName & "</name><group>0</group></identification>" &
+                "<setting><data_type>" & strType & "</data_type><" & strElm & ">" & strValue & "</" & strElm & "></setting></x_settings>"
+        Using objData As AppServerStandIn = DataServer(objDad), objSource As AppServerStandIn = DataServer(objDad, PORT + 1)
+            Dim objSrcClient As CDatClient = Client(objSource)
+            Save(objSrcClient, Setting("max_rows", "numb", "number_value", "250"))
+            Save(objSrcClient, Setting("title", "varc", "varchar_value", "Shop"))
+            Save(objSrcClient, Setting("vat_rate", "decm", "decimal_value", "21"))
+            Dim frm As frmFxnClient = OpenClientWindow(objData)
+            Assert.True(frm.Client.SendDadUpdate(True))
+            Save(frm.Client, Setting("max_rows", "numb", "number_value", "100"))
+            Save(frm.Client, Setting("title", "varc", "varchar_value", "Shop"))
+            Dim lstLists As New List(Of String)
+            Dim strValues As String = ""
+            Using objAnswers As New Answerer(objSource.Address, objSource.Address)
+                ' the transfer window, its list kept: "update" (the last time "close"); the answers: the
+                ' source's address, combined authentication No, and on the source's list the values strValues
+                Dim tmr As New Timer With {.Interval = 200}
+                AddHandler tmr.Tick, Sub()
+                                         Dim dlg As dlgXSettsTransfer = Application.OpenForms.OfType(Of dlgXSettsTransfer)().FirstOrDefault(Function(f) f.Visible)
+                                         If dlg Is Nothing Then Exit Sub
+                                         lstLists.Add(String.Join(", ", dlg.lstXSettings.Items.Cast(Of Object)()))
+                                         objAnswers.Buttons = {If(dlg.SourceMode, strValues, "No")}
+                                         If strValues = "" Then dlg.cmdClose.PerformClick() Else dlg.cmdUpdate.PerformClick()
+                                     End Sub
+                tmr.Start()
+                For Each strValues In {"No", "Yes", ""}
+                    Click(frm.cmdXSettings)
+                Next
+                tmr.Stop()
+            End Using
+            ' added without its value, vat_rate has the DAD's default
+            Dim strSource As String = "max_rows (numb): 250, title (varc): Shop, vat_rate (decm): 21.0000"
+            Assert.Equal({"max_rows (numb): 100, title (varc): Shop", strSource,
+                          "max_rows (numb): 100, title (varc): Shop, vat_rate (decm): 0.0000", strSource, strSource}, lstLists)
             CloseClientWindow(frm)
         End Using
     End Sub

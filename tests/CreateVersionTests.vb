@@ -124,7 +124,7 @@ Public Class CreateVersionTests
     ''' strAddress, asking before a version is closed or not; its XDS is the shop XDS, with or without the
     ''' users-register document. Returns the application's folder.
     ''' </summary>
-    Private Shared Function NewShopApp(Optional ByVal strFirstVersion As String = "No", Optional ByVal blnUsers As Boolean = True, Optional ByVal blnConfirmClose As Boolean = False,
+    Friend Shared Function NewShopApp(Optional ByVal strFirstVersion As String = "No", Optional ByVal blnUsers As Boolean = True, Optional ByVal blnConfirmClose As Boolean = False,
                                        Optional ByVal strAddress As String = "https://www.shop.example") As String
         Dim strWf As String = CopyOfWorkFolder()
         Dim strApp As String = strWf & "\shop"
@@ -160,7 +160,7 @@ Public Class CreateVersionTests
     End Function
 
     ''' <summary>Opens the application and its last version as the wizard's start does, with the shop XDS as input.</summary>
-    Private Shared Sub StartVersion(ByVal strApp As String, Optional ByVal blnOpen As Boolean = True)
+    Friend Shared Sub StartVersion(ByVal strApp As String, Optional ByVal blnOpen As Boolean = True)
         If blnOpen Then
             RpTransfer.rpSettings.AppSettings.Changed = False
             Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
@@ -175,12 +175,12 @@ Public Class CreateVersionTests
     End Sub
 
     ''' <summary>Runs one step's job as its wizard page does and gives its error.</summary>
-    Private Shared Function RunStep(ByVal objJob As _CMainCLASS) As CError
+    Friend Shared Function RunStep(ByVal objJob As _CMainCLASS) As CError
         WithAnswers(Sub() objJob.StartDoing())
         Return objJob.RpError
     End Function
 
-    Private Shared Sub AssertDone(ByVal objError As CError)
+    Friend Shared Sub AssertDone(ByVal objError As CError)
         Assert.True(objError.Number = 0, objError.Number & " " & objError.Description & vbLf & String.Join(vbLf, mlstShown))
     End Sub
 
