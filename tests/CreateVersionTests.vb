@@ -244,8 +244,8 @@ Public Class CreateVersionTests
         Next
         Dim objMatch As New MSXML2.DOMDocument60
         Assert.True(objMatch.load(strRole & "/match-docs.xml"))
-        ' product, users and the system documents x_mail_profile, x_item_shared and x_action_register (the tools read the last two)
-        Assert.Equal(5, objMatch.selectNodes("/role-match/role-doc-list/document[@by-version='01-01-01' and @ed-code>0]").length)
+        ' product, users and the system documents x_mail_profile, x_item_shared, x_action_register and x_settings (the tools read x_item_shared and x_action_register)
+        Assert.Equal(6, objMatch.selectNodes("/role-match/role-doc-list/document[@by-version='01-01-01' and @ed-code>0]").length)
         ' every labelled segment has its own text variable: areas carry ids as elements do
         Dim objLang As New MSXML2.DOMDocument60
         Assert.True(objLang.load(strRole & "/users/hr-lang.xml"))
@@ -415,6 +415,7 @@ Public Class CreateVersionTests
             AddRoleInRolesWindow()
             BuildUpToPages()
             RpTransfer.rpData.SubfldOfSelectVers = "ver01-01-01"
+            RpTransfer.rpFrmLdr.ViewComplXDSLoaded = False   ' a complete-XDS window of this application's version, as after a start
             ' frmMain.cmdAppSQL: userid and mail_profile of users, the latter joined to x_mail_profile's name; make the query; close (save? No)
             Dim strSql As String = ""
             WhenShown(Sub()
