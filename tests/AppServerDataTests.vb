@@ -4,9 +4,9 @@ Imports System.Linq
 ''' The application-server stand-in's database part (stubs/AppServer/Database.vb, on MariaDB) as the
 ''' program's own classes use it: the client window's DAD update, a document saved and read back in the
 ''' request tester, the client window's x-settings and statistics lists, its x-settings transfer, and the
-''' SQL error they show.
-''' Each test starts the stand-in on a database of its own, made from the DAD below (the x-settings
-''' transfer: the DAD a version build makes) that an install put into the stand-in's database folder.
+''' SQL error they show. Each test starts the stand-in on a database of its own, made from the DAD below
+''' (for the transfer, the DAD a version build makes) that an install put into the stand-in's database
+''' folder.
 ''' </summary>
 Public Class AppServerDataTests
 
