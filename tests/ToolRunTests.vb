@@ -273,10 +273,11 @@ Public Class ToolRunTests
 
     ''' <summary>
     ''' CSV export through a port (an action of the server, with a parameter line) and by the DAD (a
-    ''' file per table of the documents, with the table's fields as columns).
+    ''' file per table of the documents, with the table's fields as columns). A port the server doesn't
+    ''' hold: the tool says so, and Run (shared by all the tools) works again for the next run.
     ''' </summary>
     <Fact>
-    Public Sub CsvExportWritesAPortsRowsAndTheDadsTables()
+    Public Sub CsvExportSaysSoOfAnUnknownPortAndWritesAPortsRowsAndTheDadsTables()
         Using objBench As New ToolsBench
             objBench.Save("<invoice dkey='#1'><general><number>F-1</number><qty>3</qty></general></invoice>" &
                           "<invoice dkey='#2'><general><number>F-2</number><qty>1</qty></general></invoice>" &
@@ -288,6 +289,11 @@ Public Class ToolRunTests
             objBench.SetInput("export-type", "port")
             objBench.SetInput("output-folder", strOut)
             objBench.SetInput("output-file", "invoices.csv")
+            objBench.SetInput("port-name", "no-such-port")
+            objBench.RunCommand("export-data")
+            Assert.Contains("no-such-port", objBench.Info)
+            Assert.True(objBench.Tools.cmdOption01.Enabled)
+
             objBench.SetInput("port-name", "invoices")
             objBench.SetInput("params", "minqty" & vbCrLf & "2")
             objBench.SetInput("insert-head", "true")
@@ -304,33 +310,6 @@ Public Class ToolRunTests
             Assert.Equal(3, File.ReadAllText(strOut & "/invc.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None).Length)
             Assert.False(File.Exists(strOut & "/invc_xc_add.csv"))   ' the additions only with incl-xadds
             Assert.False(File.Exists(strOut & "/xishd.csv"))         ' the system documents only with incl-xsyst
-        End Using
-    End Sub
-
-
-    ''' <summary>
-    ''' CSV export through a port the server doesn't hold: the tool says so, and Run (shared by all
-    ''' the tools) is enabled again for the next run.
-    ''' </summary>
-    <Fact>
-    Public Sub CsvExportOfAnUnknownPortSaysSoAndRunWorksAgain()
-        Using objBench As New ToolsBench
-            objBench.Save("<invoice dkey='#1'><general><number>F-1</number></general></invoice>")
-            File.WriteAllText(objBench.Srv.DataFolder & "/actions/invoices.sql", "SELECT gnrl_nmbr as 'number' FROM invc WHERE xc_del = 0")
-            Dim strOut As String = Path.Combine(objBench.Wf, "csv-out")
-            Directory.CreateDirectory(strOut)
-            objBench.PickTool("csv-export")
-            objBench.SetInput("export-type", "port")
-            objBench.SetInput("output-folder", strOut)
-            objBench.SetInput("output-file", "invoices.csv")
-            objBench.SetInput("port-name", "no-such-port")
-            objBench.RunCommand("export-data")
-            Assert.Contains("no-such-port", objBench.Info)
-            Assert.True(objBench.Tools.cmdOption01.Enabled)
-
-            objBench.SetInput("port-name", "invoices")
-            objBench.RunCommand("export-data")
-            Assert.Equal({"F-1"}, File.ReadAllLines(strOut & "/invoices.csv"))
         End Using
     End Sub
 
