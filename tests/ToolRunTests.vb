@@ -197,6 +197,34 @@ Public Class ToolRunTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Columns with a format in the id line: an unknown format stops the file with a word of it;
+    ''' dec(2) (work-folder/tools/csv-import/temps/formats.xsl) and the built-in keyList are imported.
+    ''' </summary>
+    <Fact>
+    Public Sub CsvImportSaysSoOfAnUnknownFormatAndImportsTheFormattedColumns()
+        Using objBench As New ToolsBench
+            Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
+            Directory.CreateDirectory(strIn)
+            Dim strNumber As String = CsvIds(objBench, "invoice", "/general/number")
+            File.WriteAllText(strIn & "/f.csv", strNumber & "-abc(1)" & vbCrLf & "Number" & vbCrLf & "2,5" & vbCrLf)
+            objBench.PickTool("csv-import")
+            objBench.SetInput("doc-name", "invoice")
+            objBench.SetInput("input-folder", strIn)
+            objBench.SetInput("file-mask", "*.csv")
+            objBench.SetInput("separator", ";")
+            objBench.SetInput("with-head", "true")
+            objBench.RunCommand("import-data")
+            Assert.Contains("abc(1).", objBench.Info)
+            Assert.True(File.Exists(strIn & "/f.csv"))
+
+            File.WriteAllText(strIn & "/f.csv", strNumber & "-dec(2);" & CsvIds(objBench, "invoice", "/x_common/label") & "-keyList" & vbCrLf & "Number;Keys" & vbCrLf & "2,5;1, 02,x,3" & vbCrLf)
+            objBench.RunCommand("import-data")
+            Assert.Equal({"gnrl_nmbr=2.50;xc_lbl=1,2,3"}, objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', xc_lbl as 'xc_lbl' FROM dbo.invc-!- ORDER BY pdk"))
+            Assert.False(File.Exists(strIn & "/f.csv"), objBench.Info)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DuplicityReducerRemovesTheDuplicateAndMovesItsReferencesToTheKeptDocument()
         Using objBench As New ToolsBench
