@@ -397,6 +397,53 @@ Public Class CreateVersionTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Documents of the kinds whose files the pages step starts from templates of their own, then the files made
+    ''' in the role folder: orders' schemas (xsd-type, protocol-on), a view of orders, a pseudo document of orders,
+    ''' and a single (a lines row) and a multi (a parts row within a lines row) specific node into orders.
+    ''' </summary>
+    Private Shared ReadOnly KIND_DOCS As String() = {
+        "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><schemas>xsd-type:complete; protocol-on:true</schemas><content>" &
+        "<area name='general' label='General'><element name='code' label='Code' data='type:varchar'/></area>" &
+        "<area name='lines' label='Lines' repetition='type:user'><element name='item' label='Item' data='type:varchar'/>" &
+        "<area name='parts' label='Parts' repetition='type:user'><element name='part' label='Part' data='type:varchar'/></area></area></content>" &
+        "<services><area name='general' label='General'><element name='code' label='Code'/></area><area name='lines' label='Lines'><element name='item' label='Item'/><area name='parts' label='Parts'><element name='part' label='Part'/></area></area></services></DocumentDef>",
+        "<DocumentDef><name>order_view</name><label>Order view</label><group>shop</group><view-of>orders</view-of><content>" &
+        "<area name='general' label='General' view-of='/general'><element name='code' label='Code' view-of='/general/code'/></area></content></DocumentDef>",
+        "<DocumentDef><name>order_pseudo</name><label>Order pseudo</label><group>shop</group><pseudo>of:orders;varchar:code</pseudo><content>" &
+        "<area name='general' label='General'><element name='code' label='Code' data='type:varchar' pseudo-source='select:orders:/general/code'/></area></content></DocumentDef>",
+        "<DocumentDef><name>pick_line</name><label>Pick line</label><group>shop</group><content>" &
+        "<area name='general' label='General'><element name='line' label='Line' data='type:key' source='foreign:orders:/lines/item'/></area></content></DocumentDef>",
+        "<DocumentDef><name>pick_part</name><label>Pick part</label><group>shop</group><content>" &
+        "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>"}
+    Private Shared ReadOnly KIND_FILES As String() = {"orders/schema.xml", "orders/action-protocol.xml", "order_view/load-view.xml", "order_view/save-view.xml",
+                                                      "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml"}
+
+    <Fact>
+    Public Sub PagesAndInstallMakeEachDocumentKindsFilesFromTheTemplates()
+        Using srv As New AppServerStandIn(PORT, , "bld_cv")
+            Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
+            File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC & String.Join("", KIND_DOCS)))
+            RpTransfer.rpSettings.AppSettings.Changed = False
+            Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+            AddRoleInRolesWindow()
+            With RpTransfer.rpSettings.AppSettings
+                .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
+                .BasicServerFoldersDatabase = srv.DataFolder & "/database"
+                .Save()
+            End With
+            ' the install: go on (Yes); close the version now? No, so its role folder stays
+            mqueAnswers.Enqueue("Yes")
+            mqueAnswers.Enqueue("No")
+            RunCreateVersionWizard(New CStepsCreateVersion)
+            Assert.False(mlstShown.Any(Function(m) m.StartsWith("error")), String.Join(vbLf, mlstShown))
+            For Each strFile As String In KIND_FILES
+                Assert.True(File.Exists(strApp & "/versions/ver01-01-01/roles/R0000001/" & strFile), strFile)
+                Assert.True(File.Exists(srv.DataFolder & "/site/roles/R0000001/" & strFile), "installed " & strFile)
+            Next
+        End Using
+    End Sub
+
     ''' <summary>In the complete-XDS window that objOpen opens: the path typed and applied (Enter), then "use".</summary>
     Private Shared Sub PickPath(ByVal objOpen As Control, ByVal strPath As String)
         WhenShown(Sub()
