@@ -397,6 +397,68 @@ Public Class CreateVersionTests
         End Using
     End Sub
 
+    ' ---- issue 32, part b: an interface, a mapping to an application and a second language ----
+    ''' <summary>The product is mapped to the order of the application erp (its code to the order's number) and has an
+    ''' interface prodintf of its code; the XDS gets the interface's definition and a document note in English too.</summary>
+    Private Const I32B_PRODUCT As String = "<mapp-to-app application='erp' document='order' purpose='erp'/><services><area name='prodintf' interface='true' take-from='/general'>" &
+        "<area name='common' take-from='/x_common'/><area name='goods' take-from='/general'><element name='code'/></area></area></services>"
+    Private Const I32B_INTF As String = "<Interface_Definitions><Interface_Defs_Group><InterfaceDef><name>prodintf</name><label>Product interface</label><content>" &
+        "<area name='common' take-from='/x_common'/><area name='goods'><element name='code' label='Code' data='type:varchar'/></area></content></InterfaceDef></Interface_Defs_Group></Interface_Definitions>"
+    Private Const I32B_NOTE As String = "<DocumentDef><name>note</name><label>Note</label><group>shop</group><lang code='en' label='Memo'/><content><area name='main' label='Main'>" &
+        "<lang code='en' label='Body'/><element name='text' label='Text' data='type:varchar'><lang code='en' label='Wording'/></element></area></content></DocumentDef>"
+    Private Const I32B_ORDER_XSD As String = "<xsd:schema xmlns:xsd='http://www.w3.org/2001/XMLSchema'><xsd:element name='order'><xsd:complexType><xsd:sequence>" &
+        "<xsd:element name='number' type='xsd:string'/></xsd:sequence></xsd:complexType></xsd:element></xsd:schema>"
+
+    ''' <summary>strXml transformed by the stylesheet in file strXsl.</summary>
+    Private Shared Function I32bTransform(ByVal strXml As String, ByVal strXsl As String) As MSXML2.DOMDocument60
+        Dim objIn As New MSXML2.DOMDocument60, objXsl As New MSXML2.DOMDocument60
+        I32bTransform = New MSXML2.DOMDocument60
+        Assert.True(objIn.loadXML(strXml) And objXsl.load(strXsl), strXsl)
+        objIn.transformNodeToObject(objXsl, I32bTransform)
+    End Function
+
+    <Fact>
+    Public Sub PagesAndInstallMakeTheInterfaceMappingAndLanguageFiles()
+        Using srv As New AppServerStandIn(PORT, , "bld_cv")
+            Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
+            File.WriteAllText(strApp & "/shop.xds", File.ReadAllText(strApp & "/shop.xds").Replace("<content><area name='general'", I32B_PRODUCT & "<content><area name='general'") _
+                              .Replace("data='type:varchar'/><element name='price'", "data='type:varchar'><mapp-to ref=':erp:/number'/></element><element name='price'") _
+                              .Replace("</Definition_Group>", I32B_NOTE & "</Definition_Group>").Replace("</XDS>", I32B_INTF & "</XDS>"))
+            ' the application settings list erp, whose order its app-types folder describes
+            Directory.CreateDirectory(strApp & "/app-types/erp")
+            File.WriteAllText(strApp & "/app-types/erp/order.schema", I32B_ORDER_XSD)
+            RpTransfer.rpSettings.AppSettings.Changed = False
+            Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+            AddRoleInRolesWindow()
+            With RpTransfer.rpSettings.AppSettings
+                .SetApplication("erp")
+                .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
+                .BasicServerFoldersDatabase = srv.DataFolder & "/database"
+                .Save()
+            End With
+            StartVersion(strApp, False)
+            BuildUpToPages()
+            mqueAnswers.Enqueue("Yes")
+            mqueAnswers.Enqueue("No")
+            AssertDone(RunStep(New CblvInsMaster))
+            ' the role's files made from the templates, and their copies on the server
+            Dim strRole As String = strApp & "/versions/ver01-01-01/roles/R0000001/"
+            Dim strSite As String = srv.DataFolder & "/site/roles/R0000001/"
+            For Each strFile As String In {"prodintf/intf-src-temp.xml", "product/mapp-get.xml", "product/mapp-set.xml"}
+                Assert.Equal(File.ReadAllText(strRole & strFile), File.ReadAllText(strSite & strFile))
+            Next
+            Const PRODUCT As String = "<document-set><product dkey='5'><general><code>A1</code></general></product></document-set>"
+            Assert.Equal("A1", I32bTransform(PRODUCT, strSite & "prodintf/intf-src-temp.xml").selectSingleNode("/document-set/prodintf[@dkey='5' and @dtype='product']/goods/code").text)
+            Assert.Equal("A1", I32bTransform(PRODUCT, strSite & "product/mapp-get.xml").selectSingleNode("/pack/order/number").text)
+            Assert.NotNull(I32bTransform("<order><number>A1</number></order>", strSite & "product/mapp-set.xml").selectSingleNode("/request/save-document/product"))
+            ' the note's menu: the default one, and the English one made by its stylesheet
+            Dim strMenu As String = File.ReadAllText(strSite & "note/menus.xml")
+            Assert.Contains("label=""Text""", strMenu)
+            Assert.Equal("Wording", I32bTransform(strMenu, strSite & "note/menus-en.xsl").selectSingleNode("//sub[@name='text']/@label").text)
+        End Using
+    End Sub
+    ' ---- end of issue 32, part b ----
+
     ''' <summary>In the complete-XDS window that objOpen opens: the path typed and applied (Enter), then "use".</summary>
     Private Shared Sub PickPath(ByVal objOpen As Control, ByVal strPath As String)
         WhenShown(Sub()

@@ -1,7 +1,8 @@
 <?xml version='1.0' encoding='utf-8'?>
 <!-- A role's document list (roles/<role>/match-docs.xml) from the role's XDS. The codes are the sums of the ids of
      the document's editable, selectable and read-only parts: two roles with the same codes see the same document.
-     The program sets the three variables before each transform. -->
+     ext-purposes lists its mappings' purposes (the install copies their files). The program sets the three
+     variables before each transform. -->
 <xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>
   <xsl:output method='xml' encoding='utf-8'/>
   <xsl:variable name='actualVersion' select="''"/>
@@ -25,6 +26,14 @@
           <xsl:otherwise><xsl:value-of select='$actualVersion'/></xsl:otherwise>
         </xsl:choose>
       </xsl:attribute>
+      <xsl:if test="mapp-to-app/@purpose[.!='']">
+        <xsl:attribute name='ext-purposes'>
+          <xsl:for-each select="mapp-to-app/@purpose[.!='']">
+            <xsl:if test='position() &gt; 1'>,</xsl:if>
+            <xsl:value-of select='normalize-space(.)'/>
+          </xsl:for-each>
+        </xsl:attribute>
+      </xsl:if>
       <xsl:copy-of select='@updating'/>
     </document>
   </xsl:template>
