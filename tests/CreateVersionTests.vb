@@ -400,7 +400,8 @@ Public Class CreateVersionTests
     ''' <summary>
     ''' Documents of the kinds whose files the pages step starts from templates of their own, then the files made
     ''' in the role folder: orders' schemas (xsd-type, protocol-on), a view of orders, a pseudo document of orders,
-    ''' and a single (a lines row) and a multi (a parts row within a lines row) specific node into orders.
+    ''' a single (a lines row) and a multi (a parts row within a lines row) specific node into orders; below, the
+    ''' product's interface and mapping and a note in a second language.
     ''' </summary>
     Private Shared ReadOnly KIND_DOCS As String() = {
         "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><schemas>xsd-type:complete; protocol-on:true</schemas><content>" &
@@ -417,17 +418,43 @@ Public Class CreateVersionTests
         "<DocumentDef><name>pick_part</name><label>Pick part</label><group>shop</group><content>" &
         "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>"}
     Private Shared ReadOnly KIND_FILES As String() = {"orders/schema.xml", "orders/action-protocol.xml", "order_view/load-view.xml", "order_view/save-view.xml",
-                                                      "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml"}
+                                                      "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml",
+                                                      "prodintf/intf-src-temp.xml", "product/mapp-get.xml", "product/mapp-set.xml"}
+
+    ''' <summary>The product is mapped to the order of the application erp (its code to the order's number) and has an
+    ''' interface prodintf of its code; the XDS gets the interface's definition and a document note in English too.</summary>
+    Private Const KIND_PRODUCT As String = "<mapp-to-app application='erp' document='order' purpose='erp'/><services><area name='prodintf' interface='true' take-from='/general'>" &
+        "<area name='common' take-from='/x_common'/><area name='goods' take-from='/general'><element name='code'/></area></area></services>"
+    Private Const KIND_INTF As String = "<Interface_Definitions><Interface_Defs_Group><InterfaceDef><name>prodintf</name><label>Product interface</label><content>" &
+        "<area name='common' take-from='/x_common'/><area name='goods'><element name='code' label='Code' data='type:varchar'/></area></content></InterfaceDef></Interface_Defs_Group></Interface_Definitions>"
+    Private Const KIND_NOTE As String = "<DocumentDef><name>note</name><label>Note</label><group>shop</group><lang code='en' label='Memo'/><content><area name='main' label='Main'>" &
+        "<lang code='en' label='Body'/><element name='text' label='Text' data='type:varchar'><lang code='en' label='Wording'/></element></area></content></DocumentDef>"
+    Private Const KIND_ORDER_XSD As String = "<xsd:schema xmlns:xsd='http://www.w3.org/2001/XMLSchema'><xsd:element name='order'><xsd:complexType><xsd:sequence>" &
+        "<xsd:element name='number' type='xsd:string'/></xsd:sequence></xsd:complexType></xsd:element></xsd:schema>"
+
+    ''' <summary>strXml transformed by the stylesheet in file strXsl.</summary>
+    Private Shared Function Transformed(ByVal strXml As String, ByVal strXsl As String) As MSXML2.DOMDocument60
+        Dim objIn As New MSXML2.DOMDocument60, objXsl As New MSXML2.DOMDocument60
+        Transformed = New MSXML2.DOMDocument60
+        Assert.True(objIn.loadXML(strXml) And objXsl.load(strXsl), strXsl)
+        objIn.transformNodeToObject(objXsl, Transformed)
+    End Function
 
     <Fact>
     Public Sub PagesAndInstallMakeEachDocumentKindsFilesFromTheTemplates()
         Using srv As New AppServerStandIn(PORT, , "bld_cv")
             Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
-            File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC & String.Join("", KIND_DOCS)))
+            File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC & String.Join("", KIND_DOCS)).Replace("<content><area name='general'", KIND_PRODUCT & "<content><area name='general'") _
+                              .Replace("data='type:varchar'/><element name='price'", "data='type:varchar'><mapp-to ref=':erp:/number'/></element><element name='price'") _
+                              .Replace("</Definition_Group>", KIND_NOTE & "</Definition_Group>").Replace("</XDS>", KIND_INTF & "</XDS>"))
+            ' the application settings list erp, whose order its app-types folder describes
+            Directory.CreateDirectory(strApp & "/app-types/erp")
+            File.WriteAllText(strApp & "/app-types/erp/order.schema", KIND_ORDER_XSD)
             RpTransfer.rpSettings.AppSettings.Changed = False
             Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
             AddRoleInRolesWindow()
             With RpTransfer.rpSettings.AppSettings
+                .SetApplication("erp")
                 .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
                 .BasicServerFoldersDatabase = srv.DataFolder & "/database"
                 .Save()
@@ -441,6 +468,16 @@ Public Class CreateVersionTests
                 Assert.True(File.Exists(strApp & "/versions/ver01-01-01/roles/R0000001/" & strFile), strFile)
                 Assert.True(File.Exists(srv.DataFolder & "/site/roles/R0000001/" & strFile), "installed " & strFile)
             Next
+            ' what the interface source, the mapping's get and set and the note's menu stylesheet make
+            Dim strSite As String = srv.DataFolder & "/site/roles/R0000001/"
+            Const PRODUCT As String = "<document-set><product dkey='5'><general><code>A1</code></general></product></document-set>"
+            Assert.Equal("A1", Transformed(PRODUCT, strSite & "prodintf/intf-src-temp.xml").selectSingleNode("/document-set/prodintf[@dkey='5' and @dtype='product']/goods/code").text)
+            Assert.Equal("A1", Transformed(PRODUCT, strSite & "product/mapp-get.xml").selectSingleNode("/pack/order/number").text)
+            Assert.NotNull(Transformed("<order><number>A1</number></order>", strSite & "product/mapp-set.xml").selectSingleNode("/request/save-document/product"))
+            ' the note's menu: the default one, and the English one made by its stylesheet
+            Dim strMenu As String = File.ReadAllText(strSite & "note/menus.xml")
+            Assert.Contains("label=""Text""", strMenu)
+            Assert.Equal("Wording", Transformed(strMenu, strSite & "note/menus-en.xsl").selectSingleNode("//sub[@name='text']/@label").text)
         End Using
     End Sub
 
