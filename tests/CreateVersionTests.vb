@@ -444,9 +444,9 @@ Public Class CreateVersionTests
     Public Sub PagesAndInstallMakeEachDocumentKindsFilesFromTheTemplates()
         Using srv As New AppServerStandIn(PORT, , "bld_cv")
             Dim strApp As String = NewShopApp(blnConfirmClose:=True, strAddress:=srv.Address)
-            File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC & String.Join("", KIND_DOCS)).Replace("<content><area name='general'", KIND_PRODUCT & "<content><area name='general'") _
+            File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC).Replace("<content><area name='general'", KIND_PRODUCT & "<content><area name='general'") _
                               .Replace("data='type:varchar'/><element name='price'", "data='type:varchar'><mapp-to ref=':erp:/number'/></element><element name='price'") _
-                              .Replace("</Definition_Group>", KIND_NOTE & "</Definition_Group>").Replace("</XDS>", KIND_INTF & "</XDS>"))
+                              .Replace("</Definition_Group>", String.Join("", KIND_DOCS) & KIND_NOTE & "</Definition_Group>").Replace("</XDS>", KIND_INTF & "</XDS>"))
             ' the application settings list erp, whose order its app-types folder describes
             Directory.CreateDirectory(strApp & "/app-types/erp")
             File.WriteAllText(strApp & "/app-types/erp/order.schema", KIND_ORDER_XSD)
