@@ -179,17 +179,10 @@ Public Class ToolRunTests
     <Fact>
     Public Sub CsvImportSavesEachLineAsADocumentAndRemovesTheFile()
         Using objBench As New ToolsBench
-            Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
-            Directory.CreateDirectory(strIn)
+            Dim strIn As String = PickCsvImport(objBench)
             ' the id line names the fields (xds-ids of the invoice's structure), the next line heads them; a blank line gives no document
             Dim strIds As String = CsvIds(objBench, "invoice", "/general/number", "/general/qty", "/general/price")
             File.WriteAllText(strIn & "/a.csv", strIds & vbCrLf & "Number;Qty;Price" & vbCrLf & "F-1;3;2,50" & vbCrLf & vbCrLf & "F-2;1;10" & vbCrLf & vbCrLf)
-            objBench.PickTool("csv-import")
-            objBench.SetInput("doc-name", "invoice")
-            objBench.SetInput("input-folder", strIn)
-            objBench.SetInput("file-mask", "*.csv")
-            objBench.SetInput("separator", ";")
-            objBench.SetInput("with-head", "true")
             objBench.RunCommand("import-data")
             Assert.Equal({"gnrl_nmbr=F-1;gnrl_qty=3;gnrl_prc=2.50", "gnrl_nmbr=F-2;gnrl_qty=1;gnrl_prc=10.00"},
                          objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', gnrl_qty as 'gnrl_qty', gnrl_prc as 'gnrl_prc' FROM dbo.invc-!- ORDER BY pdk"))
@@ -204,16 +197,9 @@ Public Class ToolRunTests
     <Fact>
     Public Sub CsvImportSaysSoOfAnUnknownFormatAndImportsTheFormattedColumns()
         Using objBench As New ToolsBench
-            Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
-            Directory.CreateDirectory(strIn)
+            Dim strIn As String = PickCsvImport(objBench)
             Dim strNumber As String = CsvIds(objBench, "invoice", "/general/number")
             File.WriteAllText(strIn & "/f.csv", strNumber & "-abc(1)" & vbCrLf & "Number" & vbCrLf & "2,5" & vbCrLf)
-            objBench.PickTool("csv-import")
-            objBench.SetInput("doc-name", "invoice")
-            objBench.SetInput("input-folder", strIn)
-            objBench.SetInput("file-mask", "*.csv")
-            objBench.SetInput("separator", ";")
-            objBench.SetInput("with-head", "true")
             objBench.RunCommand("import-data")
             Assert.Contains("abc(1).", objBench.Info)
             Assert.True(File.Exists(strIn & "/f.csv"))
@@ -641,6 +627,19 @@ Public Class ToolRunTests
         objBench.SetInput("indicator-b", CsvIds(objBench, "customer", "/general/city"))
         objBench.RunCommand("run-reducer")
     End Sub
+
+    ''' <summary>csv-import picked for invoices from the *.csv files, headed and separated by ";", of a new folder, which it gives.</summary>
+    Private Shared Function PickCsvImport(ByVal objBench As ToolsBench) As String
+        Dim strIn As String = Path.Combine(objBench.Wf, "csv-in")
+        Directory.CreateDirectory(strIn)
+        objBench.PickTool("csv-import")
+        objBench.SetInput("doc-name", "invoice")
+        objBench.SetInput("input-folder", strIn)
+        objBench.SetInput("file-mask", "*.csv")
+        objBench.SetInput("separator", ";")
+        objBench.SetInput("with-head", "true")
+        Return strIn
+    End Function
 
     ''' <summary>The xds-ids of fields of a document's structure (from its role folder), as a CSV id line.</summary>
     Private Shared Function CsvIds(ByVal objBench As ToolsBench, ByVal strDoc As String, ByVal ParamArray astrWays() As String) As String
