@@ -24,7 +24,7 @@ Public Class XdsDesignerDataTests
         Dim strWf As String = NewAppInCopy()
         Directory.CreateDirectory(strWf & "/app/vers")
         File.WriteAllText(strWf & "/app/shop.xds", "<XDS><Group_Definitions/><Element_Templates><Element_Defs_Group><ElementDef><name>price</name></ElementDef></Element_Defs_Group></Element_Templates>" &
-                          "<Final_Definitions><Definition_Group><DocumentDef><name>orders</name><label>Orders</label><content/></DocumentDef></Definition_Group></Final_Definitions></XDS>")
+                          "<Final_Definitions><Definition_Group><DocumentDef><name>orders</name><label>Orders</label><lang code='de' label='Bestellungen'/><content/></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         FirstVersionToComplete(strWf & "\app", strWf & "\app\app.xcf", strWf & "\app\shop.xds")
         Using objWindows As New WindowsSeen, frm As New frmMain
             Click(frm.cmdAppXdsDesigner)
@@ -38,6 +38,7 @@ Public Class XdsDesignerDataTests
             Assert.Matches("<table width=""400"">.*<td>ElementDef</td><td>price</td>.*<td>DocumentDef</td><td>orders</td>", Html(objDsg.NvgGetDefListHtml(400)))
             Dim strDef As String = Html(objDsg.NvgGetDefHtml(RpTransfer.rpU.GetNodeIndexRef(objDsg.NvgGetElemByRef("//DocumentDef[name='orders']")), 300))
             Assert.Matches("<table width=""300"">.*<td>name</td><td>orders</td>.*<td>label</td><td>Orders</td>", strDef)
+            Assert.Contains("<td>lang</td><td>code=de label=Bestellungen</td>", strDef)
             Assert.DoesNotContain("price", strDef)
             Assert.Equal("<h4>Data (data)</h4><p>type length max-length min-length total-digits fraction-digits nullable currency min-inclusive max-inclusive min-exclusive max-exclusive pattern</p>", Html(objDsg.HlpGetPropHelpHtml("data")).Trim())
         End Using
