@@ -192,7 +192,8 @@ Public Class ToolRunTests
 
     ''' <summary>
     ''' Columns with a format in the id line: an unknown format stops the file with a word of it;
-    ''' dec(2) (work-folder/tools/csv-import/temps/formats.xsl) and the built-in keyList are imported.
+    ''' dec(2) (work-folder/tools/csv-import/temps/formats.xsl) and the built-in keyList are imported;
+    ''' an empty dec(2) cell, of a text or a number column, is imported as an empty column.
     ''' </summary>
     <Fact>
     Public Sub CsvImportSaysSoOfAnUnknownFormatAndImportsTheFormattedColumns()
@@ -204,9 +205,9 @@ Public Class ToolRunTests
             Assert.Contains("abc(1).", objBench.Info)
             Assert.True(File.Exists(strIn & "/f.csv"))
 
-            File.WriteAllText(strIn & "/f.csv", strNumber & "-dec(2);" & CsvIds(objBench, "invoice", "/x_common/label") & "-keyList" & vbCrLf & "Number;Keys" & vbCrLf & "2,5;1, 02,x,3" & vbCrLf)
+            File.WriteAllText(strIn & "/f.csv", strNumber & "-dec(2);" & CsvIds(objBench, "invoice", "/general/price") & "-dec(2);" & CsvIds(objBench, "invoice", "/x_common/label") & "-keyList" & vbCrLf & "Number;Price;Keys" & vbCrLf & "2,5;7;1, 02,x,3" & vbCrLf & ";;4" & vbCrLf)
             objBench.RunCommand("import-data")
-            Assert.Equal({"gnrl_nmbr=2.50;xc_lbl=1,2,3"}, objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', xc_lbl as 'xc_lbl' FROM dbo.invc-!- ORDER BY pdk"))
+            Assert.Equal({"gnrl_nmbr=2.50;gnrl_prc=7.00;xc_lbl=1,2,3", "gnrl_nmbr=;xc_lbl=4"}, objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', gnrl_prc as 'gnrl_prc', xc_lbl as 'xc_lbl' FROM dbo.invc-!- ORDER BY pdk"))
             Assert.False(File.Exists(strIn & "/f.csv"), objBench.Info)
         End Using
     End Sub

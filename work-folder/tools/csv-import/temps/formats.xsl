@@ -7,9 +7,9 @@
   </xsl:template>
   <xsl:template match='@format|@f-params|@imp-val'/>
   <xsl:template match="*[@format='dec']">
-    <xsl:copy><xsl:apply-templates select='@*'/><xsl:call-template name='dec'/></xsl:copy>
+    <xsl:copy><xsl:apply-templates select='@*'/><xsl:if test="@imp-val != ''"><xsl:call-template name='dec'/></xsl:if></xsl:copy>
   </xsl:template>
-  <!-- dec(n): the number (decimal comma or point) with n decimals, e.g. dec(2) of 2,5 is 2.50 -->
+  <!-- dec(n): the number (decimal comma or point) with n decimals, e.g. dec(2) of 2,5 is 2.50; an empty cell stays empty -->
   <xsl:template name='dec'>
     <xsl:value-of select="format-number(translate(@imp-val, ',', '.'), substring('0.0000000000', 1, 1 + (@f-params &gt; 0) + @f-params))"/>
   </xsl:template>
