@@ -571,7 +571,7 @@ Public Class ToolRunTests
         Using objBench As New ToolsBench
             Dim lngFolder As Long = objBench.Save("<x_item_shared dkey='#f'><general><auto_id>30</auto_id><item_type>f</item_type><system_name>shop</system_name><root_type>corporate</root_type></general><access><on_brimeria>true</on_brimeria></access></x_item_shared>")(0)
             objBench.SaveSettings("corporate-table", "30", "<table-file><table id='30'/></table-file>")
-            ' a table of the folder: its key column has no width (not shown), each other column ("name:label:template") names its column template
+            ' a table of the folder: its key column has no width (not shown), each other column ("name:label:template", "...:separ" a separ-line one) names its column template
             Dim objAddTable As Action(Of String, String, String, String()) =
                 Sub(strId, strDoc, strView, astrCols)
                     objBench.Save("<x_item_shared dkey='#t'><general><auto_id>" & strId & "</auto_id><item_type>t</item_type><system_name>t" & strId & "</system_name><display_label>" & strDoc & "s</display_label><root_type>corporate</root_type>" &
@@ -579,19 +579,19 @@ Public Class ToolRunTests
                     Dim strCols As String = "<column id-label='pdk' col-label='Key' width='0'/>"
                     Dim strWhens As String = "<xsl:when test=""name()='pdk'""><xsl:call-template name='_numb'/></xsl:when>"
                     For Each astrCol() As String In astrCols.Select(Function(c) c.Split(":"c))
-                        strCols &= "<column id-label='" & astrCol(0) & "' col-label='" & astrCol(1) & "' width='60'/>"
+                        strCols &= "<column id-label='" & astrCol(0) & "' col-label='" & astrCol(1) & "' width='60'" & If(astrCol.Length > 3, " separ-line='true'", "") & "/>"
                         strWhens &= "<xsl:when test=""name()='" & astrCol(0) & "'""><xsl:call-template name='" & astrCol(2) & "'/></xsl:when>"
                     Next
                     objBench.SaveSettings("corporate-table", strId, "<table-file><table id='" & strId & "' doc-type='" & strDoc & "'><select><columns>" & strCols & "</columns></select>" &
                                           "<view>" & strView & "<sorting/><xsl:choose xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & strWhens & "</xsl:choose></view></table></table-file>")
                 End Sub
             objAddTable("31", "invoice", "", {"number:Number:_varc", "qty:Qty:_numb"})
-            objAddTable("32", "customer", "<public/>", {"name:Name:_varc", "city:City:_varc"})
+            objAddTable("32", "customer", "<public/>", {"name:Name:_varc", "city:City:_varc:separ"})
             objBench.Save("<invoice dkey='#1'><general><number>F-1</number><qty>3</qty></general></invoice><invoice dkey='#2'><general><number>F-2</number><qty>1</qty></general></invoice>" &
                           "<customer dkey='#3'><general><name>Alfa</name><city>Brno</city></general></customer>")
             Dim objTables As New Dictionary(Of String, String()) From {
                 {"31", {"SELECT pdk as 'pdk', gnrl_nmbr as 'number', gnrl_qty as 'qty' FROM dbo.invc-!- ORDER BY pdk", "Number|Qty;F-1|3;F-2|1"}},
-                {"32", {"SELECT pdk as 'pdk', gnrl_name as 'name', gnrl_city as 'city' FROM dbo.cstm-!- ORDER BY pdk", "Name|City;Alfa|Brno"}}}
+                {"32", {"SELECT pdk as 'pdk', gnrl_name as 'name', gnrl_city as 'city' FROM dbo.cstm-!- ORDER BY pdk", "Name;Alfa;City: Brno"}}}
             Dim strXslt As String = objBench.Srv.DataFolder & "/site/brimeria/xslt"
             objBench.PickTool("brimeria-creator")
             objBench.SetInput("ids-to-create", "30")

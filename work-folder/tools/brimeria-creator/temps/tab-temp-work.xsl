@@ -95,6 +95,21 @@
   <xsl:template name='blockSubhead'>
     <tr><th colspan='{$colCount + $selects}'><xsl:apply-templates select='@*[name()=$delimE]'/></th></tr>
   </xsl:template>
+  <xsl:template name='_separ_line'>
+    <xsl:param name='idLabel'/>
+    <xsl:param name='title'/>
+    <xsl:param name='cell' select="'td'"/>
+    <xsl:variable name='col' select="substring-before(substring-after($idLabel, '('), ')')"/>
+    <xsl:choose>
+      <xsl:when test="$cell='td' and not($separLineOff='yes')">
+        <xsl:if test="@*[contains($idLabel, concat('(', name(), ')')) and .!='']"><tr><td colspan='{$colCount + $selects}'><xsl:call-template name='_separ_line'><xsl:with-param name='idLabel' select='$idLabel'/><xsl:with-param name='title' select='$title'/><xsl:with-param name='cell' select="'span'"/></xsl:call-template></td></tr></xsl:if>
+      </xsl:when>
+      <xsl:when test="$col!=''">
+        <xsl:for-each select="@*[name()=$col and .!='']"><xsl:element name='{$cell}'><span class='label'><xsl:value-of select="substring-before(concat($title, '|'), '|')"/>: </span><xsl:value-of select='.'/></xsl:element></xsl:for-each>
+        <xsl:call-template name='_separ_line'><xsl:with-param name='idLabel' select="substring-after($idLabel, ')')"/><xsl:with-param name='title' select="substring-after($title, '|')"/><xsl:with-param name='cell' select='$cell'/></xsl:call-template>
+      </xsl:when>
+    </xsl:choose>
+  </xsl:template>
   <xsl:template name='blockSubtotals'>
     <tr/>
   </xsl:template>
