@@ -427,8 +427,8 @@ PrepFoldErr:
                 If strActiType <> "" Then
                     arrActions = Split(strActiType, ",")
                     For intLast = 0 To UBound(arrActions)
-                        Call .CopyTo(strRlsRoot, "doc-mapp-set", strRlsFldR, strDocName, 0, arrActions(intLast), True, False, "")
-                        Call .CopyTo(strRlsRoot, "doc-mapp-get", strRlsFldR, strDocName, 0, arrActions(intLast), True, False, "")
+                        Call .CopyTo(strRlsRoot, "doc-mapp-set", strRlsFldR, strDocName, 0, arrActions(intLast), True, False, strAddFileR)
+                        Call .CopyTo(strRlsRoot, "doc-mapp-get", strRlsFldR, strDocName, 0, arrActions(intLast), True, False, strAddFileR)
                     Next
                 End If
 

@@ -185,7 +185,7 @@ Partial Friend Class CblvCrpDocEnclosure
         ' A single-element column always has a fixed width of 400, so the table width is 400 in
         ' this branch.
         intTableWidth = 400
-        strAlign = rXdU.GetAlignByDType(objSpecNdElement.getAttribute("d-type"))
+        strAlign = rXdU.GetAlignByDType(objSpecNdInRootDef.getAttribute("d-type"))
         'header cell of the column
         objNewTElement = RpU.InsertElm(objSpecNdInTTitleElement, "TD", False, Nothing, "", False)
         ' Clicking the header calls sortBy in the parent window with "E" followed by the schema id
@@ -207,7 +207,7 @@ Partial Friend Class CblvCrpDocEnclosure
         objNewDivElement.setAttribute("style", "width:400px")
         objNewDivElement.setAttribute("class", "prevVal")
         objXslAttribElement = RpU.InsertElm(objNewDivElement, "xsl:call-template", False, Nothing, "", False)
-        strXSLTName = CStr(objSpecNdElement.getAttribute("xslt"))
+        strXSLTName = CStr(objSpecNdInRootDef.getAttribute("xslt"))
         objXslAttribElement.setAttribute("name", strXSLTName)
         ' The list always starts with a comma and each name is added only once. The copy loop
         ' below reads it back from index 1.

@@ -183,7 +183,7 @@ Partial Class CblvCrpDocEnclosure
             ' The body table width is the sum of the column widths. For example, columns of 80 and
             ' 120 give a body of 200 and a head of 215.
             bytTotTbodyWidth += bytWidth
-            strAlign = RpTransfer.rXdU.GetAlignByDType(objCrrntSpecNode.getAttribute("d-type"))
+            strAlign = RpTransfer.rXdU.GetAlignByDType(objCrrntSrcNode.getAttribute("d-type"))
 
             objNewTbodyTDElmnt = objNewTheadTRElmnt.appendChild(objNewTemplate.CreateElement("TD"))
 
@@ -214,7 +214,7 @@ Partial Class CblvCrpDocEnclosure
                                                                  "/" & strDocName &
                                         "/" & RpTransfer.rpU.SubstrAfter(RpTransfer.rXdU.ConvertXDSPathToReference(objCrrntSpecNode.getAttribute("xsource-way")),
                                                                          "/content/"))
-            strCurrXslt = objCrrntSpecNode.getAttribute("xslt")
+            strCurrXslt = objCrrntSrcNode.getAttribute("xslt")
             'CREATE TEXT COLUMN CALLTEMPLATES
             RpTransfer.rpU.InsertXSLCallTemplate(objNewConverterElmnt, strCurrXslt, "value", strRelSegmPath, "", "", False, False, False)
 

@@ -131,7 +131,7 @@ Optional ByRef blnSpecForeignItem As Boolean = False, Optional ByRef strLabels()
             rXdU.SetLangProperty(objSubElement, strCode, "label", strLabels(lngCsPos), False)
             rXdU.SetLangProperty(objSubElement, strCode, "descr", TypeDesc(strCode) & rpLang("CblvCrpXDSSegment", 7, 6, 1, True, strCode, False) & rXdU.GetLangProperty(mobjSegmElm, "descr", strCode, False), False)
             If SegmentType = "element" Then
-                objSubElement.setAttribute("lbl-path", strParentLabelWays(lngCsPos) + IIf(Repeatable, " " & ChrW(173) & " ", " - ") & strLabels(lngCsPos))
+                rXdU.SetLangProperty(objSubElement, strCode, "lbl-path", strParentLabelWays(lngCsPos) + IIf(Repeatable, " " & ChrW(173) & " ", " - ") & strLabels(lngCsPos), False)
             End If
         Next lngCsPos
         objSubElement.setAttribute("menu", strSubMenu)

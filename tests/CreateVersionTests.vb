@@ -184,10 +184,11 @@ Public Class CreateVersionTests
         Assert.True(objError.Number = 0, objError.Number & " " & objError.Description & vbLf & String.Join(vbLf, mlstShown))
     End Sub
 
-    ''' <summary>The roles window (cmdAppRoleList): add a role, OK.</summary>
-    Private Shared Sub AddRoleInRolesWindow()
+    ''' <summary>The roles window (cmdAppRoleList): add a role, with its secrecy level where given, OK.</summary>
+    Private Shared Sub AddRoleInRolesWindow(Optional ByVal strSecrecyLev As String = "")
         WhenShown(Sub()
                       RpTransfer.rpFrmLdr.RolesEdit.cmdAddRole.PerformClick()
+                      If strSecrecyLev <> "" Then RpTransfer.rpFrmLdr.RolesEdit.txtSecrecyLev.Text = strSecrecyLev
                       RpTransfer.rpFrmLdr.RolesEdit.cmdOK.PerformClick()
                   End Sub)
         RpTransfer.rpFrmLdr.RolesEdit.ShowDialog()
@@ -422,13 +423,13 @@ Public Class CreateVersionTests
                                                       "prodintf/intf-src-temp.xml", "product/mapp-get.xml", "product/mapp-set.xml"}
 
     ''' <summary>The product is mapped to the order of the application erp (its code to the order's number) and has an
-    ''' interface prodintf of its code; the XDS gets the interface's definition and a document note in English too.</summary>
+    ''' interface prodintf of its code; the XDS gets the interface's definition and a document note in German too.</summary>
     Private Const KIND_PRODUCT As String = "<mapp-to-app application='erp' document='order' purpose='erp'/><services><area name='prodintf' interface='true' take-from='/general'>" &
         "<area name='common' take-from='/x_common'/><area name='goods' take-from='/general'><element name='code'/></area></area></services>"
     Private Const KIND_INTF As String = "<Interface_Definitions><Interface_Defs_Group><InterfaceDef><name>prodintf</name><label>Product interface</label><content>" &
         "<area name='common' take-from='/x_common'/><area name='goods'><element name='code' label='Code' data='type:varchar'/></area></content></InterfaceDef></Interface_Defs_Group></Interface_Definitions>"
-    Private Const KIND_NOTE As String = "<DocumentDef><name>note</name><label>Note</label><group>shop</group><lang code='en' label='Memo'/><content><area name='main' label='Main'>" &
-        "<lang code='en' label='Body'/><element name='text' label='Text' data='type:varchar'><lang code='en' label='Wording'/></element></area></content></DocumentDef>"
+    Private Const KIND_NOTE As String = "<DocumentDef><name>note</name><label>Note</label><group>shop</group><lang code='de' label='Notiz'/><content><area name='main' label='Main'>" &
+        "<lang code='de' label='Inhalt'/><element name='text' label='Text' data='type:varchar'><lang code='de' label='Wortlaut'/></element></area></content></DocumentDef>"
     Private Const KIND_ORDER_XSD As String = "<xsd:schema xmlns:xsd='http://www.w3.org/2001/XMLSchema'><xsd:element name='order'><xsd:complexType><xsd:sequence>" &
         "<xsd:element name='number' type='xsd:string'/></xsd:sequence></xsd:complexType></xsd:element></xsd:schema>"
 
@@ -452,9 +453,12 @@ Public Class CreateVersionTests
             File.WriteAllText(strApp & "/app-types/erp/order.schema", KIND_ORDER_XSD)
             RpTransfer.rpSettings.AppSettings.Changed = False
             Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+            ' two roles seeing the same documents (the first role's level), and German as the application's other language
             AddRoleInRolesWindow()
+            AddRoleInRolesWindow("100")
             With RpTransfer.rpSettings.AppSettings
                 .SetApplication("erp")
+                .BasicCustomerAddOtherLang("de")
                 .BasicServerFoldersWebRoot = srv.DataFolder & "/site"
                 .BasicServerFoldersDatabase = srv.DataFolder & "/database"
                 .Save()
@@ -467,6 +471,8 @@ Public Class CreateVersionTests
             For Each strFile As String In KIND_FILES
                 Assert.True(File.Exists(strApp & "/versions/ver01-01-01/roles/R0000001/" & strFile), strFile)
                 Assert.True(File.Exists(srv.DataFolder & "/site/roles/R0000001/" & strFile), "installed " & strFile)
+                ' the second role's documents are the same as the first's: the install takes them from the first's folder
+                Assert.True(File.Exists(srv.DataFolder & "/site/roles/R0000002/" & strFile), "installed for R0000002 " & strFile)
             Next
             ' what the interface source, the mapping's get and set and the note's menu stylesheet make
             Dim strSite As String = srv.DataFolder & "/site/roles/R0000001/"
@@ -474,10 +480,22 @@ Public Class CreateVersionTests
             Assert.Equal("A1", Transformed(PRODUCT, strSite & "prodintf/intf-src-temp.xml").selectSingleNode("/document-set/prodintf[@dkey='5' and @dtype='product']/goods/code").text)
             Assert.Equal("A1", Transformed(PRODUCT, strSite & "product/mapp-get.xml").selectSingleNode("/pack/order/number").text)
             Assert.NotNull(Transformed("<order><number>A1</number></order>", strSite & "product/mapp-set.xml").selectSingleNode("/request/save-document/product"))
-            ' the note's menu: the default one, and the English one made by its stylesheet
+            ' the note's menu: the default one, and the German one made by its stylesheet
             Dim strMenu As String = File.ReadAllText(strSite & "note/menus.xml")
             Assert.Contains("label=""Text""", strMenu)
-            Assert.Equal("Wording", Transformed(strMenu, strSite & "note/menus-en.xsl").selectSingleNode("//sub[@name='text']/@label").text)
+            Assert.Contains("lbl-path=""Note - Main - Text""", strMenu)
+            Dim objMenuDe As MSXML2.DOMDocument60 = Transformed(strMenu, strSite & "note/menus-de.xsl")
+            Assert.Equal("Wortlaut", objMenuDe.selectSingleNode("//sub[@name='text']/@label").text)
+            Assert.Equal("Notiz - Inhalt - Wortlaut", objMenuDe.selectSingleNode("//sub[@name='text']/@lbl-path").text)
+            ' the specific-node lists: a cell calls its source element's template (a text's), which shows the titles
+            Dim objOrders As New MSXML2.DOMDocument60, objList As New MSXML2.DOMDocument60
+            Assert.True(objOrders.loadXML("<document-set><orders dkey='7'><lines skey='1'><item>Bolt</item><parts skey='2'><part>Head</part></parts></lines>" &
+                                          "<lines skey='3'><item>Nut</item><parts skey='4'><part>Thread</part></parts></lines></orders></document-set>"))
+            For Each astrList As String() In {New String() {"pick_line", "Bolt", "Nut"}, New String() {"pick_part", "Head", "Thread"}}
+                Assert.Contains("call-template name=""_varc""", File.ReadAllText(strSite & astrList(0) & "/ssn-temp.xml"))
+                Assert.True(objList.load(strSite & astrList(0) & "/ssn-temp.xml"))
+                Assert.Matches("(?s)>" & astrList(1) & "<.*>" & astrList(2) & "<", objOrders.transformNode(objList))
+            Next
         End Using
     End Sub
 
