@@ -210,7 +210,7 @@ Partial Class CblvCrpDocEnclosure
             ' The div gets the same width as the header cell so that body and header columns line
             ' up.
             objNewConverterElmnt.setAttribute("style", "width:" & CStr(bytWidth) & "px;")
-            strRelSegmPath = RpTransfer.rpU.GetRelRefBetweenGnrl("/" & strForeignRelSegmPath,
+            strRelSegmPath = RpTransfer.rpU.GetRelRefBetweenGnrl("/" & arrRelSegmPath(lngSrcLvl),
                                                                  "/" & strDocName &
                                         "/" & RpTransfer.rpU.SubstrAfter(RpTransfer.rXdU.ConvertXDSPathToReference(objCrrntSpecNode.getAttribute("xsource-way")),
                                                                          "/content/"))

@@ -408,7 +408,7 @@ Public Class CreateVersionTests
         "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><schemas>xsd-type:complete; protocol-on:true</schemas><content>" &
         "<area name='general' label='General'><element name='code' label='Code' data='type:varchar'/></area>" &
         "<area name='lines' label='Lines' repetition='type:user'><element name='item' label='Item' data='type:varchar'/>" &
-        "<area name='parts' label='Parts' repetition='type:user'><element name='part' label='Part' data='type:varchar'/></area></area></content>" &
+        "<area name='parts' label='Parts' repetition='type:user'><element name='part' label='Part' data='type:varchar'/><element name='size' label='Size' data='type:varchar'/></area></area></content>" &
         "<services><area name='general' label='General'><element name='code' label='Code'/></area><area name='lines' label='Lines'><element name='item' label='Item'/><area name='parts' label='Parts'><element name='part' label='Part'/></area></area></services></DocumentDef>",
         "<DocumentDef><name>order_view</name><label>Order view</label><group>shop</group><view-of>orders</view-of><content>" &
         "<area name='general' label='General' view-of='/general'><element name='code' label='Code' view-of='/general/code'/></area></content></DocumentDef>",
@@ -487,9 +487,9 @@ Public Class CreateVersionTests
             Dim objMenuDe As MSXML2.DOMDocument60 = Transformed(strMenu, strSite & "note/menus-de.xsl")
             Assert.Equal("Wortlaut", objMenuDe.selectSingleNode("//sub[@name='text']/@label").text)
             Assert.Equal("Notiz - Inhalt - Wortlaut", objMenuDe.selectSingleNode("//sub[@name='text']/@lbl-path").text)
-            ' the specific-node lists: a cell calls its source element's template (a text's), which shows the titles
+            ' the specific-node lists: a cell calls its source element's template (a text's) on that element of the row, which shows the titles
             Dim objOrders As New MSXML2.DOMDocument60, objList As New MSXML2.DOMDocument60
-            Assert.True(objOrders.loadXML("<document-set><orders dkey='7'><lines skey='1'><item>Bolt</item><parts skey='2'><part>Head</part></parts></lines>" &
+            Assert.True(objOrders.loadXML("<document-set><orders dkey='7'><lines skey='1'><item>Bolt</item><parts skey='2'><part>Head</part><size>M8</size></parts></lines>" &
                                           "<lines skey='3'><item>Nut</item><parts skey='4'><part>Thread</part></parts></lines></orders></document-set>"))
             For Each astrList As String() In {New String() {"pick_line", "Bolt", "Nut"}, New String() {"pick_part", "Head", "Thread"}}
                 Assert.Contains("call-template name=""_varc""", File.ReadAllText(strSite & astrList(0) & "/ssn-temp.xml"))
