@@ -36,9 +36,11 @@ Public Class XdsDesignerDataTests
             ' the HTML without the whitespace between its tags
             Dim Html As Func(Of String, String) = Function(s) Text.RegularExpressions.Regex.Replace(s, ">\s+<", "><")
             Assert.Matches("<table width=""400"">.*<td>ElementDef</td><td>price</td>.*<td>DocumentDef</td><td>orders</td>", Html(objDsg.NvgGetDefListHtml(400)))
+            ' the lang caption opened and edited as the children list's double-click and its value box do
+            Assert.True(objDsg.NvgOpenElem(objDsg.NvgGetElemByRef("//DocumentDef[name='orders']/lang")) And objDsg.EdtRecordProperty("label", "Auftraege"))
             Dim strDef As String = Html(objDsg.NvgGetDefHtml(RpTransfer.rpU.GetNodeIndexRef(objDsg.NvgGetElemByRef("//DocumentDef[name='orders']")), 300))
             Assert.Matches("<table width=""300"">.*<td>name</td><td>orders</td>.*<td>label</td><td>Orders</td>", strDef)
-            Assert.Contains("<td>lang</td><td>code=de label=Bestellungen</td>", strDef)
+            Assert.Contains("<td>lang</td><td>code=de label=Auftraege</td>", strDef)
             Assert.DoesNotContain("price", strDef)
             Assert.Equal("<h4>Data (data)</h4><p>type length max-length min-length total-digits fraction-digits nullable currency min-inclusive max-inclusive min-exclusive max-exclusive pattern</p>", Html(objDsg.HlpGetPropHelpHtml("data")).Trim())
         End Using

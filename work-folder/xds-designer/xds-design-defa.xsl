@@ -13,7 +13,7 @@
       <tr><th><xsl:value-of select="$lang1"/></th><th><xsl:value-of select="$lang2"/></th></tr>
       <xsl:for-each select="*[not(*)]">
         <tr><td><xsl:value-of select="name()"/></td><td><xsl:value-of select="."/>
-          <xsl:for-each select="@*"><xsl:if test="position() &gt; 1"><xsl:value-of select="' '"/></xsl:if><xsl:value-of select="concat(name(), '=', .)"/></xsl:for-each></td></tr>
+          <xsl:for-each select="@*[not(name()='nvg-ids' or name()='x-chngs' or name()='x-bookmark' or name()='br-opened')]"><xsl:if test="position() &gt; 1"><xsl:value-of select="' '"/></xsl:if><xsl:value-of select="concat(name(), '=', .)"/></xsl:for-each></td></tr>
       </xsl:for-each>
     </table>
   </xsl:template>
