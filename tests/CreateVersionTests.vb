@@ -415,7 +415,8 @@ Public Class CreateVersionTests
         "<DocumentDef><name>order_pseudo</name><label>Order pseudo</label><group>shop</group><pseudo>of:orders;varchar:code</pseudo><content>" &
         "<area name='general' label='General'><element name='code' label='Code' data='type:varchar' pseudo-source='select:orders:/general/code'/></area></content></DocumentDef>",
         "<DocumentDef><name>pick_line</name><label>Pick line</label><group>shop</group><content>" &
-        "<area name='general' label='General'><element name='line' label='Line' data='type:key' source='foreign:orders:/lines/item'/></area></content></DocumentDef>",
+        "<area name='general' label='General'><element name='line' label='Line' data='type:key' source='foreign:orders:/lines/item'/>" &
+        "<element name='spice' label='Spice' data='type:varchar'><select name='spice_level'><option value='1' content='Mild'/><option value='2' content='Hot'/></select></element></area></content></DocumentDef>",
         "<DocumentDef><name>pick_part</name><label>Pick part</label><group>shop</group><content>" &
         "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>"}
     Private Shared ReadOnly KIND_FILES As String() = {"orders/schema.xml", "orders/action-protocol.xml", "order_view/load-view.xml", "order_view/save-view.xml",
@@ -496,6 +497,14 @@ Public Class CreateVersionTests
                 Assert.True(objList.load(strSite & astrList(0) & "/ssn-temp.xml"))
                 Assert.Matches("(?s)>" & astrList(1) & "<.*>" & astrList(2) & "<", objOrders.transformNode(objList))
             Next
+            ' pick_line's drop-down: the work table body of the shared styles holds its list's template and the _tops one, which shows an option's content for its value
+            Dim objBody As New MSXML2.DOMDocument60, objValue As New MSXML2.DOMDocument60
+            Assert.True(objBody.load(srv.DataFolder & "/site/shared/styles/work-table-body.xml") And objValue.loadXML("<v>2</v>"))
+            Dim objTemps As MSXML2.IXMLDOMNodeList = objBody.selectNodes("/*/*[@name='spice_level' or @name='spice_level_tops']")
+            Assert.Equal(2, objTemps.length)
+            Assert.True(objBody.loadXML("<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & objTemps(0).xml & objTemps(1).xml &
+                                        "<xsl:template match='/'><xsl:call-template name='spice_level_tops'/></xsl:template></xsl:stylesheet>"))
+            Assert.EndsWith("Hot", objValue.transformNode(objBody))
         End Using
     End Sub
 
