@@ -401,8 +401,8 @@ Public Class CreateVersionTests
     ''' <summary>
     ''' Documents of the kinds whose files the pages step starts from templates of their own, then the files made
     ''' in the role folder: orders' schemas (xsd-type, protocol-on), a view of orders, a pseudo document of orders,
-    ''' a single (a lines row) and a multi (a parts row within a lines row) specific node into orders; below, the
-    ''' product's interface and mapping and a note in a second language.
+    ''' a single (a lines row) and a multi (a parts row within a lines row) specific node into orders, a select node (an order,
+    ''' showing its lines too); below, the product's interface and mapping and a note in a second language.
     ''' </summary>
     Private Shared ReadOnly KIND_DOCS As String() = {
         "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><schemas>xsd-type:complete; protocol-on:true</schemas><content>" &
@@ -418,9 +418,11 @@ Public Class CreateVersionTests
         "<area name='general' label='General'><element name='line' label='Line' data='type:key' source='foreign:orders:/lines/item'/>" &
         "<element name='spice' label='Spice' data='type:varchar'><select name='spice_level'><option value='1' content='Mild'/><option value='2' content='Hot'/></select></element></area></content></DocumentDef>",
         "<DocumentDef><name>pick_part</name><label>Pick part</label><group>shop</group><content>" &
-        "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>"}
+        "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>",
+        "<DocumentDef><name>pick_order</name><label>Pick order</label><group>shop</group><content><area name='general' label='General'>" &
+        "<element name='order' label='Order' data='type:key' source='foreign:orders:/general/code' source-behaviour='show-repeats-on-select:true;next-col-list:::/lines/item'/></area></content></DocumentDef>"}
     Private Shared ReadOnly KIND_FILES As String() = {"orders/schema.xml", "orders/action-protocol.xml", "order_view/load-view.xml", "order_view/save-view.xml",
-                                                      "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml",
+                                                      "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml", "pick_order/dsn-temp.xml",
                                                       "prodintf/intf-src-temp.xml", "product/mapp-get.xml", "product/mapp-set.xml"}
 
     ''' <summary>The product is mapped to the order of the application erp (its code to the order's number) and has an
@@ -497,14 +499,16 @@ Public Class CreateVersionTests
                 Assert.True(objList.load(strSite & astrList(0) & "/ssn-temp.xml"))
                 Assert.Matches("(?s)>" & astrList(1) & "<.*>" & astrList(2) & "<", objOrders.transformNode(objList))
             Next
-            ' pick_line's drop-down: the work table body of the shared styles holds its list's template and the _tops one, which shows an option's content for its value
+            ' pick_line's drop-down: the work table body of the shared styles holds its list's template and the _tops one, which shows an option's content for its value;
+            ' pick_order's select list calls _varc_tops for its column from orders' repeating lines, and the body's _varc_tops gives the value passed to it
+            Assert.Contains("call-template name=""_varc_tops""", File.ReadAllText(strSite & "pick_order/dsn-temp.xml"))
             Dim objBody As New MSXML2.DOMDocument60, objValue As New MSXML2.DOMDocument60
             Assert.True(objBody.load(srv.DataFolder & "/site/shared/styles/work-table-body.xml") And objValue.loadXML("<v>2</v>"))
-            Dim objTemps As MSXML2.IXMLDOMNodeList = objBody.selectNodes("/*/*[@name='spice_level' or @name='spice_level_tops']")
-            Assert.Equal(2, objTemps.length)
-            Assert.True(objBody.loadXML("<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & objTemps(0).xml & objTemps(1).xml &
-                                        "<xsl:template match='/'><xsl:call-template name='spice_level_tops'/></xsl:template></xsl:stylesheet>"))
-            Assert.EndsWith("Hot", objValue.transformNode(objBody))
+            Dim objTemps As MSXML2.IXMLDOMNodeList = objBody.selectNodes("/*/*[@name='spice_level' or @name='spice_level_tops' or @name='_varc' or @name='_varc_tops']")
+            Assert.Equal(4, objTemps.length)
+            Assert.True(objBody.loadXML("<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & objTemps(0).xml & objTemps(1).xml & objTemps(2).xml & objTemps(3).xml &
+                                        "<xsl:template match='/'><xsl:call-template name='spice_level_tops'/>|<xsl:call-template name='_varc_tops'><xsl:with-param name='value' select='v'/></xsl:call-template></xsl:template></xsl:stylesheet>"))
+            Assert.EndsWith("Hot|2", objValue.transformNode(objBody))
         End Using
     End Sub
 
