@@ -407,9 +407,9 @@ Public Class CreateVersionTests
     Private Shared ReadOnly KIND_DOCS As String() = {
         "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><schemas>xsd-type:complete; protocol-on:true</schemas><content>" &
         "<area name='general' label='General'><element name='code' label='Code' data='type:varchar'/></area>" &
-        "<area name='lines' label='Lines' repetition='type:user'><element name='item' label='Item' data='type:varchar'/>" &
+        "<area name='lines' label='Lines' repetition='type:user'><element name='item' label='Item' data='type:varchar'/><element name='qty' label='Qty' data='type:number'/>" &
         "<area name='parts' label='Parts' repetition='type:user'><element name='part' label='Part' data='type:varchar'/><element name='size' label='Size' data='type:varchar'/></area></area></content>" &
-        "<services><area name='general' label='General'><element name='code' label='Code'/></area><area name='lines' label='Lines'><element name='item' label='Item'/><area name='parts' label='Parts'><element name='part' label='Part'/></area></area></services></DocumentDef>",
+        "<services><area name='general' label='General'><element name='code' label='Code'/></area><area name='lines' label='Lines'><element name='item' label='Item'/><element name='qty' label='Qty'/><area name='parts' label='Parts'><element name='part' label='Part'/></area></area></services></DocumentDef>",
         "<DocumentDef><name>order_view</name><label>Order view</label><group>shop</group><view-of>orders</view-of><content>" &
         "<area name='general' label='General' view-of='/general'><element name='code' label='Code' view-of='/general/code'/></area></content></DocumentDef>",
         "<DocumentDef><name>order_pseudo</name><label>Order pseudo</label><group>shop</group><pseudo>of:orders;varchar:code</pseudo><content>" &
@@ -420,7 +420,7 @@ Public Class CreateVersionTests
         "<DocumentDef><name>pick_part</name><label>Pick part</label><group>shop</group><content>" &
         "<area name='general' label='General'><element name='part' label='Part' data='type:key' source='foreign:orders:/lines/parts/part'/></area></content></DocumentDef>",
         "<DocumentDef><name>pick_order</name><label>Pick order</label><group>shop</group><content><area name='general' label='General'>" &
-        "<element name='order' label='Order' data='type:key' source='foreign:orders:/general/code' source-behaviour='show-repeats-on-select:true;next-col-list:::/lines/item'/></area></content></DocumentDef>"}
+        "<element name='order' label='Order' data='type:key' source='foreign:orders:/general/code' source-behaviour='show-repeats-on-select:true;next-col-list:::/lines/item,::/lines/qty'/></area></content></DocumentDef>"}
     Private Shared ReadOnly KIND_FILES As String() = {"orders/schema.xml", "orders/action-protocol.xml", "order_view/load-view.xml", "order_view/save-view.xml",
                                                       "order_pseudo/load-pseudo.xml", "order_pseudo/save-pseudo.xml", "pick_line/ssn-temp.xml", "pick_part/ssn-temp.xml", "pick_order/dsn-temp.xml",
                                                       "prodintf/intf-src-temp.xml", "product/mapp-get.xml", "product/mapp-set.xml"}
@@ -500,15 +500,15 @@ Public Class CreateVersionTests
                 Assert.Matches("(?s)>" & astrList(1) & "<.*>" & astrList(2) & "<", objOrders.transformNode(objList))
             Next
             ' pick_line's drop-down: the work table body of the shared styles holds its list's template and the _tops one, which shows an option's content for its value;
-            ' pick_order's select list calls _varc_tops for its column from orders' repeating lines, and the body's _varc_tops gives the value passed to it
-            Assert.Contains("call-template name=""_varc_tops""", File.ReadAllText(strSite & "pick_order/dsn-temp.xml"))
+            ' pick_order's select list calls _varc_tops and _numb_tops for its columns from orders' repeating lines, and the body's _varc_tops and _numb_tops give the value passed to them
+            Assert.Matches("call-template name=""_varc_tops""(?s).*call-template name=""_numb_tops""", File.ReadAllText(strSite & "pick_order/dsn-temp.xml"))
             Dim objBody As New MSXML2.DOMDocument60, objValue As New MSXML2.DOMDocument60
             Assert.True(objBody.load(srv.DataFolder & "/site/shared/styles/work-table-body.xml") And objValue.loadXML("<v>2</v>"))
-            Dim objTemps As MSXML2.IXMLDOMNodeList = objBody.selectNodes("/*/*[@name='spice_level' or @name='spice_level_tops' or @name='_varc' or @name='_varc_tops']")
-            Assert.Equal(4, objTemps.length)
-            Assert.True(objBody.loadXML("<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & objTemps(0).xml & objTemps(1).xml & objTemps(2).xml & objTemps(3).xml &
-                                        "<xsl:template match='/'><xsl:call-template name='spice_level_tops'/>|<xsl:call-template name='_varc_tops'><xsl:with-param name='value' select='v'/></xsl:call-template></xsl:template></xsl:stylesheet>"))
-            Assert.EndsWith("Hot|2", objValue.transformNode(objBody))
+            Dim objTemps As MSXML2.IXMLDOMNodeList = objBody.selectNodes("/*/*[@name='spice_level' or @name='spice_level_tops' or @name='_varc' or @name='_varc_tops' or @name='_numb_tops']")
+            Assert.Equal(5, objTemps.length)
+            Assert.True(objBody.loadXML("<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform'>" & objTemps(0).xml & objTemps(1).xml & objTemps(2).xml & objTemps(3).xml & objTemps(4).xml &
+                                        "<xsl:template match='/'><xsl:call-template name='spice_level_tops'/>|<xsl:call-template name='_varc_tops'><xsl:with-param name='value' select='v'/></xsl:call-template>|<xsl:call-template name='_numb_tops'><xsl:with-param name='value' select='v'/></xsl:call-template></xsl:template></xsl:stylesheet>"))
+            Assert.EndsWith("Hot|2|2", objValue.transformNode(objBody))
         End Using
     End Sub
 
