@@ -67,9 +67,8 @@ Class CDatCSV
             ElseIf InStr(strFile, vbCr) > 0 Then
                 mstrLineDelim = vbCr
             Else
-                ' A file with no line break is not loaded: Load returns False without setting
-                ' sError, although Destination has already changed.
-                Exit Function
+                ' A file with no line break is loaded as one line; vbCrLf is used when lines are joined.
+                mstrLineDelim = vbCrLf
             End If
 
             'split the string to the lines
@@ -343,6 +342,8 @@ Class CDatCSV
         End If
         'no cleaning of qualifier and delimiter, for reason see GetItem
         mstrFirstLine(intIndex) = strValue
+        mstrLines(0) = JoinSpecial(mstrFirstLine)
+        If mlngActualLine = 0 Then PrepareLineItems(mstrLines(0))
         'first line changed, all other lines will be changed
         'remember that line needs to be save if changed line index or when a save of the file is requested
         mblnWasLineChanged = True
@@ -357,6 +358,8 @@ Class CDatCSV
     Public Sub SetFirstLineString(ByRef strLineContent As String)
         'the delimiter cannot be known a priori, so SplitSpecial must be called
         mstrFirstLine = SplitSpecial(strLineContent)
+        mstrLines(0) = strLineContent
+        If mlngActualLine = 0 Then PrepareLineItems(mstrLines(0))
         mblnWasLineChanged = True
         mblnWasFileChanged = True
 
@@ -601,6 +604,7 @@ Class CDatCSV
                     ReDim Preserve strResult(UBound(strResult) + 1)
                     blnPosEnds = False
                     'actual field is closed, the next index is the first index of next field
+                    lngP = lngP + lngLennDelimiter - 1
                     lngLastQuaPos = lngP + 1
                     ' Reset so that the next field, if unquoted, does not end at the previous
                     ' field's closing qualifier.
@@ -646,7 +650,7 @@ Class CDatCSV
             If strArray(i).IndexOf(mstrDelimiter) >= 0 Then
                 'qualifier selected and string has special char
                 If blnOmitQualifier Then
-                    strSepArray(i) = mstrQualifier & strArray(i) & mstrQualifier
+                    strSepArray(i) = mstrQualifier & Replace(strArray(i), mstrQualifier, mstrQualifier & mstrQualifier, 1, -1, CompareMethod.Text) & mstrQualifier
                 Else
                     'no qualifier selected, but field content has special char
                     strSepArray(i) = Replace(strArray(i), mstrDelimiter, mstrEliminator, 1, -1, CompareMethod.Text)
