@@ -39,7 +39,7 @@ Friend Class CDatDesignedXDS
 			mstrErr = rpLang("CDatDesignedXDS", 1, 1, 1, False, "", False) & DraftFileDestin & "." & vbCrLf & mobjXdsSetDom.parseError.reason
 			SetAsNew()
 		Else
-			If mobjXdsSetDom.selectNodes("/designer-set/changes") Is Nothing Then
+			If mobjXdsSetDom.selectSingleNode("/designer-set/changes") Is Nothing Then
 				mstrErr = rpLang("CDatDesignedXDS", 1, 2, 1, False, "", False) & DraftFileDestin & "." & vbCrLf & rpLang("CDatDesignedXDS", 1, 2, 2, False, "", False)
 				SetAsNew()
 			Else
@@ -574,7 +574,8 @@ ExitError:
 			Exit Function 
 		End If
 		objDom.Async = False
-		objDom.loadXML("<?xml version='1.0' encoding='utf-8'?><action destination='" & strDestin & "' changed='false'/>")
+		objDom.loadXML("<?xml version='1.0' encoding='utf-8'?><action destination='' changed='false'/>")
+		If Not objDom.documentElement Is Nothing Then objDom.documentElement.setAttribute("destination", strDestin)
 		AppendNewSingleAction = mobjXdsSetDom.documentElement.appendChild(objDom.documentElement)
 		AnyChangeInDraftSet = True
 	End Function
@@ -588,10 +589,12 @@ ExitError:
 		Dim objResult As IXMLDOMElement
 		Dim objNew As IXMLDOMElement
 		'--
+		objDom.Async = False
 		If mobjXdsSetDom.documentElement Is Nothing Then SetAsNew()
-		strDestin = Replace(strDestin, "'", "")
 		strDestin = Replace(strDestin, "/", "\")
-		objResult = SelectSingleNode("/*/*[(name()='XDS' or name()='action') and @destination='" & strDestin & "']")
+		mobjXdsSetDom.documentElement.setAttribute("searched", strDestin)
+		objResult = SelectSingleNode("/*/*[(name()='XDS' or name()='action') and @destination=../@searched]")
+		mobjXdsSetDom.documentElement.removeAttribute("searched")
 		If (Not blnReload) And (Not objResult Is Nothing) Then
 			mstrErr = rpLang("CDatDesignedXDS", 2, 1, 1, False, "", False) & strDestin & rpLang("CDatDesignedXDS", 2, 1, 2, False, "", False)
 			Exit Function 
@@ -620,7 +623,7 @@ ExitError:
 	Public Sub RefreshTimeStampOfXds(ByRef strDestin As String)
 		Dim objXds As IXMLDOMElement
 		If mobjXdsSetDom Is Nothing Then Exit Sub 
-		objXds = mobjXdsSetDom.selectSingleNode("/*/XDS[@destination='" & strDestin & "']")
+		objXds = GetSingleXdsElmByDestin(strDestin)
 		If objXds Is Nothing Then Exit Sub 
 		objXds.setAttribute("file-time-stamp", rpU.GetFileDateTimeStr(strDestin, False))
 		AnyChangeInDraftSet = True
@@ -704,17 +707,24 @@ SaveError:
 		Next objXdsElem
 	End Function
 	Public Function GetSingleXdsElmByDestin(ByRef strDestin As String) As IXMLDOMElement
-		GetSingleXdsElmByDestin = mobjXdsSetDom.selectSingleNode("/*/XDS[@destination='" & strDestin & "']")
+		GetSingleXdsElmByDestin = Nothing
+		If mobjXdsSetDom.documentElement Is Nothing Then Exit Function
+		mobjXdsSetDom.documentElement.setAttribute("searched", strDestin)
+		GetSingleXdsElmByDestin = mobjXdsSetDom.selectSingleNode("/*/XDS[@destination=../@searched]")
+		mobjXdsSetDom.documentElement.removeAttribute("searched")
 	End Function
 	Private Function SaveNonCorrectXdsFile(ByRef objDefElm As IXMLDOMElement) As Boolean
 		Dim objDom As New DOMDocument60
 		Dim objXds As IXMLDOMElement
+		Dim objFit As IXMLDOMElement = Nothing
+		Dim strDocType As String = ""
 		'---------
 		On Error GoTo SaveError
-		objXds = mobjFitSave.selectSingleNode("/*/*[@method='xml']")
-		objXds.setAttribute("doctype-system", "xds.dtd")
-		objXds.removeAttribute("doctype-system")
+		objFit = mobjFitSave.selectSingleNode("/*/*[@method='xml']")
+		strDocType = rpU.GetAttribute(objFit, "doctype-system")
+		objFit.removeAttribute("doctype-system")
 		TransformElemToObject(objDefElm, mobjFitSave, objDom)
+		If strDocType <> "" Then objFit.setAttribute("doctype-system", strDocType)
 		If objDom.parseError.errorCode <> 0 Then Err.Raise(1, "", objDom.parseError.reason)
 		objXds = objDom.documentElement
 		If Not IsDBNull(objXds.getAttributeNode("destination")) Then objXds.removeAttribute("destination")
@@ -724,6 +734,7 @@ SaveError:
 		SaveNonCorrectXdsFile = True
 		Exit Function
 SaveError: 
+		If Not objFit Is Nothing AndAlso strDocType <> "" Then objFit.setAttribute("doctype-system", strDocType)
 		On Error GoTo 0
 	End Function
 	Public Function SaveAllXDS(Optional ByRef blnOnlyChanged As Boolean = False, Optional ByRef blnRemoveDraftFile As Boolean = False, Optional ByRef blnAskForPathIfNeed As Boolean = False) As Boolean
@@ -781,14 +792,14 @@ RemoveError:
 		strDestin = DraftFileDestin
 		mstrErr = ""
 		If mobjXdsSetDom.documentElement Is Nothing Then Exit Function 
-		If blnAsBackUp Then strDestin = rpU.SubstrBeforeLast(strDestin, ".") & "_BACK-" & Format(Today, "yyyy-MM-dd") & "_" & Format(TimeOfDay, "hh-mm-ss") & ".xdss"
+		If blnAsBackUp Then strDestin = rpU.SubstrBeforeLast(strDestin, ".") & "_BACK-" & Format(Today, "yyyy-MM-dd") & "_" & Format(TimeOfDay, "HH-mm-ss") & ".xdss"
 		If AnyChangeInDraftSet Or blnAsBackUp Or blnForceSave Then
 			rpU.MakeFolderWay(strDestin, False, True)
 			mstrErr = rpU.SaveDOM40(mobjXdsSetDom, strDestin)
 		End If
 		If mstrErr = "" Then
 			SaveXDSSetDraft = True
-			AnyChangeInDraftSet = False
+			If Not blnAsBackUp Then AnyChangeInDraftSet = False
 		End If
 	End Function
 	'-----------------------------------------------------------
@@ -1228,6 +1239,10 @@ RemoveError:
 		mobjXdsSetDom.Async = False
 		mobjSettsDom.Async = False
 		mobjXCList.Async = False
+		mobjHelpDom.Async = False
+		mobjHelpStl.Async = False
+		mobjDefsStl.Async = False
+		mobjDefAStl.Async = False
 		mobjXdsSetDom.setProperty("SelectionLanguage", "XPath")
 		mobjSettsDom.setProperty("SelectionLanguage", "XPath")
 		mobjHelpDom.setProperty("SelectionLanguage", "XPath")
