@@ -443,6 +443,7 @@ PrepFoldErr:
 
                 ' ... and the list of static values the same way
                 If Not .Load("doc-sn-list", strRlsFldR, strDocName) Then : GoTo BadEndDatCopying : End If
+                If .RpError.Number > 0 Then : GoTo BadEndDatCopying : End If
                 For Each objItem In .SelectNodes("/sn-list/sn")
                     ' The entry's type picks the file kind "doc-<type>", and its id is passed as
                     ' the file number.
@@ -481,7 +482,7 @@ PrepFoldErr:
             objRlsLst = objDatDocList.SelectNodes("/interface-list/interface" & rpSettings.ConfigVer.UpdateCondition)
             For Each objRlsInfo In objRlsLst
                 strIntfName = objRlsInfo.getAttribute("name")
-                frmMain.WizardChangeLastItem(rpLang("CDatInstall", 1, 7) & strDocName)
+                frmMain.WizardChangeLastItem(rpLang("CDatInstall", 1, 7) & strIntfName)
                 If rpU.MyDir(strRlsFld & "\" & strIntfName, FileAttribute.Directory) = "" Then
                     Call rpU.MyMkDir(strRlsFld & "\" & strIntfName)
                 End If
@@ -624,7 +625,7 @@ SHIFinal:
 
         If Not objParams.Load("devl-prepared-cba") Then : mobjError.AdoptContent(objParams.RpError) : Exit Function : End If
         frmMain.WizardAddDoneItem(rpLang("CDatInstall", 2, 3))
-        CopySharedFiles = True
+        CopySharedFiles = False
 
         'Save Checks
         frmMain.WizardAddDoneItem(rpLang("CDatInstall", 2, 4))
@@ -716,7 +717,7 @@ SHIFinal:
         'Load menu file
         With objSrcDat
             If Not .Load(strType, strRoleF, strDcName, varNumber, strSpecName, True, blnFromLastButOne) Then
-                If Not blnNoneExistPossible Then
+                If blnNoneExistPossible Then
                     Return True
                 Else
                     mobjError.AdoptContent(objSrcDat.RpError) : Return False
@@ -790,6 +791,7 @@ SHIFinal:
             objList = objToTransform.selectSingleNode("/all-menu-files/default-file/*")
             Call objToSave.SetContent(objList, strType, strRoleF, strDcName, varNumber, strSpecName, False)
             blnSaveOk = objToSave.SaveAs(strTargDir & "\" & objSrcDat.FileName)
+            If Not blnSaveOk Then mobjError.AdoptContent(objToSave.RpError)
 
             'Save language menu files
             For lonLast = 0 To UBound(arrXsl)
@@ -797,7 +799,9 @@ SHIFinal:
                 objList = objToTransform.selectSingleNode("/all-menu-files/lang-templates/*[*[@name='lang-code' and contains(@select, '" & arrXsl(lonLast) & "')]]")
                 Call objToSave.SetContent(objList, strType, strRoleF, strDcName, varNumber, strSpecName, False)
                 ' "doc-menu.xsl" with code "en" is saved as "doc-menu-en.xsl".
-                blnSaveOk = objToSave.SaveAs(strTargDir & "\" & rpU.SubstrBeforeLast(objSrcDat.FileName, ".") & "-" & arrXsl(lonLast) & ".xsl")
+                If Not objToSave.SaveAs(strTargDir & "\" & rpU.SubstrBeforeLast(objSrcDat.FileName, ".") & "-" & arrXsl(lonLast) & ".xsl") Then
+                    blnSaveOk = False : mobjError.AdoptContent(objToSave.RpError)
+                End If
             Next
         Else
             blnSaveOk = objSrcDat.SaveAs(strTargDir & "\" & objSrcDat.FileName)
@@ -975,6 +979,7 @@ SHIFinal:
         Try
             TransformElemToObject(objNewDat.DocumentElement, objTrSsh.DOM, objListNew.DOM)
         Catch ex As Exception
+            RpError.AdoptContent(bdGenerateError001("Updates list sort transform error. " & ex.Message))
             Exit Function
         End Try
         If Not objListNew.SaveAs(mstrWebRoot & "\" & rpSettings.System.SfVersions & "\" & rpSettings.System.FlOutputVersActuList) Then
