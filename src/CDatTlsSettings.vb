@@ -227,7 +227,7 @@ Friend Class CDatTlsSettings
         If Not objElm Is Nothing Then mobjSetts.DocumentElement.appendChild(objElm)
 
         'Save changes in actual tool task list and events.
-        Save = SaveActualTaskListToFile()
+        If Not SaveActualTaskListToFile() Then Save = False
     End Function
 
     Public Sub Reset_Renamed()
@@ -874,6 +874,7 @@ Friend Class CDatTlsSettings
         'If it changed, the new server element is started.
         Me.ActualServerAddress = Me.GetServerAddressFromElem(objElm)
         mblnChng = True
+        Return True
     End Function
 
     Public Function GetServerAddressFromElem( _
@@ -907,7 +908,7 @@ Friend Class CDatTlsSettings
         strAddress = CStr(objElm.getAttribute("address"))
         If strAddress = "" Then Exit Function
         Me.ActualServerAddress = strAddress
-        If strAddress = Me.ActualServerAddress Then Exit Function
+        If strAddress <> Me.ActualServerAddress Then Exit Function
         SetFirstServer = True
     End Function
 
