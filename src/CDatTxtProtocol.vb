@@ -68,7 +68,7 @@ ErrHandle:
             mstrDestin = ""
 
             If TxPDir(Value) = "" Then '檔案不存在
-                If MakeProtFolderWay(RemoveFileNameProt(Value)(0)) Then
+                If RemoveFileNameProt(Value)(0) = "" OrElse MakeProtFolderWay(RemoveFileNameProt(Value)(0)) Then
                     On Error GoTo ErrHandle
                     intFNr = CShort(FreeFile())
                     FileOpen(intFNr, Value, OpenMode.Output)
@@ -139,7 +139,7 @@ ErrHandle:
             Exit Function
         End If
 
-        i = 0
+        i = -1
         ' Scans from the end; for "C:\Log\a.txt" (length 12) the last "\" is found at intPos 5, so
         ' i = 7, giving "C:\Log" and "a.txt".
         For intPos = 0 To CShort(Len(strWay) - 1)
@@ -161,6 +161,9 @@ ErrHandle:
         If i > 0 Then
             strReturn(0) = Left(strWay, i - 1)
             strReturn(1) = Right(strWay, Len(strWay) - i)
+        ElseIf i < 0 AndAlso Not blnCheckDot Then
+            strReturn(0) = ""
+            strReturn(1) = strWay
         Else
             strReturn(0) = strWay
             strReturn(1) = ""
