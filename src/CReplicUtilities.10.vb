@@ -188,6 +188,7 @@ Partial Friend Class CReplicUtilities
             strNodeName = objNodeDefElm.getAttribute("name")
         End Select
 
+        If objOwnExtDocDefElm Is Nothing Then Exit Function
         strPrefix = GetAttribute(objNodeDefElm, "nsp")
         strUri = GetAttribute(objOwnExtDocDefElm.selectSingleNode("xml-ns[@name='" & strPrefix & "']"), "uri")
 
