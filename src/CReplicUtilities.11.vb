@@ -65,7 +65,7 @@ Partial Class CReplicUtilities
             Exit Function
         End If
         If InStr(Mid$(strFolderWay, 2), "\\") Then
-            strFolderWay = "\" & Mid$(strFolderWay, 2).Replace("\\", "\")
+            strFolderWay = Left$(strFolderWay, 1) & Mid$(strFolderWay, 2).Replace("\\", "\")
         End If
 
         If Right$(strFolderWay, 1) = "\" Then
@@ -114,8 +114,8 @@ Partial Class CReplicUtilities
                     Try
                         MkDir(strFldrWay)
                     Catch ex As Exception
-                        ' A failed MkDir stops at that level, but True is still returned below.
-                        Exit For
+                        ' A failed MkDir stops at that level and returns False.
+                        Return False
                     End Try
                 End If
             End If
@@ -189,6 +189,7 @@ Partial Class CReplicUtilities
         ' this function inserts an element on end of subNd collection 
         '  or at beginning of subnd collection if blnAsFirstChild is true
         Dim objNewE As IXMLDOMElement
+        Dim objBeforeNd As IXMLDOMNode
 
         InsertElm = Nothing
 
@@ -221,9 +222,12 @@ Partial Class CReplicUtilities
             End If
         End If
 
-        ' objBeforeElm is ByRef, so the caller's variable receives this first child.
+        ' objBeforeElm is ByRef, so the caller's variable receives this first child when it is an
+        ' element.
+        objBeforeNd = objBeforeElm
         If blnAsFirstChild And objBeforeElm Is Nothing Then
-            objBeforeElm = objPartElm.firstChild
+            objBeforeNd = objPartElm.firstChild
+            objBeforeElm = TryCast(objBeforeNd, IXMLDOMElement)
         End If
 
         If objNewE Is Nothing Then
@@ -236,9 +240,9 @@ Partial Class CReplicUtilities
         '   before the given element (or before the first child if blnAsFirstChild is true)
         '   else: at end of sub object childNode collection  (= default)
 
-        If Not objBeforeElm Is Nothing Then
+        If Not objBeforeNd Is Nothing Then
             ' The element goes under objBeforeElm's parent, which need not be objPartElm.
-            objNewE = objBeforeElm.parentNode.insertBefore(objNewE, objBeforeElm)
+            objNewE = objBeforeNd.parentNode.insertBefore(objNewE, objBeforeNd)
         End If
 
         InsertElm = objNewE
@@ -271,10 +275,10 @@ Partial Class CReplicUtilities
 
             If blnUniqAttrib Then
 
-                ' The value is quoted with apostrophes in the XPath, so it must not contain one.
+                ' The value is written as an XPath string literal.
                 ' Only direct children named strElmName are searched; a match is returned instead
                 ' of adding a duplicate.
-                objNewE = objPartElm.selectSingleNode(strElmName & "[@" & strAttrName & "='" & strAttrValue & "']")
+                objNewE = objPartElm.selectSingleNode(strElmName & "[@" & strAttrName & "=" & XPathLiteral(strAttrValue) & "]")
                 If Not objNewE Is Nothing Then GoTo Exit1
             End If
 
@@ -286,6 +290,12 @@ Exit1:
         InsertElmAndAttr = objNewE
 
 
+    End Function
+
+    Private Function XPathLiteral(ByVal strValue As String) As String
+        If InStr(strValue, "'") = 0 Then Return "'" & strValue & "'"
+        If InStr(strValue, """") = 0 Then Return """" & strValue & """"
+        Return "concat('" & strValue.Replace("'", "',""'"",'") & "')"
     End Function
 
 
