@@ -481,9 +481,14 @@ L0:
             SaveDOM = ""
         Catch ex As Exception
             SaveDOM = (RpTransfer.rpLang(cstrFce, 1, 4, 1, False, "", False) & strSrcFile & "'. " & ex.ToString)
+            GoTo L0
         End Try
         If blnUseFTPGate Then
             objFTPGate = GetFtpGate(strDestinFtpZone)
+            If objFTPGate Is Nothing Then
+                SaveDOM = (RpTransfer.rpLang(cstrFce, 1, 4, 1, False, "", False) & strSrcFile & "'. " & strDestinFtpZone)
+                GoTo L0
+            End If
             If Not objFTPGate.UpLoadFile(strTempFolder, strDestinFtpZone, strDestinFile, False) Then
                 SaveDOM = (RpTransfer.rpLang(cstrFce, 1, 4, 1, False, "", False) & strSrcFile & "'. " & objFTPGate.RpError.Description)
             Else
@@ -536,7 +541,7 @@ L0:
             GetFileDateTimeStr = My.Computer.FileSystem.GetFileInfo(strDestin).LastWriteTimeUtc.ToString
         Catch ex As Exception
             If blnRaiseExepts Then
-                Err.Raise(0,, ex.ToString)
+                Throw
             End If
         End Try
     End Function
@@ -608,6 +613,7 @@ L0:
         Next i
         If Not blnUriFound Then
             'add the ns
+            strNsName = strNsName & IIf(j = 0, "", CStr(j))
             ReDim Preserve strNssArray(UBound(strNssArray) + 1)
             strNssArray(UBound(strNssArray)) = strNsName & ":" & strNsUri
         End If
