@@ -56,6 +56,7 @@ Partial Friend Class CReplicUtilities
 
                     Catch ex As Exception
 
+                        If Not IsNsPrefixClash(objToElem, strPath & strCounter, strNs) Then Throw
                         lngInit = lngInit + 1
 
                     End Try
@@ -66,6 +67,22 @@ Partial Friend Class CReplicUtilities
         Next
 
         ProvideAllXmlnsAttribsFromTo = True
+
+    End Function
+
+    Private Function IsNsPrefixClash(ByRef objElem As IXMLDOMElement, ByVal strPrefix As String, _
+                                     ByVal strUri As String) As Boolean
+
+        ' True when the prefix is already declared on the element or an ancestor with another URI.
+        Dim strEntries() As String = ColectBranchNss(objElem)
+        Dim j As Long
+
+        If strEntries Is Nothing Then Return False
+        For j = 0 To UBound(strEntries)
+            If SubstrBefore(strEntries(j), ":") = strPrefix And SubstrAfter(strEntries(j), ":") <> strUri Then Return True
+        Next
+
+        Return False
 
     End Function
 
