@@ -70,7 +70,7 @@ Partial Friend Class CReplicUtilities
         Dim strSymbol As String
         Dim intPos As Short
         '
-        If Len(strExpression) <= intColonPos + 1 Or intColonPos < 4 Then
+        If Len(strExpression) <= intColonPos Or intColonPos < 3 Then
             Exit Function
         End If
         '
