@@ -422,7 +422,7 @@ err_done:
 				Case "lt"
 					strSymb = "<"
 				Case Else
-					strSymb = ""
+					strSymb = "&" & SubstrBefore(arrParts(sglCntr), ";") & If(InStr(1, arrParts(sglCntr), ";") > 0, ";", "")
 			End Select
 			' UPGRADE_WARNING: Couldn't resolve default property of object arrParts(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			arrParts(sglCntr) = strSymb & SubstrAfter(arrParts(sglCntr), ";")
@@ -489,7 +489,7 @@ err_done:
                 objTemp = objOutp
             Next sglCntr
         Catch objErr As Exception
-            SetChildren = Nothing
+            Return Nothing
         End Try
         SetChildren = objTemp
     End Function
@@ -500,7 +500,7 @@ err_done:
 		Try
 			objChld_Renamed = objParNd.selectSingleNode(strChdName)
 			If objChld_Renamed Is Nothing Then
-				objChld_Renamed = RpTransfer.rpU.InsertElm(objChld_Renamed, strChdName, False, Nothing, "", False)
+				objChld_Renamed = RpTransfer.rpU.InsertElm(objParNd, strChdName, False, Nothing, "", False)
 			End If
 			objChld_Renamed.setAttribute(strAttribName, strText)
 		Catch objErr As Exception
