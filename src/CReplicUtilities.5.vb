@@ -426,7 +426,11 @@ Err_catch:
 
         If strInValue = "" Then Exit Function
 
-        PrepareDate = CDate(strInValue)
+        Try
+            PrepareDate = CDate(strInValue)
+        Catch ex As Exception
+            PrepareDate = Nothing
+        End Try
     End Function
 
 
@@ -560,6 +564,7 @@ Err_catch:
         Catch ex As Exception
             ReDim strArray(0)
             strArray(0) = strAdding
+            AddStringToArray = True
         End Try
 
     End Function
