@@ -77,8 +77,12 @@ L0:
 		Exit Sub
 L0: 
 		On Error GoTo 0
-		ReDim objArray(0)
-		objArray(0) = objAdding
+		If objArray Is Nothing Or blnAsFirstRedim Then
+			ReDim objArray(0)
+		Else
+			ReDim Preserve objArray(UBound(objArray) + 1)
+		End If
+		objArray(UBound(objArray)) = objAdding
 	End Sub
 	
 	
@@ -101,6 +105,7 @@ L0:
 		Dim shtCompare As Short
 		
 		For shtIndex = 0 To UBound(strArray)
+			blnAdded = False
 			For shtIndex2 = 0 To UBound(arrSortingStringArray)
 				If shtIndex2 = UBound(arrSortingStringArray) Then
 					If Not blnAdded Then
@@ -111,8 +116,12 @@ L0:
 				Else
 					If blnAdded Then
 						arrNewArray(shtIndex2 + 1) = arrSortingStringArray(shtIndex2)
-						shtCompare = StrComp(strArray(shtIndex), arrSortingStringArray(shtIndex2), CompareMethod.Text)
+					Else
+						arrNewArray(shtIndex2) = arrSortingStringArray(shtIndex2)
+						shtCompare = StrComp(arrSortingStringArray(shtIndex2), strArray(shtIndex), CompareMethod.Text)
 						If shtCompare > 0 Then
+							arrNewArray(shtIndex2) = strArray(shtIndex)
+							arrNewArray(shtIndex2 + 1) = arrSortingStringArray(shtIndex2)
 							blnAdded = True
 						ElseIf shtCompare < 0 Then
 						End If
@@ -120,8 +129,10 @@ L0:
 				End If
 			Next shtIndex2
 			arrSortingStringArray = CType(arrNewArray.Clone(), String())
-			ReDim arrNewArray(0)
+			ReDim arrNewArray(UBound(arrSortingStringArray) + 1)
 		Next shtIndex
+		ReDim Preserve arrSortingStringArray(UBound(arrSortingStringArray) - 1)
+		SortStringArray = arrSortingStringArray
 		
 	End Function
 #End Region 'Array's procedures
@@ -244,7 +255,7 @@ L0:
 		
 		
 		Try
-			ConvertToDouble = CDbl(strValue)
+			ConvertToDouble = Double.Parse(Replace(strValue, ",", ".", 1, - 1, CompareMethod.Text), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
 		Catch ExpErr As Exception
 			ConvertToDouble = 0
 		End Try
@@ -316,9 +327,9 @@ L0:
 			Exit Function	'this is not only digits string
 		End If
 
-		' The length limit counts the minus sign, so "123456789" and "-12345678" both return 0
-		' even though they fit an Integer.
-		If Len(strValue) > 8 Then
+		' The length limit counts the minus sign and matches the longest Integer text. Values
+		' outside the Integer range fail the conversion and return 0.
+		If Len(strValue) > Len(CStr(Integer.MinValue)) Then
 			Exit Function
 			'this number is too large for ieee 4-bytes long integer storing - may cause overflow errors
 		End If
@@ -360,8 +371,8 @@ L0:
 			Exit Function	'this is not only digits string
 		End If
 
-		' The same eight-character limit applies here, although a Long could hold more digits.
-		If Len(strValue) > 8 Then
+		' The length limit here matches the longest Long text.
+		If Len(strValue) > Len(CStr(Long.MinValue)) Then
 			Exit Function
 		End If
 
