@@ -161,7 +161,7 @@ Partial Friend Class CReplicUtilities
 										bOpenParentFound = True
 
 								End Select
-								bOpenParentFound = True
+								bOpenParentFound = (Right(strJSTranslExpress, 1) = ",")
 							End If
 
 						Case "r"
