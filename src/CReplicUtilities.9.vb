@@ -96,7 +96,7 @@ Partial Friend Class CReplicUtilities
                             strDstIdTmp = RpTransfer.rpU.GetAttribute(objFnMethodSignElem, "id")
                             ' Ids are kept comma-separated and are added only when not already
                             ' found in the list, compared as text ignoring case.
-                            If strDstIdTmp <> "" And InStr(strIdList, strDstIdTmp, CompareMethod.Text) = 0 Then
+                            If strDstIdTmp <> "" And InStr("," & strIdList & ",", "," & strDstIdTmp & ",", CompareMethod.Text) = 0 Then
                                 strIdList = strIdList & IIf(strIdList = "", "", ",") & strDstIdTmp
                             End If
                         Catch ex As Exception
@@ -234,7 +234,7 @@ Partial Friend Class CReplicUtilities
         strSingleBracketXpath = ".//*[local-name()='value' and @bracket and not(@operator) and count(*)=1]"
         objCxdContextElem = objCxdOwnerElem.selectSingleNode(strSingleBracketXpath)
         While Not objCxdContextElem Is Nothing
-            objCxdContextElem.parentNode.appendChild(objCxdContextElem.selectSingleNode("*"))
+            objCxdContextElem.parentNode.insertBefore(objCxdContextElem.selectSingleNode("*"), objCxdContextElem)
             objCxdContextElem.parentNode.removeChild(objCxdContextElem)
             objCxdContextElem = objCxdOwnerElem.selectSingleNode(strSingleBracketXpath)
         End While
