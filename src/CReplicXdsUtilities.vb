@@ -513,7 +513,7 @@ labExit:
                 If strAppName = "" Then
                     GetMappToAppElem = objMappToAppParElm.selectSingleNode("mapp-to-app[@purpose='" & strAlias & "']")
                 Else
-                    GetMappToAppElem = objMappToAppParElm.selectSingleNode("mapp-to-app[@application='" & strAppName & "' and @document" & IIf(strAppDocType = "[.!='']", "", "='" & strAppDocType & "'") & "]")
+                    GetMappToAppElem = objMappToAppParElm.selectSingleNode("mapp-to-app[@application='" & strAppName & "' and @document" & IIf(strAppDocType = "", "[.!='']", "='" & strAppDocType & "'") & "]")
                 End If
             End If
         End If
@@ -1308,7 +1308,7 @@ labExit:
         Else
             If objExtDocDefElem Is Nothing Or objFromMappToAppElem Is Nothing Then GoTo labExit
             arrRefList = Split(strRef, "/")
-            If arrRefList(0) <> "" Or UBound(arrRefList) < 1 Then GoTo labExit
+            If arrRefList(0) = "" And UBound(arrRefList) < 1 Then GoTo labExit
 
             If arrRefList(0) = "" Then
                 If objExtDocDefElem.nodeName <> "DocumentDef" Then GoTo labExit
@@ -1758,7 +1758,7 @@ labExcept:
                 ' empty.
                 If Not blnGetAll Then Exit For
             Else
-                GetInstrValueAttribute = GetInstrValueAttribute & " and " & arrPrimAttrList(lngIdx) & "=""" & strValue & """"
+                GetInstrValueAttribute = GetInstrValueAttribute & " and @" & arrPrimAttrList(lngIdx) & "=""" & strValue & """"
             End If
 labNext:
         Next
