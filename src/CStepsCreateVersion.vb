@@ -160,6 +160,8 @@ Friend Class CStepsCreateVersion
 
                 CStepsCLASS_CloseWiz(True)
 
+                mblnWizCompl = True
+
             Else
 
                 CStepsCLASS_IncrementAbsStepNo()
