@@ -50,6 +50,9 @@ Friend Class CToolUtilities
 			objElm = objUsElm
 		Next intStp
 		
+		If strValue <> "" Then
+			objElm.text = strValue
+		End If
 		If strAttribute <> "" Then
 			Call objElm.setAttribute(strAttribute, strAttValue)
 		End If
@@ -1536,7 +1539,7 @@ AfterLoop:
 		iFn = FreeFile()
 
 		FileOpen(iFn, strPath, OpenMode.Binary, OpenAccess.Read)
-		ReDim arrData(LOF(iFn))
+		ReDim arrData(LOF(iFn) - 1)
 		FileGet(iFn, arrData)
 
 		FileClose(iFn)
@@ -1867,6 +1870,7 @@ ErrH:
 				If rpU.GetAttribute(objInTaskElm, "from-item") = "0" Then
 					Call objInTaskElm.parentNode.removeChild(objInTaskElm)
 					Call objRetDom.Save("", "", "", 0, "", False, False)
+					objInTaskElm = Nothing
 				End If
 
 				If Not objInTaskElm Is Nothing Then
@@ -1935,7 +1939,7 @@ ErrH:
 				' Without one, the first failure ends the run through ErrHand_1.
 				If strErrorRefFileToContinue <> "" Then
 					' save error response and req-part => error is from server processing, no communication problem
-					If rpU.SaveDOM(objErrorElm.ownerDocument, strErrFile, False) <> "" Then
+					If Not objErrorElm Is Nothing AndAlso rpU.SaveDOM(objErrorElm.ownerDocument, strErrFile, False) <> "" Then
 						GoTo ErrHand_1
 					End If
 					If rpU.SaveDOM(docPartReq, strReqPartFile, False) <> "" Then
