@@ -386,7 +386,8 @@ Fail:
 
                     ' A nonzero error gets a localized prefix and stops processing the remaining
                     ' params.
-                    If mobjError.Number <> 0 Then
+                    If mobjSpecFuns.RpError.Number <> 0 Then
+                        mobjError.AdoptContent(mobjSpecFuns.RpError)
                         mobjError.Description = rpLang("CblvCmpSpecFuns", 12, 12, 1, False, "", False) & " " & mobjError.Description
                         GoTo Fail
                     End If
