@@ -32,6 +32,7 @@ Friend Class CblvCmpAreaTempDefs
         Dim xdsDOC As CdatXDS = RpTransfer.rpCompleting.MergeXDS
         FillInFrom(xdsDOC.DOM)
         If mobjError.Number <> 0 Then Exit Sub
+        If mobjDefList Is Nothing Then Exit Sub
 
         '[1] make all SHORT according to name  (1000314114 {08}, 1000314114 {09})
 
@@ -166,7 +167,7 @@ Friend Class CblvCmpAreaTempDefs
                             '--- update attrib  
                             '      (1000337854 {13} - {14})
                             If RpTransfer.rpU.GetAttribute(GetTempElm(strBasedOn), "update") <> "" Then
-                                Me.mobjSpecFuns.SetUpdateAttrib(GetTempElm(strBasedOn), RpTransfer.rpU.GetAttribute(GetTempElm(strBasedOn), "update"))
+                                Me.mobjSpecFuns.SetUpdateAttrib(CType(mobjDefList(intIdx), MSXML2.IXMLDOMElement), RpTransfer.rpU.GetAttribute(GetTempElm(strBasedOn), "update"))
                             End If
                             '------------
 
