@@ -296,7 +296,7 @@ BasicError:
 							End If
 						Next lngI
 						If Not blnToRemove Then objFPnodeElm.setAttribute("test", rpU.TranslateExpress(Join(strExpressCopy, "~"), True, True))
-						strTest = ""
+						strTest = rpU.GetAttribute(objFPnodeElm, "test")
 					End If
 				End If
 				
