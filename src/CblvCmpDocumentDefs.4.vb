@@ -121,7 +121,7 @@ ExitProc:
                     ' strParentCountIDs is a comma-prefixed chain of the count ids already
                     ' visited, for example ",12,15". Finding the referenced id in it means the
                     ' expression leads back to an id already on the chain.
-                    If InStr(strParentCountIDs, "," & strCERefID, CompareMethod.Text) > 0 Then GoTo CycledExprError
+                    If InStr(strParentCountIDs & ",", "," & strCERefID & ",", CompareMethod.Text) > 0 Then GoTo CycledExprError
                     strSource = objCERefElm.getAttribute("source")
                     If Left(strSource, 7) = "count::" Then
                         'Это Count у нас в обтекатещем сегменте или же ...
@@ -134,7 +134,7 @@ ExitProc:
                     strCERefPath = rXdU.ConvertReferenceToXDSPath(strCERefPath, False, False)
                     objCERefElm = objDocDefNode.selectSingleNode("./content" & strCERefPath)
                     strCERefID = objCERefElm.getAttribute("id")
-                    If InStr(strParentCountIDs, "," & strCERefID, CompareMethod.Text) > 0 Then GoTo CycledExprError
+                    If InStr(strParentCountIDs & ",", "," & strCERefID & ",", CompareMethod.Text) > 0 Then GoTo CycledExprError
                     strSource = objCERefElm.getAttribute("source")
                     If Left(strSource, 7) = "count::" Then
                         'У нас ссылка на другой Count в обтекаемом сегменте
@@ -231,7 +231,7 @@ LeaveFunction:
                     If strByKeyToDocT <> LCase(Trim(rpU.SubstrBetween(objSegmElm.getAttribute("source"), ":"))) And strByKeyToDocT <> rXdU.GetDocumentNameFromXDSPath(objSegmElm.getAttribute("xsource-way")) Then
                         ' A keyed mapping whose target document does not match returns here,
                         ' before the xuser-map tag is set.
-                        OneCheckMappToUser = rpLang("CblvCmpDocumentDefs", 5, 12, 1, False, "", False) & strName & rpLang("CblvCmpDocumentDefs", 5, 12, 1, False, "", False) & strByKeyToDocT & rpLang("CblvCmpDocumentDefs", 5, 12, 1, False, "", False)
+                        OneCheckMappToUser = rpLang("CblvCmpDocumentDefs", 5, 12, 1, False, "", False) & strName & rpLang("CblvCmpDocumentDefs", 5, 12, 2, False, "", False) & strByKeyToDocT & rpLang("CblvCmpDocumentDefs", 5, 12, 3, False, "", False)
                         Exit Function
                     End If
                 Else
