@@ -211,7 +211,7 @@ Partial Friend Class CblvCmpDocumentDefs
          If strElmName = "" Then Exit Sub
          objAreaElm = objXcAreaElm.selectSingleNode("area[@name='addition']")
          If objAreaElm Is Nothing Then
-            If Not objXcAreaElm.getAttribute("based-on") = "x_common" Then Exit Sub
+            If rpTransfer.rpU.GetAttribute(objXcAreaElm, "based-on") <> "x_common" Then Exit Sub
             'REGENTADD tested only by the normal initial method
             objAreaElm = rpTransfer.rpU.InsertElm(objXcAreaElm, "area", False, Nothing, "", False)
             objAreaElm.setAttribute("name", "addition")
@@ -350,7 +350,7 @@ Partial Friend Class CblvCmpDocumentDefs
       Dim objNewChildNode As MSXML2.IXMLDOMNode
       Dim objCblvCmpChild As _CblvCmpChild
       Dim objTemplateContentAreaNodeList As MSXML2.IXMLDOMNodeList = objTemplateContentNode.selectNodes("area") 'REGENT replace
-      objDocumContentElm = objDocumDefNode.selectSingleNode("content")
+      objDocumContentElm = rpTransfer.rpU.GetOrInsertChildElm(objDocumDefNode, "content", "")
       For Each objAreaBaseElm In objTemplateContentAreaNodeList
          'a user content element with sequence control must be calculated
          If IsDBNull(objAreaBaseElm.getAttribute("name")) Then
@@ -370,7 +370,7 @@ Partial Friend Class CblvCmpDocumentDefs
             End With
             Exit Function
          'if the basedoc-area is not yet in the document-defs ... new 17.5.01
-         ElseIf objDocumContentElm.selectNodes("./*[@name='" & strAreaName & "']").length < 1 Then
+         ElseIf objDocumContentElm.selectNodes("./area[@name='" & strAreaName & "']").length < 1 Then
             objNewChildNode = objAreaBaseElm.cloneNode(True)
          Else 'area is there - mark it als to do and call recursive completing
             'or add only elements to fit the reg requirements
