@@ -21,8 +21,8 @@ Partial Friend Class CblvCmpDocumentDefs
         nodDocDefs = mobjDatMergeXDS.DOM.selectNodes(RpTransfer.rXdU.XdsFinalDocRef & RpTransfer.rpSettings.ConfigVer.UpdateCondition & "[content//*[contains(@source-behaviour, 'group:')]]")
         ' The list starts and ends with "|" so the InStr test below matches whole group names
         ' only. For example, "ab" does not match inside "|abc|".
-        strAllGroups = "|"
         For Each nodDocDef In nodDocDefs
+            strAllGroups = "|"
             nodContNds = nodDocDef.selectNodes("content//*[@xsource-way[.!=''] and contains(@source-behaviour, 'group:')]")
             For Each nodContNd In nodContNds
                 arrGroupV = RpTransfer.rpU.GetWordValue(nodContNd.getAttribute("source-behaviour"), "group", False)
@@ -188,6 +188,7 @@ Partial Friend Class CblvCmpDocumentDefs
             Else
                 objCurArea.SetEl(elmDocDef)
                 If Not objCurArea.CheckInterface(RpTransfer.rXdU.GetOwnerDefName(elmDocDef)) Then
+                    elmArea = elmDocDef
                     GoTo ErrorExit
                 End If
                 blnUpdating = False
