@@ -208,6 +208,7 @@ Partial Friend Class CblvCmpDocumentDefs
             If Changed Then
                 Dim t_element As String
                 t_element = objcba.getAttribute("match")
+                parentabsref = ""
 
 
                 ' 1) For a case of pointers (target element) in the condition (attribute "match")
@@ -230,10 +231,10 @@ Partial Friend Class CblvCmpDocumentDefs
 
                     t_element = ConvertDbRefForTheSubstElm(objcba, t_element)
                     If t_element = "" Then
-                        ' An empty result without an error means the check was removed. This ends
-                        ' the loop over all remaining checks, and the file is still saved below.
+                        ' An empty result without an error means the check was removed. Processing
+                        ' moves on to the next check, and the file is still saved below.
                         If mobjError.Number > 0 Then GoTo A101
-                        Exit For
+                        Continue For
                     Else
                         objcba.setAttribute("match", t_element)
                     End If
@@ -427,6 +428,8 @@ A101:
                     objSubstrElement = objSubstrElement.parentNode.removeChild(objSubstrElement)
                     Exit Function
                 Case "disabled"
+                    ConvertDbRefForTheSubstElm = strDbAbsRef
+                    Exit Function
                 Case Else
                     With mobjError
                         .ClassName = "CblvCmpDocumentDefs"
