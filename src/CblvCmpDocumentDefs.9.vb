@@ -30,7 +30,7 @@ Partial Friend Class CblvCmpDocumentDefs
             ' The helper turns a missing interface attribute into "", which selects the content
             ' branch below.
             strInterface = GetAttribute(objCBAChildElement, "interface")
-            strMatch = VB.Trim(objCBAChildElement.getAttribute("match"))
+            strMatch = VB.Trim(GetAttribute(objCBAChildElement, "match"))
 
             ' An empty match means the whole content section of the enclosing document, with no
             ' lookup against the final definition.
