@@ -738,7 +738,7 @@ Error_handler:
         ' Service elements take no template attributes.
         If TestBaseOnLink() = "Usable" Then
             If mstrElementContext <> "service" Then
-                Dim strBasedOn As String = GetSegmentAttribute("based-on")
+                Dim strBasedOn As String = Trim(GetSegmentAttribute("based-on"))
                 BaseOneElementAttributeOn("label")
                 BaseOneElementAttributeOn("label-for-table")
                 BaseOneElementAttributeOn("short")
@@ -1383,7 +1383,7 @@ Error_handler:
     ''' template defines it, so values written on the element always win.
     ''' </summary>
     Private Sub BaseOneElementAttributeOn(ByRef strAttributeName As String)
-        Dim strBasedon As String = mobjElementElm.getAttribute("based-on")
+        Dim strBasedon As String = Trim(mobjElementElm.getAttribute("based-on"))
         If IsDBNull(mobjElementElm.getAttribute(strAttributeName)) Then
             If rpCompleting.ElementTemplates.HasDefinedS(strBasedon, strAttributeName) Then
                 mobjElementElm.setAttribute(strAttributeName, rpCompleting.ElementTemplates.GetParameterValue(strBasedon, strAttributeName))
@@ -1462,7 +1462,7 @@ Error_handler:
 
         ' A template that exists but is not yet complete also gives "Wrong", but without an error
         ' number, so callers treat it as a stop.
-        If rpCompleting.ElementTemplates.GetParameterValue(mobjElementElm.getAttribute("based-on"), "xcompleted") <> "true" Then
+        If rpCompleting.ElementTemplates.GetParameterValue(strBasedon, "xcompleted") <> "true" Then
             Return "Wrong"
         Else
             Return "Usable"
