@@ -19,7 +19,7 @@ Friend Class CblvCmpElmTempDefs
         Dim strParametersBase As String
 
         FillInFrom(RpTransfer.rpCompleting.MergeXDS.DOM)
-        If mobjError.Number <> 0 Then Exit Sub
+        If mobjError.Number <> 0 OrElse Me.mobjDefList Is Nothing Then Exit Sub
 
         'Validate names. No spaces allowed.
         For i = 0 To Me.mobjDefList.length - 1
@@ -131,7 +131,7 @@ Friend Class CblvCmpElmTempDefs
                         'Take care of the update attribute
                         If RpTransfer.rpU.GetAttribute(GetTempElm(strParametersBase), "update") <> "" Then
                             mobjSpecFuns.SetUpdateAttrib( _
-                               GetTempElm(strParametersBase), RpTransfer.rpU.GetAttribute(GetTempElm(strParametersBase), "update"))
+                               CType(Me.mobjDefList.item(i), MSXML2.IXMLDOMElement), RpTransfer.rpU.GetAttribute(GetTempElm(strParametersBase), "update"))
                         End If
                         ' Any of these three calls can set mobjError, and the single check that
                         ' follows covers all of them.
@@ -335,7 +335,7 @@ Friend Class CblvCmpElmTempDefs
             ' definitions whose based-on is not empty.
             strBaseOn = objElementNode.selectSingleNode("./based-on").text()
         ElseIf objElementNode.nodeName = "element" Then
-            strBaseOn = RpTransfer.rpU.GetAttribute(CType(objElementNode, MSXML2.IXMLDOMElement), "based-on")
+            strBaseOn = Trim(RpTransfer.rpU.GetAttribute(CType(objElementNode, MSXML2.IXMLDOMElement), "based-on"))
         Else
             With Me.mobjError
                 .ClassName = "CblvCmpElmTempDefs"
