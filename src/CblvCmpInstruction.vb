@@ -219,7 +219,7 @@ CheckInstrEnd:
             GoTo EndWithError
         End If
 
-        nodListRequiredArguments = nodFunctionDef.selectNodes("./argment[@required='true']")
+        nodListRequiredArguments = nodFunctionDef.selectNodes("./fns:argument[@required='true']")
         For Each nodRequiredArgument In nodListRequiredArguments
             nodArgument = mobjInstrElement.selectSingleNode("./argument[@name='" & nodRequiredArgument.getAttribute("name") & "']")
             If nodArgument Is Nothing Then
