@@ -42,6 +42,7 @@ Friend Class CblvCmpInterfaceChild
 			
 			If Not .CompleteName(mobjChildElement) Then
 				mobjError.AdoptContent(.RpError)
+				mblnWasSet = False
 				
 			Else
 				
