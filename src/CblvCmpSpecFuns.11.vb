@@ -285,7 +285,7 @@ Partial Friend Class CblvCmpSpecFuns
 			For j = 0 To i - 1
 				' Earlier parts always contain a colon, since a part without one would already
 				' have raised. So this Left length is never negative.
-				If strCommand = LCase(Left(strParms(j), InStr(1, strParms(j), ":") - 1)) Then
+				If strCommand = LCase(Trim(Left(strParms(j), InStr(1, strParms(j), ":") - 1))) Then
 					Err.Raise(vbObjectError + 3, New System.Diagnostics.StackTrace(True).GetFrame(0).GetMethod.DeclaringType.Name, rpLang("CblvCmpSpecFuns", 9, 5, 1, False, "", False) & strCommand & rpLang("CblvCmpSpecFuns", 9, 5, 2, False, "", False))
 				End If
 			Next 
