@@ -147,7 +147,7 @@ EndFailure:
         Const cstThisSub As String = "CheckInitValueByDType"
         Dim objThisDataType As CblvCompositeProperty
         Dim strType, strTemp As String
-        Dim shtMaxLgth As Int16
+        Dim shtMaxLgth As Integer
 
         ' The result starts empty, so a failed read of the data definition returns "".
         CheckInitValueByDType = ""
@@ -223,8 +223,8 @@ Select Case strType
 
         If strType = "varchar" Or
                 strType = "text" Then
-            ' CShort throws when max-length is above 32767.
-            shtMaxLgth = CShort(objThisDataType.GetPartNumberVal("max-length"))
+            ' max-length is read as a 32-bit integer, so values above 32767 are accepted.
+            shtMaxLgth = CInt(objThisDataType.GetPartNumberVal("max-length"))
             If Len(strValue) > shtMaxLgth Then
                 CheckInitValueByDType = rpLang("CblvCmpSpecFuns", 10, 3, 1, False, "", False) & strValue &
                                         rpLang("CblvCmpSpecFuns", 10, 3, 2, False, "", False)
