@@ -132,6 +132,7 @@ Partial Friend Class CblvCmpSpecFuns
                         CreateStrMappParams(lobjMapptoappElem, lobjMapptoappElem, False), False, False, 0)
                     If mobjError.Number <> 0 Then GoTo CheckMappToAppErr
                     RpTransfer.rpU.SetFullAttribute(lobjMapptoappElem, "mode", CreateStrMappMode((rpU.GetAttribute(lobjMapptoappElem, "mode")), lobjMapptoappElem), False, False, 0)
+                    If mobjError.Number <> 0 Then GoTo CheckMappToAppErr
 
                     ' A label is generated only when none is given, from the document, application
                     ' and purpose.
