@@ -623,7 +623,7 @@ ErrHandler:
             ' mapp-to.
             If Not objExtSegment.nodeName = objMappToElem.parentNode.nodeName Then
 
-                Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 14, 7, 1, False, "", False) & strAlias & ":" & sMiddle & "'.")
+                Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 14, 7, 1, False, "", False) & strAlias & ":" & strAbsPath & "'.")
 
             End If
 
