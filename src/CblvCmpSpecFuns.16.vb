@@ -218,6 +218,7 @@ Partial Class CblvCmpSpecFuns
                 End If
 
                 If .ExistPart("unique-elements") Then
+                    objPseudoAreaElm = Nothing
                     On Error Resume Next
                     objPseudoAreaElm = objSegmElm.selectSingleNode(rXdU.ConvertReferenceToXDSPath(.GetPartValue("unique-elements"), False, False))
                     On Error GoTo 0
@@ -260,6 +261,7 @@ Partial Class CblvCmpSpecFuns
                 End If
 
                 If .ExistPart("questionnaire-by") Then
+                    objPseudoAreaElm = Nothing
                     On Error Resume Next
                     objPseudoAreaElm = objSegmElm.selectSingleNode(rXdU.ConvertReferenceToXDSPath(.GetPartValue("questionnaire-by"), False, False))
                     On Error GoTo 0
@@ -306,13 +308,14 @@ Partial Class CblvCmpSpecFuns
                 End If
 
                 If .ExistPart("init-value") Then
-                    arrParts = Split(.GetPartValue("init-value"), ",")
+                    arrParts = SplitInitValues(.GetPartValue("init-value"))
                     strRepPseudoAssignment = ""
                     For intInitElm = 0 To UBound(arrParts)
                         strInitElement = arrParts(intInitElm)
                         strInitValue = ""
+                        objPseudoAreaElm = Nothing
                         On Error Resume Next
-                        objPseudoAreaElm = objSegmElm.selectSingleNode("." & rXdU.ConvertReferenceToXDSPath(Trim(rpU.SubstrBefore(Mid(strInitElement, 4), "=")), False, True))
+                        objPseudoAreaElm = objSegmElm.selectSingleNode("." & rXdU.ConvertReferenceToXDSPath(Trim(rpU.SubstrBefore(rpU.SubstrAfter(strInitElement, "]"), "=")), False, True))
                         On Error GoTo 0
                         ' Each entry must have a "/" right after its closing "]" and must point to
                         ' an existing field.
@@ -329,16 +332,16 @@ Partial Class CblvCmpSpecFuns
                         ' The value is checked against the field's "data" and against the
                         ' segment's source kind, the part before the colon. An entry that comes
                         ' back empty is dropped.
-                        strInitElement = Trim(rpU.SubstrBefore(strInitElement, "=")) & "=" & _
-                                CheckInitValueByDType(Trim(rpU.SubstrAfter(strInitElement, "=")), rpU.GetAttribute(objPseudoAreaElm, "data"), True, _
+                        strInitValue = CheckInitValueByDType(Trim(rpU.SubstrAfter(strInitElement, "=")), rpU.GetAttribute(objPseudoAreaElm, "data"), True, _
                                 rpU.SubstrBefore(rpU.GetAttribute(objSegmElm, "source"), ":"))
+                        strInitElement = Trim(rpU.SubstrBefore(strInitElement, "=")) & "=" & strInitValue
                         ' The checker's own description is appended to the wrapped message.
                         If mobjError.Number <> 0 Then
                             strError = rpLang("CblvCmpSpecFuns", 17, 8, 1, False, "", False) & strInitElement & _
                                     rpLang("CblvCmpSpecFuns", 17, 8, 2, False, "", False) & mobjError.Description
                             GoTo Err_
                         End If
-                        If strInitElement <> "" Then
+                        If strInitValue <> "" Then
                             strRepPseudoAssignment = strRepPseudoAssignment & IIf(strRepPseudoAssignment = "", "", ",") & strInitElement
                         End If
                     Next
@@ -580,6 +583,27 @@ Err_:
         mobjError.Number = 122
         mobjError.ProcedureName = "CreateStrRepetition"
         CreateStrRepetition = strSegmentAttribute
+    End Function
+
+    ''' <summary>
+    ''' Splits init-value content at commas, keeping commas inside quoted values.
+    ''' </summary>
+    Friend Shared Function SplitInitValues(ByVal strValue As String) As String()
+        Dim colParts As New System.Collections.Generic.List(Of String)
+        Dim strPending As String = Nothing
+        For Each strPiece As String In Split(strValue, ",")
+            If strPending Is Nothing Then
+                strPending = strPiece
+            Else
+                strPending = strPending & "," & strPiece
+            End If
+            If (Len(strPending) - Len(Replace(strPending, "'", ""))) Mod 2 = 0 Then
+                colParts.Add(strPending)
+                strPending = Nothing
+            End If
+        Next
+        If strPending IsNot Nothing Then colParts.Add(strPending)
+        Return colParts.ToArray()
     End Function
 
 End Class
