@@ -9,7 +9,6 @@ Partial Class CblvCmpSpecFuns
         ' Because the parameter is ByRef, a variable passed by the caller is rewritten to "false"
         ' here.
         If strSourceAttribute = "" Then strSourceAttribute = "false"
-        If strViewSourceAttrib = "" Then strSourceAttribute = "false"
         ' The checks run in priority order: parent "true", then source "true" with mechanism
         ' "foreign", then view source "true", then the segment value. Option Compare Text makes
         ' each match case-insensitive.
