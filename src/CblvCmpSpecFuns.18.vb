@@ -101,14 +101,16 @@ Partial Class CblvCmpSpecFuns
                 End If
             End If
         Next
-        ' A missing relation part is appended as "auto", so the result always holds both
-        ' relation parts and the loop below checks them like the others.
+        ' A missing relation part is appended as "auto" (before a trailing blank part), so the
+        ' result always holds both relation parts and the loop below checks them like the others.
         If varTmp1 = "" Then
             rpU.AddStringToArray(varTmp3, "relation-of-maps:auto")
+            If Trim(varTmp3(UBound(varTmp3) - 1)) = "" Then varTmp3(UBound(varTmp3)) = varTmp3(UBound(varTmp3) - 1) : varTmp3(UBound(varTmp3) - 1) = "relation-of-maps:auto"
             varTmp1 = "auto"
         End If
         If varTmp2 = "" Then
             rpU.AddStringToArray(varTmp3, "relation-of-repeats:auto")
+            If Trim(varTmp3(UBound(varTmp3) - 1)) = "" Then varTmp3(UBound(varTmp3)) = varTmp3(UBound(varTmp3) - 1) : varTmp3(UBound(varTmp3) - 1) = "relation-of-repeats:auto"
             varTmp2 = "auto"
         End If
 
@@ -126,6 +128,8 @@ Partial Class CblvCmpSpecFuns
             End If
             strSubsidVarName = Trim(rpU.SubstrAfter(varTmp3(intTmp1), ":"))
             varTmp = LCase(Trim(Left(varTmp3(intTmp1), lngPos - 1)))
+            If varTmp = "value-temp" Then varTmp = "value-template"
+            If varTmp = "node-temp" Then varTmp = "node-template"
             For intTmp2 = 0 To intTmp1 - 1
                 ' Each name may appear once. Earlier parts were already rewritten at the
                 ' loop's end, so their names are trimmed, and Option Compare Text makes the
@@ -224,7 +228,7 @@ Partial Class CblvCmpSpecFuns
                                 ' Input results must start with "~in", the text at the second
                                 ' "~" must start with "~aa", and there must be exactly two "~"
                                 ' markers, so Split gives three pieces and UBound 2.
-                                If Left(strSubsidVarName, 3) <> "~in" Or Mid(strSubsidVarName, InStr(2, strSubsidVarName, "~", vbTextCompare), 3) <> "~aa" Or UBound(Split(strSubsidVarName, "~")) <> 2 Then
+                                If Left(strSubsidVarName, 3) <> "~in" OrElse UBound(Split(strSubsidVarName, "~")) <> 2 OrElse Mid(strSubsidVarName, InStr(2, strSubsidVarName, "~", vbTextCompare), 3) <> "~aa" Then
                                     Err.Raise(1, , rpLang("CblvCmpSpecFuns", 20, 9, 1))
                                 End If
                             Else
