@@ -319,7 +319,7 @@ L_mnuResources:
 		Dim strWay As String
 		
 		If IsDBNull(objCurElm.getAttribute("take-from")) Then
-			strWay = strParentWay & "/*[name='" & strViewName & "']"
+			strWay = strParentWay & "/*[@name='" & strViewName & "']"
 			objCurElm.setAttribute("xtake-from-way", strWay)
 			CreateAttrXTakeFormWay = True
 		Else
