@@ -125,7 +125,7 @@ Partial Friend Class CblvCmpSpecFuns
             ' Option Compare Text makes these checks case-insensitive. A value passes only with
             ' exactly two "~", a "~in" start and "~aa" at the second "~": "~inA~aaB" passes,
             ' "~inA~bbB" fails.
-            If UBound(Split(strMultiNodeRef, "~")) <> 2 Or Left(strMultiNodeRef, 3) <> "~in" Or Mid(strMultiNodeRef, InStr(2, strMultiNodeRef, "~"), 3) <> "~aa" Then
+            If UBound(Split(strMultiNodeRef, "~")) <> 2 OrElse Left(strMultiNodeRef, 3) <> "~in" OrElse Mid(strMultiNodeRef, InStr(2, strMultiNodeRef, "~"), 3) <> "~aa" Then
                 Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 22, 2, 1) & strMultiNodeRef & rpLang("CblvCmpSpecFuns", 22, 2, 2) & "multi-node-ref" & rpLang("CblvCmpSpecFuns", 22, 2, 3))
             End If
             ' The text after "~aa" names the segment, and that segment's repetition type must be
@@ -142,7 +142,7 @@ Partial Friend Class CblvCmpSpecFuns
                 mobjError.Description = rpLang("CblvCmpSpecFuns", 21, 10, 1) & mobjError.Description
                 Exit Function
             End If
-            If UBound(Split(strParentNodeRef, "~")) <> 2 Or Left(strParentNodeRef, 3) <> "~in" Or Mid(strParentNodeRef, InStr(2, strParentNodeRef, "~"), 3) <> "~aa" Then
+            If UBound(Split(strParentNodeRef, "~")) <> 2 OrElse Left(strParentNodeRef, 3) <> "~in" OrElse Mid(strParentNodeRef, InStr(2, strParentNodeRef, "~"), 3) <> "~aa" Then
                 Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 22, 2, 1) & strParentNodeRef & rpLang("CblvCmpSpecFuns", 22, 2, 2) & "parent-node-ref" & rpLang("CblvCmpSpecFuns", 22, 2, 3))
             End If
             rpU.SetFullAttribute(objJnMappElem, "parent-node-ref", strParentNodeRef, False, False, 0)
