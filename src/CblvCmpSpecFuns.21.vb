@@ -64,6 +64,7 @@ Partial Friend Class CblvCmpSpecFuns
                 GoTo nextPackElemAttrib
             End If
             With objNode
+                strParentNodeRefExpr = .nodeValue
                 Select Case .nodeName
                     Case "parent-node-ref", "multi-node-ref"
                         '1.1.2.2
@@ -100,8 +101,8 @@ Partial Friend Class CblvCmpSpecFuns
                             ' A prepared reference must split on "~" into exactly three parts,
                             ' begin with "~in", and have its second "~" followed by "aa". For
                             ' example "~inX~aaY" splits into "", "inX" and "aaY", so UBound is 2.
-                            If UBound(Split(strParentNodeRefExpr, "~")) <> 2 Or
-                               Left(strParentNodeRefExpr, 3) <> "~in" Or
+                            If UBound(Split(strParentNodeRefExpr, "~")) <> 2 OrElse
+                               Left(strParentNodeRefExpr, 3) <> "~in" OrElse
                                Mid(strParentNodeRefExpr, InStr(2, strParentNodeRefExpr, "~"), 3) <> "~aa" Then
                                 Err.Raise(1, "", RpTransfer.rpLang("CblvCmpSpecFuns", 22, 2, 1, False, "", False) & .nodeValue & RpTransfer.rpLang("CblvCmpSpecFuns", 22, 2, 2, False, "", False) & .nodeName & RpTransfer.rpLang("CblvCmpSpecFuns", 22, 2, 3, False, "", False))
                             End If
