@@ -233,6 +233,7 @@ Partial Friend Class CblvCmpSpecFuns
                                     .Number = 73
                                     .ProcedureName = "CreateStrSource"
                                 End With
+                                GoTo ERR_LABEL
                             ElseIf stTakeFromRest = "" Then
                                 CreateStrSource = "not-completed"
                                 GoTo ERR_LABEL
