@@ -200,7 +200,7 @@ Partial Friend Class CblvCmpSpecFuns
                         End If
                         ' MOD BEGIN 20040311 Bug Fix
                         ' a field test result can only return one field
-                        If UBound(Split(strTmp, "~")) <> 2 Or Left(strTmp, 3) <> "~in" Or Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
+                        If UBound(Split(strTmp, "~")) <> 2 OrElse Left(strTmp, 3) <> "~in" OrElse Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
                             strErrMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 25, 6, 1, False, "", False) & flds3(k2) & _
                                 RpTransfer.rpLang("CblvCmpSpecFuns", 25, 6, 2, False, "", False)
                             GoTo ExitProcedure
@@ -238,7 +238,7 @@ Partial Friend Class CblvCmpSpecFuns
                         End If
                         ' MOD BEGIN 20040311 Bug Fix
                         ' a field test result can only return one field
-                        If UBound(Split(strTmp, "~")) <> 2 Or Left(strTmp, 3) <> "~in" Or Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
+                        If UBound(Split(strTmp, "~")) <> 2 OrElse Left(strTmp, 3) <> "~in" OrElse Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
                             strErrMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 25, 8, 1, False, "", False) & flds3(k2) & _
                                 RpTransfer.rpLang("CblvCmpSpecFuns", 25, 8, 2, False, "", False)
                             GoTo ExitProcedure
@@ -321,7 +321,7 @@ Partial Friend Class CblvCmpSpecFuns
                         End If
                         ' MOD BEGIN 20040311 Bug Fix
                         ' a field test result can only return one field
-                        If UBound(Split(strTmp, "~")) <> 2 Or Left(strTmp, 3) <> "~in" Or Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
+                        If UBound(Split(strTmp, "~")) <> 2 OrElse Left(strTmp, 3) <> "~in" OrElse Mid(strTmp, InStr(2, strTmp, "~"), 2) <> "~a" Then
                             strErrMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 26, 2, 1, False, "", False) & flds3(k2) & _
                                 RpTransfer.rpLang("CblvCmpSpecFuns", 26, 2, 2, False, "", False)
                             GoTo ExitProcedure
