@@ -44,7 +44,7 @@ Partial Friend Class CblvCmpSpecFuns
                 Case Else
                     With mobjError
                         .ClassName = "CblvCmpDocumentDefs"
-                        .Description = RpTransfer.rpLang("CblvCmpDocumentDefs", 10, 14, 1, False, "", False) + objAnySegmentElm.selectSingleNode("./name").text _
+                        .Description = RpTransfer.rpLang("CblvCmpDocumentDefs", 10, 14, 1, False, "", False) + IIf(objAnySegmentElm.nodeName = "DocumentDef", RpTransfer.rpU.GetChildNdText(objAnySegmentElm, "name"), RpTransfer.rpU.GetAttribute(objAnySegmentElm, "name")) _
                                         + RpTransfer.rpLang("CblvCmpDocumentDefs", 10, 14, 2, False, "", False) + strGroupName _
                                         + RpTransfer.rpLang("CblvCmpDocumentDefs", 10, 14, 3, False, "", False)
                         .Number = 45
@@ -412,18 +412,18 @@ Partial Friend Class CblvCmpSpecFuns
     Public Function CreateStrFormTab _
             (ByRef strSegmentAttribute As String) As String
 
-        ' The returned value is trimmed and lowercased. The Select below, however, tests the value
-        ' exactly as passed in.
+        ' The returned value is trimmed and lowercased. The Select below tests that same
+        ' trimmed value.
         CreateStrFormTab = Trim(LCase(strSegmentAttribute))
         If CreateStrFormTab = "" Then
             Exit Function
         Else
-            Select Case strSegmentAttribute
+            Select Case CreateStrFormTab
                 Case "footer", "header"
                 ' Besides header and footer, a value is accepted when it reads back unchanged
                 ' after ConvStrToLng and CStr, e.g. "3". An invalid value records error 725 but is
                 ' still returned.
-                Case CStr(RpTransfer.rpU.ConvStrToLng(strSegmentAttribute))
+                Case CStr(RpTransfer.rpU.ConvStrToLng(CreateStrFormTab))
                 Case Else
                     With mobjError
                         .ClassName = "CblvCmpSpecFuns"
