@@ -198,7 +198,7 @@ Partial Friend Class CblvCmpSpecFuns
         If (strStartSpec = "") Or (Left(strStartSpec, 1) = "~") Then Exit Function
 
         ' A segment whose xwritten-source has "own" before the ":" gets an empty result.
-        If RpTransfer.rpU.SubstrBefore(CStr(objSegmentElm.getAttribute("xwritten-source")), ":") = "own" Then Exit Function
+        If RpTransfer.rpU.SubstrBefore(RpTransfer.rpU.GetAttribute(objSegmentElm, "xwritten-source"), ":") = "own" Then Exit Function
         strSourceDocName = RpTransfer.rXdU.GetDocumentNameFromXDSPath(RpTransfer.rpU.GetAttribute(objSegmentElm, "xsource-way"))
         If strSourceDocName = "" Then
             strErrorDesc = RpTransfer.rpLang(cstrThisClass, 27, 5, 1, False, "", False)
@@ -208,7 +208,7 @@ Partial Friend Class CblvCmpSpecFuns
             GoTo ERR_CreateStrStartingSpecification
         End If
         If LCase(Trim(strStartSpec)) = "none" Then
-            strStartSpec = "~kwnone"
+            CreateStrStartingSpecification = "~kwnone"
         Else
             CreateStrStartingSpecification = PrepareExpression(strStartSpec, True, True, objSegmentElm, "starting-specification", strSourceDocName, "", "", "document", True, "", False, "boolean", False, False, False, False, False, False, "", False)
             ' If PrepareExpression reports an error, the unparsed text is returned instead of its
@@ -367,6 +367,7 @@ ERR_CreateStrStartingSpecification:
                     ' 1. For 7 digits that is (9 - 0) / 3 - 1 = 2, as in 1,234,567. The total is
                     ' one character, the separators, the digits, one more character and the
                     ' decimals: 1 + 2 + 7 + 1 + 2 = 13 for 7 digits and 2 decimals.
+                    strDTypeParts(1) = RpTransfer.rpU.SelectOnlyDigits(strDTypeParts(1), False, False, False)
                     intDecimals = (CDbl(strDTypeParts(0)) + 2 - ((CDbl(strDTypeParts(0)) + 2) Mod 3)) / 3 - 1
                     MaxTextLen = 1 + intDecimals + CShort(strDTypeParts(0)) + 1 + CShort(strDTypeParts(1))
                 Else
