@@ -59,8 +59,8 @@ Partial Class CblvCmpSpecFuns
 		Loop
 		strSource(0) = rpU.RemoveAllSpaces(strSource(0))
 		strSource(1) = rpU.RemoveAllSpaces(strSource(1))
-		' Only the text after "count" keeps its inner spaces.
-		If strSource(0) <> "count" Then
+		' Only the text after "count" or "cnt" keeps its inner spaces.
+		If strSource(0) <> "count" And strSource(0) <> "cnt" Then
 			strSource(2) = rpU.RemoveAllSpaces(strSource(2))
 		End If
 		' blnPseudo selects which keywords are accepted. "count" and "cnt" are valid in both sets,
@@ -345,7 +345,7 @@ ErrorFound:
 			ElseIf strWrk = "keyref" Or strWrk = "k" Then
 				If intArNum(9) > 0 Then GoTo ErrorDuplicate
 				intArNum(9) = intD
-			ElseIf strWrk = "macro" Or strWrk = "l" Then
+			ElseIf strWrk = "l" Then
 				If intArNum(10) > 0 Then GoTo ErrorDuplicate
 				intArNum(10) = intD
 			ElseIf strWrk = "macro" Or strWrk = "m" Then
