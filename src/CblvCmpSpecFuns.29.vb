@@ -104,7 +104,7 @@ Partial Friend Class CblvCmpSpecFuns
             If strCheckValue = "'" Then
                 '   This is a word
                 '   Does it end with the apostrof
-                If Right(astrSources(iPos), 1) <> "'" Then
+                If Len(astrSources(iPos)) < 2 OrElse Right(astrSources(iPos), 1) <> "'" Then
                     ' A word that opens with an apostrophe must also close with one.
                     strReplicFncError = rpLang("CblvCmpSpecFuns", 30, 3, 1, False, "", False) & astrSources(iPos) _
                                         & rpLang("CblvCmpSpecFuns", 30, 3, 2, False, "", False)
@@ -169,6 +169,7 @@ Partial Friend Class CblvCmpSpecFuns
                                         & "'. "
                     GoTo GoToError
                 Else
+                    astrSrcWays(iPos) = astrSources(iPos)
                     GoTo ValidationFinished 'This is a boolean expression and passes the verification
                 End If
 
@@ -364,7 +365,7 @@ GoToError:
 
         ElseIf Len(strWantedType) = 1 Then
             Select Case strWantedType
-                Case "n", "d", "t"
+                Case "n", "d", "t", "c"
                     strWantedType = "number"
 
                 Case "s"
