@@ -113,8 +113,9 @@ Partial Friend Class CblvCmpSpecFuns
 
                 ' This takes the first number inside the parentheses of d-type. For example,
                 ' "varchar(40)" gives 40 and "char(36,2)" gives 36. It must be at least 36, the
-                ' length of a UUID written as text with hyphens.
-                If RpTransfer.rpU.ConvertToLngLng(RpTransfer.rpU.SubstrBefore(RpTransfer.rpU.SubstrBefore(RpTransfer.rpU.SubstrAfter(RpTransfer.rpU.GetAttribute(objSegmentElm, "d-type"), "("), ")") & ",", ",")) < 36 Then
+                ' length of a UUID written as text with hyphens. A text d-type has no length and
+                ' is not checked.
+                If Left(RpTransfer.rpU.GetAttribute(objSegmentElm, "d-type"), 4) <> "text" AndAlso RpTransfer.rpU.ConvertToLngLng(RpTransfer.rpU.SubstrBefore(RpTransfer.rpU.SubstrBefore(RpTransfer.rpU.SubstrAfter(RpTransfer.rpU.GetAttribute(objSegmentElm, "d-type"), "("), ")") & ",", ",")) < 36 Then
                     strError = RpTransfer.rpLang("CblvCmpSpecFuns", 3, 18)
                     GoTo HandleErr
                 End If
@@ -186,7 +187,7 @@ Partial Friend Class CblvCmpSpecFuns
 
                     ' Quotes are removed from the stored condition value before any further use of
                     ' the part.
-                    objCProperty.SetPartValue("condition-value", Replace(RpTransfer.rpU.SubstrAfter(strParts(lngCounter), ":"), "'", ""))
+                    objCProperty.SetPartValue("condition-value", Replace(objCProperty.GetPartValue("condition-value"), "'", ""))
 
                     If Not objCProperty.ExistPart("condition-ref") Then
                         strError = RpTransfer.rpLang("CblvCmpSpecFuns", 3, 5)
@@ -255,6 +256,7 @@ Partial Friend Class CblvCmpSpecFuns
                     If Left(strId, 1) <> "/" Then
 
                         strId = RpTransfer.rXdU.GetSegmentReferenceInDocument(objElement)
+                        objCProperty.SetPartValue("condition-ref", strId)
 
                     End If
                     'Se obtiene el valor de la condicon condition-value
@@ -290,6 +292,7 @@ Partial Friend Class CblvCmpSpecFuns
                                         GoTo HandleErr
                                     End If
                                 End If
+                                .SetPartValue("condition-value", strId)
                         End Select
                     End With
 
@@ -539,6 +542,10 @@ HandleErr:
 
 
             If RpTransfer.rpU.IsCharacterLetter(strChar) Then
+
+                For lngInnerCounter = 0 To UBound(strTokens)
+                    If String.Compare(strTokens(lngInnerCounter).Substring(0, 1), strChar, False) = 0 Then GoTo Final
+                Next
 
                 ReDim Preserve strTokens(UBound(strTokens) + 1)
                 strTokens(UBound(strTokens)) = strPattern.Substring(lngLastPos, strPattern.Length - lngLastPos)
