@@ -403,13 +403,19 @@ Partial Friend Class CblvCmpSpecFuns
             End If
         Next intIndex
 
-        ' These two branches set strMessage but do not jump. Control falls past the Return into
+        ' These three branches set strMessage but do not jump. Control falls past the Return into
         ' RecognizeError.
         If intLoopLevelDeep > 0 Then
             strMessage = rpLang("CblvCmpSpecFuns", 32, 5, 1, False, "", False) & CStr(intLoopLevelDeep) & "."
         ElseIf intSquaredPredicDeep > 0 Then
             strMessage = rpLang("CblvCmpSpecFuns", 32, 6, 1, False, "", False) & CStr(intSquaredPredicDeep) & "."
+        ElseIf intXMLPredicDeep > 0 Then
+            strMessage = rpLang("CblvCmpSpecFuns", 32, 6, 1, False, "", False) & CStr(intXMLPredicDeep) & "."
         Else
+            If strLastWordType = "operator" Then
+                strMessage = rpLang("CblvCmpSpecFuns", 32, 7, 1, False, "", False)
+                GoTo RecognizeError
+            End If
             If strLastWordType = "keyword" Then
                 strKeyWordCoded = RecognizeKeyWord(strKeyword)
                 ' A trailing word must be a recognised keyword whose code is not "~kn" and does
