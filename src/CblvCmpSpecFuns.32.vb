@@ -169,6 +169,7 @@ Partial Friend Class CblvCmpSpecFuns
 						strIsVbleVlue = ""
 					Else
 						strIsVbleVlue = "~in" & strObjXPath
+						strBoundInExpr = strBoundInExpr & strIsVbleVlue
 						strSourceDocName = strObjXPath
 						strPrevXPath = strIsVbleVlue
 					End If
@@ -178,7 +179,7 @@ Partial Friend Class CblvCmpSpecFuns
 				blnIsBoundVbl = False
 
 			ElseIf Mid(strNextKind, 2, 1) <> "-" And blnReCheck = False And (VB.Left(strNextKind, 1) = "a" Or VB.Left(strNextKind, 1) = "r") Then
-				strBoundInExpr = strBoundInExpr & "~" & strNextKind
+				strBoundInExpr = strBoundInExpr & "~" & strNextKind & strObjXPath
 				blnFlag = False
 				blnIsBoundVbl = False
 				strUserGroup = ""
