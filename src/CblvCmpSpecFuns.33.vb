@@ -56,7 +56,7 @@ Partial Friend Class CblvCmpSpecFuns
                 strNewRef = objRefDoc.getAttribute("redirect-ref")
                 strSegmentReference = strSegmentReference & " > interface > " & strNewRef
                 objReferedSegm = GetDocDefForXPathChk(objRefDoc, strRefDocName, "/services" & rXdU.ConvertReferenceToXDSPath(strNewRef, False, False))
-                objTakeFromSegm = GetDocDefForXPathChk(objRefDoc, strRefDocName, "/content" & objReferedSegm.getAttribute("xtake-from-way"))
+                If Not objReferedSegm Is Nothing Then objTakeFromSegm = GetDocDefForXPathChk(objRefDoc, strRefDocName, "/content" & objReferedSegm.getAttribute("xtake-from-way"))
             Else
                 strNewRef = objRefDoc.getAttribute("xtake-from-way")
                 objTakeFromSegm = GetDocDefForXPathChk(objRefDoc, strRefDocName, "/content" & strNewRef)
