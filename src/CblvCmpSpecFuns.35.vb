@@ -467,10 +467,9 @@ Partial Friend Class CblvCmpSpecFuns
 									strBracketStack(UBound(strBracketStack)) = -1
 								Case "b"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "boolean"
-									' Net effect: the preceding entry becomes 0 and this entry 1.
-									' A following compare, math, join or assign operator resets it
-									' to -1.
-									strBracketStack(UBound(strBracketStack) - 1) = strBracketStack(UBound(strBracketStack))
+									' Net effect: this entry becomes 1 after a 0 entry and -1 after
+									' a -1 entry. A following compare, math, join or assign operator
+									' resets it to -1.
 									If strBracketStack(UBound(strBracketStack) - 1) = 0 Then
 										strBracketStack(UBound(strBracketStack)) = 1
 									End If
@@ -574,6 +573,13 @@ Partial Friend Class CblvCmpSpecFuns
 				End Select
 			End If
 		Next 
+		
+		' An expression that ends inside a bracket, predicate, function, brace or join is
+		' incomplete. A trailing assignment is reported below as ending with an operator.
+		If blnInString And strBeforeOperandType <> "assign" Then
+			strCheckExpressSyntaxRet = "expression ends before its bracket, predicate, function, brace or join is closed"
+			GoTo CheckExpressSyntaxError
+		End If
 		
 		' Only these two attribute names get the ~ce~vt rewrite of bare boolean operands.
 		If strAttribName = "admin-filter" Or strAttribName = "source-filter" Then
