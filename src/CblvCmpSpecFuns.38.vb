@@ -438,7 +438,7 @@ NoDoublePoints:
         '           strKeyType (in) - type of the key: dkey or skey
         ' if key element does not exist
         ' create key element as a copy of the substitutional segment
-        If objKeyOwnerNode.selectNodes(strKeyType).length < 1 Then
+        If objKeyOwnerNode.selectNodes(strKeyType & " | element[@name='" & strKeyType & "']").length < 1 Then
             ' The new key is appended as the last child of its owner.
             AddKeyElement = objKeyOwnerNode.appendChild(objKeyOwnerNode.ownerDocument.createElement("element"))
 
@@ -472,7 +472,7 @@ NoDoublePoints:
             AddKeyElement.setAttribute("style-of-label", "")
             AddKeyElement.setAttribute("xcompleted", "true")
         Else
-            AddKeyElement = objKeyOwnerNode.selectSingleNode(strKeyType)
+            AddKeyElement = objKeyOwnerNode.selectSingleNode(strKeyType & " | element[@name='" & strKeyType & "']")
         End If
     End Function
 
