@@ -165,6 +165,7 @@ Partial Friend Class CblvCmpSpecFuns
             For i = 0 To UBound(objRequestNodeOrdListOld)
                 'prepare new act here
                 objActOld = objRequestNodeOrdListOld(i)
+                If objActOld Is Nothing Then Continue For
                 ' appendChild always adds at the end, so appending the clones in array order and
                 ' removing each original leaves the elements in the sorted order after any
                 ' remaining non-element children. The temporary xinserted marker is removed from
@@ -273,10 +274,10 @@ Error01hrRpCsF:
         For lngItem = 0 To objParentNode.childNodes.length - 1
             If objParentNode.childNodes(lngItem).nodeType = MSXML2.DOMNodeType.NODE_ELEMENT Then
                 objActSelect = CType(objParentNode.childNodes(lngItem), MSXML2.IXMLDOMElement)
-                ' The check returns True at the first element child without a short attribute.
-                ' Children after it are not examined.
+                ' An element child without a short attribute is skipped.
+                ' Children after it are still examined.
                 If IsDBNull(objActSelect.getAttribute("short")) Then
-                    Return True
+                    ' nothing to compare for this child
                 Else
                     strShort = CStr(objActSelect.getAttribute("short"))
                     If objParentNode.selectNodes("./*[@short='" & strShort & "']").length > 1 Then
