@@ -63,7 +63,7 @@ Partial Friend Class CblvCmpSpecFuns
         ' Each code is wrapped in pipes so that InStr matches whole codes only, e.g. "|de|en|"
         ' contains "|en|" but not "|e|". Option Compare Text makes this lookup case-insensitive.
         strLangCodes = "|" & Join(strAppLangCodes, "|") & "|"
-        For lngLngElm = 0 To objLangElms.length - 1
+        For lngLngElm = objLangElms.length - 1 To 0 Step -1
             strAppLangCode = LCase(Trim(rpU.GetAttribute(CType(objLangElms(lngLngElm), MSXML2.IXMLDOMElement), "code")))
             'check appearance of xml:lang attr in app lang settings file
             If Len(strAppLangCode) < 2 Or Len(strAppLangCode) > 3 Or Not rpU.IsItValidQName(strAppLangCode, True, False, False) Then 'data error
