@@ -18,6 +18,7 @@ Partial Friend Class CblvCmpSpecFuns
         Select Case strByChangeType
             Case "both", "new"
                 objOnElem.setAttribute("update", strByChangeType)
+                rpU.SetAttribute(rXdU.GetOwnerDefNode(objOnElem, False), "update-ref", "", "")
             Case Else
                 ' Option Compare Text makes these string matches case-insensitive.
                 Select Case rpU.GetAttribute(objOnElem, "update")
@@ -38,7 +39,7 @@ Partial Friend Class CblvCmpSpecFuns
                 End Select
 
                 ' Only reached when the merge changed the attribute, so the owning definition is
-                ' marked only on a real change. The "both" and "new" path never marks it.
+                ' marked only on a real change. The "both" and "new" path marks it separately.
                 rpU.SetAttribute(rXdU.GetOwnerDefNode(objOnElem, False), "update-ref", "", "")
 
         End Select
