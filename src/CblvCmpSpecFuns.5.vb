@@ -139,7 +139,7 @@ Partial Friend Class CblvCmpSpecFuns
                     End If
                     ' The element must lie under the repeating area's path. With strPrnPath
                     ' "/order/lines", the path "/order/lines/price" passes.
-                    If Left(strSubst, Len(strPrnPath)) <> strPrnPath Then
+                    If Left(strSubst & "/", Len(strPrnPath) + 1) <> strPrnPath & "/" Then
                         Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 4, 9, 1, False, "", False))
                     End If
                     On Error Resume Next
@@ -163,6 +163,7 @@ Partial Friend Class CblvCmpSpecFuns
                         If Left(arrItemDefUnits(intK), 1) <> "/" Then
                             Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 4, 14, 1, False, "", False))
                         End If
+                        objCurNode = Nothing
                         On Error Resume Next
                         objCurNode = objSegmRootDefElem.selectSingleNode("content" & RpTransfer.rXdU.ConvertReferenceToXDSPath(arrItemDefUnits(intK), False, False))
                         On Error GoTo ErrorHandler
@@ -193,6 +194,7 @@ Partial Friend Class CblvCmpSpecFuns
 
                         If Left(arrSubst(1), 1) <> "/" Then Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 5, 4, 1, False, "", False))
 
+                        objCurNode = Nothing
                         On Error Resume Next
                         objCurNode = objSegmElem.selectSingleNode(RpTransfer.rXdU.ConvertReferenceToXDSPath(arrSubst(0), False, False))
                         On Error GoTo ErrorHandler
@@ -200,6 +202,7 @@ Partial Friend Class CblvCmpSpecFuns
                         If objCurNode.nodeName <> "element" Then
                             Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 5, 6, 1, False, "", False))
                         End If
+                        objCurNode = Nothing
                         On Error Resume Next
                         objCurNode = objSegmRootDefElem.selectSingleNode("content" & RpTransfer.rXdU.ConvertReferenceToXDSPath(arrSubst(1), False, False))
                         On Error GoTo ErrorHandler
