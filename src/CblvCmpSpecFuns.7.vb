@@ -437,9 +437,9 @@ Partial Friend Class CblvCmpSpecFuns
                                 ' before they are stored.
                                 strOptValue = Format(RpTransfer.rpU.ConvStrToDte(strOptValue, False), "yyyy-MM-dd")
                             Case "time"
-                                strOptValue = Format(RpTransfer.rpU.ConvStrToDbl(strOptValue), "HH:mm:ss")
+                                strOptValue = Format(DateTime.FromOADate(RpTransfer.rpU.ConvStrToDbl(strOptValue)), "HH:mm:ss")
                             Case "date-time"
-                                strOptValue = Format(RpTransfer.rpU.ConvStrToDbl(strOptValue), "yyyy-MM-ddTHH:mm:ss")
+                                strOptValue = Format(DateTime.FromOADate(RpTransfer.rpU.ConvStrToDbl(strOptValue)), "yyyy-MM-ddTHH:mm:ss")
                             Case Else
                                 ' An intDigit of 0 means no length check. char needs the exact
                                 ' length, while varchar and text allow up to max-length.
