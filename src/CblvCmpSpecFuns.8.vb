@@ -176,6 +176,7 @@ Partial Friend Class CblvCmpSpecFuns
 
         On Error Resume Next
         ObjContentElm = ObjContentElm.selectSingleNode(rXdU.ConvertReferenceToXDSPath(strOriginalawb & strSegmentAttribute))
+        If Err.Number <> 0 Then ObjContentElm = Nothing
 
         On Error GoTo 0
 
