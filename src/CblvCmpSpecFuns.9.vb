@@ -137,7 +137,7 @@ Partial Friend Class CblvCmpSpecFuns
 		' "input:i;column:c".
 		strCmpFieldTemp = strInput & strInputLabel & strWholeInput & strPrint & strPrintLabel & strWholePrint & strColumn
 		' Drops the final semicolon.
-		strCmpFieldTemp = Mid(strCmpFieldTemp, 1, Len(strCmpFieldTemp) - 1)
+		If strCmpFieldTemp <> "" Then strCmpFieldTemp = Mid(strCmpFieldTemp, 1, Len(strCmpFieldTemp) - 1)
 		
 		Return strCmpFieldTemp
 		
