@@ -78,7 +78,7 @@ Friend Class CblvCompositeProperty
         Next
 
         ' Empty content is a valid result with no parts present.
-        If strContent = vbNullString Then
+        If mstrOrigContent = vbNullString Then
             mblnContent = True
             ReadContent = True
             Exit Function
@@ -311,7 +311,7 @@ Friend Class CblvCompositeProperty
             ' Repeated values of a multi part are joined with ",", and GetPartList splits them
             ' again on ",". "margin: 1; margin: 2" stores "1,2" and lists as "margin:1" and
             ' "margin:2".
-            objPrtElm.setAttribute("value", IIf(objPrtElm.getAttribute("value") = vbNullString, "", ",") & strVal)
+            objPrtElm.setAttribute("value", objPrtElm.getAttribute("value") & IIf(objPrtElm.getAttribute("value") = vbNullString, "", ",") & strVal)
         Else
             objPrtElm.setAttribute("value", strVal)
         End If
@@ -431,7 +431,7 @@ Friend Class CblvCompositeProperty
         If Not mblnContent Then Exit Function
 
         Try
-            objPrtElm = mobjPartsDom.documentElement.selectSingleNode("part[@exist[.='true'] and contains('," & strPartList & ",', @name)]")
+            objPrtElm = mobjPartsDom.documentElement.selectSingleNode("part[@exist[.='true'] and contains('," & strPartList & ",', concat(',', @name, ','))]")
         Catch
         End Try
 
