@@ -90,17 +90,19 @@ Friend Class CblvCrdConvertor
 
             'Parsing the documentdefs from the XDS and creating arrays.
             ParseDocumentDefs()
+            If mobjError.Number Then Return False
 
             'Adding identity conditions and patterns
             SetIdentityCondsAndPatterns()
+            If mobjError.Number Then Return False
 
             'Sorting the key parts
             SetKeyOrders()
 
             'Putting the converter configuration at the DAD
             oRootElm = mobjOutDAD.DOM.documentElement
-            ' The counter is set to 999 before loading, so array ids start at 1000 and this is the
-            ' last id handed out. Str puts a leading space before a non-negative number, while the
+            ' The counter is set to 999 before loading, and raised to the largest kept id in update
+            ' mode, so this is the last id handed out. Str puts a leading space before a non-negative number, while the
             ' lines below use CStr.
             oRootElm.setAttribute("the-biggest-id", Str(mlngArrayCounter))
 
@@ -173,6 +175,11 @@ ErrorHandler:
                 mobjError.AdoptContent(mobjOutDAD.RpError)
                 Return False
             End If
+
+            ' Kept documents hold their arrays, so new ids continue after the largest one.
+            For Each eDocTypeElm In mobjOutDAD.DOM.selectNodes("//array[@id]")
+                If CInt(eDocTypeElm.getAttribute("id")) > mlngArrayCounter Then mlngArrayCounter = CInt(eDocTypeElm.getAttribute("id"))
+            Next
 
             sDeleteXDSDocTypeNames = rpSettings.ConfigVer.ChangedDocTypes
 
@@ -454,7 +461,7 @@ ErrorHandler:
             'is absolute
             Try
                 CheckXdsRefTargetSegment = mobjInXDS.SelectSingleNode(sMnPath & rXdU.ConvertSimpRefToXDSPath(sRef, False))
-                If oSegmentElem Is Nothing Then Err.Raise(0)
+                If CheckXdsRefTargetSegment Is Nothing Then Err.Raise(0)
             Catch
                 With mobjError
                     .ClassName = "CblvCrdConvertor"
@@ -467,7 +474,7 @@ ErrorHandler:
 
             Try
                 CheckXdsRefTargetSegment = CType(oSegmentElem.selectSingleNode(rXdU.ConvertReferenceToXDSPath(sRef, False, False)), MSXML2.IXMLDOMElement)
-                If oSegmentElem Is Nothing Then Err.Raise(0)
+                If CheckXdsRefTargetSegment Is Nothing Then Err.Raise(0)
             Catch ex As Exception
                 With mobjError
                     .ClassName = "CblvCrdConvertor"
@@ -498,7 +505,7 @@ ErrorHandler:
         sDocId = eXdsDoc.selectSingleNode("child::id").text
         If eGroup Is Nothing Then
 
-            Err.Raise(vbObjectError + 151, "ParseDocumentDef", rpLang("CblvCrdConvertor", 1, 6, 1, False, "", False) + eXdsDoc.getElementsByTagName("name").item(0).nodeValue + rpLang("CblvCrdConvertor", 1, 6, 2, False, "", False))
+            Err.Raise(vbObjectError + 151, "ParseDocumentDef", rpLang("CblvCrdConvertor", 1, 6, 1, False, "", False) + eXdsDoc.getElementsByTagName("name").item(0).text + rpLang("CblvCrdConvertor", 1, 6, 2, False, "", False))
 
         End If
 
@@ -662,6 +669,7 @@ ErrorHandler:
         Dim sMapp As String = ""
         Dim sMapToUser As String = ""
         Dim sDefault As String = ""
+        Dim eCallerOwnArr As IXMLDOMElement = eParOwnArr
 
         'If the element has attribute app-type-meta = true then pass
         If CBool(IIf(rpU.GetWordValue(rpU.GetAttribute(eElem, "dad-info"), "app-type-meta", False) = "true", True, False)) Then Exit Sub
@@ -927,6 +935,8 @@ ErrorHandler:
 
         End If
 
+        eParOwnArr = eCallerOwnArr
+
     End Sub
 
     ''' <summary>
@@ -1044,7 +1054,7 @@ ErrorHandler:
                     GetSourcePack.sPath = ""
 
                     i = 0
-                    Do Until asClass(i) <> "-"
+                    Do Until i > UBound(asClass) OrElse asClass(i) <> "-"
 
                         If i > UBound(asPrevClass) Then
 
