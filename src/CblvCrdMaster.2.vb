@@ -502,7 +502,7 @@ Partial Friend Class CblvCrdMaster
             objChkSegm.removeAttribute("xchk-fskey")
           Case Else
             'Reports the problem on a notification
-            strNames = strNames & vbCrLf & RpLang("CblvCrdMaster", 4, 3, 1, False, "", False) & "fdk - " & objChkSegm.getAttribute("xchk-fskey")
+            strNames = strNames & vbCrLf & RpLang("CblvCrdMaster", 4, 3, 1, False, "", False) & "fsk - " & objChkSegm.getAttribute("xchk-fskey")
         End Select
       End If
     Next objChkSegm
