@@ -120,7 +120,7 @@ Partial Friend Class CblvCrdMaster
         End With
 
         If objWTBXslElms Is Nothing Then
-            mobjError.AdoptContent(objXds.RpError)
+            mobjError.AdoptContent(objNewXML.RpError)
             Exit Function
         End If
 
