@@ -177,7 +177,7 @@ Partial Class CblvCrdMaster
                     RpTransfer.rpU.SetAttribute(objCldFldElm.selectSingleNode("../../array[@id=" & objCldFldElm.getAttribute("join") & "]"), "join-key", strNewName, "") '*** 20070802 join-key '*** 20080802 moved
                 Next
             End If
-            If RpTransfer.rpU.GetAttribute(objVerFldElm, "x-source") <> RpTransfer.rpU.GetAttribute(objHiddenFldElm, "x-source") And RpTransfer.rpU.GetAttribute(objHiddenFldElm, "x-source") <> "" Then 'and nickname is changed
+            If RpTransfer.rpU.GetAttribute(objVerFldElm, "x-source") <> RpTransfer.rpU.GetAttribute(objHstFldElm, "x-source") And RpTransfer.rpU.GetAttribute(objHstFldElm, "x-source") <> "" Then 'and nickname is changed
                 strMessage = RpTransfer.rpLang("CblvCrdMaster", 6, 5, 1, False, "", False) & RpTransfer.rpU.GetAttribute(objVerFldElm, "x-source") & RpTransfer.rpLang("CblvCrdMaster", 6, 5, 2, False, "", False) & RpTransfer.rpU.GetAttribute(objVerFldElm.parentNode.parentNode, "name") & "."
                 GoTo GetThroughArrayExit
             End If
