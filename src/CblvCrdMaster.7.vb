@@ -142,6 +142,10 @@ Partial Class CblvCrdMaster
                     Exit For
                 End If
             Next i
+            If objNewArray Is Nothing Then
+                objNewArray = objHstDocElm.insertBefore(objNewArrayElm.cloneNode(True),
+                                   objHistNodeList(0))
+            End If
         End If
 
         objNewArray.setAttribute("from-version", rpSettings.ConfigVer.WholeVersCode)
@@ -373,7 +377,7 @@ Partial Class CblvCrdMaster
                     End With
                     Return False
                 Else
-                    If strNewFDAD = "" Then
+                    If i = 0 Then
                         strNewFDAD = objSegElem.getAttribute("key-dad-path")
                         strNewKDAD = objSegElem.getAttribute("foreign-dad-path")
                     Else
@@ -425,7 +429,7 @@ Partial Class CblvCrdMaster
                 If objSegElem Is Nothing Then
                     GoTo lblMarkDADInChildIntf_CanNotFindSource
                 End If
-                If strNewFDAD = "" Then
+                If i = 0 Then
                     strNewFDAD = objSegElem.getAttribute("dad-path")
                 Else
                     strNewFDAD = strNewFDAD & "," & objSegElem.getAttribute("dad-path")
