@@ -7,6 +7,7 @@ Friend Class CblvCrpApplicMapps
   Private mobjRole As CblvCrpSingleRole
   Private mobjXds As MSXML2.DOMDocument60
   Private mobjError As New CError
+  Private mblnJoinFail As Boolean
 
   ''' <summary>
   ''' Processes every mapping of every configured application and stops at the first failure. True
@@ -24,6 +25,7 @@ Friend Class CblvCrpApplicMapps
 
     mobjXds = objRole.XDSDocument
     mobjRole = objRole
+    mblnJoinFail = False
 
     lstApplic = RpTransfer.rpSettings.AppSettings.ApplicationNdList
     For lngAp = 0 To lstApplic.length - 1
@@ -341,6 +343,7 @@ Friend Class CblvCrpApplicMapps
             & strNspName, objNsp.getAttribute("uri"))
       Next
 
+      .joinMpNdLst = .mtaElement.selectNodes("join-mapp[contains(@mode, 'update:alowed') or contains(@mode, 'insert:alowed')]")
       If Not .joinMpNdLst Is Nothing Then
         For Each objElm In .joinMpNdLst
           objJoinedElm = GetJoinedMtaElem(CStr(objElm.getAttribute("purpose")), .ownerDocDefElm)
@@ -555,7 +558,7 @@ Friend Class CblvCrpApplicMapps
     'next properties are set in MakeMethodNodes: .contextRef, .operVarName, .prevOperVar
 
     If InsertJoins(typRD, typMta) = True Then
-      ReflectNodeInTemp = True
+      ReflectNodeInTemp = Not mblnJoinFail
       Exit Function
     End If
 
@@ -933,10 +936,10 @@ Friend Class CblvCrpApplicMapps
     If typRD.anyMtMappAlter = True Then
 
       RpTransfer.rpU.InsertXSLVariable(objT, "onCond-" & CStr(typMD.idx + 1) _
-          , GetContextSelect(typMD, typRD, typMta, True) & "))", False, False)
+          , GetContextSelect(typMD, typRD, typMta, True), False, False)
       If typMD.repeatsType = "stock" Then
         For intFci = 1 To typMD.idx
-          strOutSwitch = "$onCond-" & CStr(typMD.idx + 1) & " and "
+          strOutSwitch = strOutSwitch & "$onCond-" & CStr(intFci) & " and "
         Next
       End If
       typRD.chooseElm = RpTransfer.rpU.InsertXSLIf(objT, strOutSwitch & "$onCond-" & CStr(typMD.idx + 1), False, Nothing)
@@ -1129,10 +1132,10 @@ Friend Class CblvCrpApplicMapps
             strWordVal = CStr(1000)
         End Select
         If intRound < 0 Then
-          strWordVal = "round(" & IIf(strBaseName = "", strV, "$" & strBaseName) _
+          strWordVal = "round(" & SolveMethodValRef(strBaseName, strVarIdx, strV, typMD, typMta, "") _
                   & " div " & strWordVal & ") * " & strWordVal
         Else
-          strWordVal = "round(" & IIf(strBaseName = "", strV, "$" & strBaseName) _
+          strWordVal = "round(" & SolveMethodValRef(strBaseName, strVarIdx, strV, typMD, typMta, "") _
                   & " * " & strWordVal & ") div " & strWordVal
         End If
       End If
@@ -1314,7 +1317,8 @@ Friend Class CblvCrpApplicMapps
             If SolveJoinPrepending(typRD, typMta, typJMD, blnPrependedAnyy) = True Then
               typRD.prepending = True
               typJMD.checkCalling = True
-              Call ReflectNodeInTemp(typRD, typMta, typJMD)
+              If ReflectNodeInTemp(typRD, typMta, typJMD) = False Then _
+                  mblnJoinFail = True
               blnPrependedAnyy = True
               InsertJoins = True
             End If
@@ -2279,9 +2283,12 @@ Friend Class CblvCrpApplicMapps
 
       'distance root consequence: target focal-context refs
       Select Case RpTransfer.rpU.GetAttribute(typRD.segmDefElm, "select-node")
-        Case "both", "select"
+        Case "both"
           InsertSgmElm.setAttribute("fdk", "")
-        Case "both", "specify"
+          InsertSgmElm.setAttribute("fsk", "")
+        Case "select"
+          InsertSgmElm.setAttribute("fdk", "")
+        Case "specify"
           InsertSgmElm.setAttribute("fsk", "")
       End Select
     End If
