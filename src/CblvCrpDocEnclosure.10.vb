@@ -315,7 +315,7 @@ Partial Friend Class CblvCrpDocEnclosure
 	Public ReadOnly Property Table() As String
 		Get
 
-			If RpTransfer.rpU.GetChildNdText(mobjDocDefElement, "short") = "" Then
+			If RpTransfer.rpU.GetChildNdText(mobjDocDefElement, "short") <> "" Then
 				Table = Short_Renamed
 			Else
 				Table = RpTransfer.rpU.GetChildNdText(mobjDocDefElement.selectSingleNode(RpTransfer.rXdU.XdsFinalDocRef & "[name='" & Name & "']"), "short")
