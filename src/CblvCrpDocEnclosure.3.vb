@@ -308,8 +308,8 @@ Partial Friend Class CblvCrpDocEnclosure
 		
 		objCondElm = rpU.InsertXSLIf(objRootTempElm, strOutputOn)
 		
-		strTargNsp = rpU.GetAttribute(Nothing, "nsp")
-		Return rpU.InsertPrefixedNode(objRootTempElm, strTargDoc, rXdU.GetUriByNspInExtDef(Nothing, strTargNsp), strTargNsp, True, 0)
+		strTargNsp = rpU.GetAttribute(objMappToAppElm, "nsp")
+		Return rpU.InsertPrefixedNode(objCondElm, strTargDoc, rXdU.GetUriByNspInExtDef(Nothing, strTargNsp), strTargNsp, True, 0)
 	End Function
 	
 	
