@@ -243,6 +243,7 @@ Partial Friend Class CblvCrpDocEnclosure
                 objTmpSegm.setAttribute("skey", "{$key}")
 
             Else
+                strSerKeyAttName = "K" & strSerPdkAttName
                 objTmpSegm = DirectCast(objTmpSegm.selectSingleNode("./*[local-name()='if']/" & strSerNextSeg), MSXML2.IXMLDOMElement)
             End If
         Else
