@@ -139,18 +139,22 @@ Partial Friend Class CblvCrpDocEnclosure
 
         'The final document_new with rep tables is written
 
-        objDocNewSource.Save(strRoleContentDir & "\" & rpSettings.System_Renamed.FlOutputRolesDocNew)
+        If Not objDocNewSource.Save(strRoleContentDir & "\" & rpSettings.System_Renamed.FlOutputRolesDocNew) Then
+            GoTo ErrorSave
+        End If
 
-        ' Success is judged from the DOM parse error rather than from a return value of Save.
+        ' Success is judged from the return value of Save and from the DOM parse error.
         If objDocNewSource.DOM.parseError.errorCode <> 0 Then
             GoTo ErrorSave
         End If
 
         'The final document_structure with rep tables is written
 
-        objDocNewOutput.Save(strRoleContentDir & "\" & rpSettings.System_Renamed.FlOutputRolesDocStructure)
+        If Not objDocNewOutput.Save(strRoleContentDir & "\" & rpSettings.System_Renamed.FlOutputRolesDocStructure) Then
+            GoTo ErrorSave
+        End If
 
-        If objDocNewSource.DOM.parseError.errorCode <> 0 Then
+        If objDocNewOutput.DOM.parseError.errorCode <> 0 Then
             GoTo ErrorSave
         End If
 
