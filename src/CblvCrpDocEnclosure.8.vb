@@ -148,7 +148,7 @@ Partial Class CblvCrpDocEnclosure
             strRelSegmPath = CType(objCrrntSrcNode.getAttribute("name"), String)
         End If
         ' Requires the output template to have a first grandchild that carries a select attribute.
-        objUnidOutpElmnt.firstChild.firstChild.attributes.getNamedItem("select").text = CType(objCrrntSrcNode.getAttribute("name"), String)
+        objUnidOutpElmnt.firstChild.firstChild.attributes.getNamedItem("select").text = strRelSegmPath
 
         'Create Head table:The fist row-> from text-head table
         '- if the node is singular-> actual name (label)
@@ -220,7 +220,7 @@ Partial Class CblvCrpDocEnclosure
 
             ' The list keeps a leading comma before each name so that a name is added once. Split
             ' then gives an empty element 0.
-            If InStr(1, arrXslts, "," & strCurrXslt) = 0 Then
+            If InStr(1, arrXslts & ",", "," & strCurrXslt & ",") = 0 Then
                 arrXslts = arrXslts & "," & strCurrXslt
             End If
         Next
