@@ -18,6 +18,7 @@ Friend Class CblvCrpDocForm
         ' enough.
         If Not SetAsNew() Then Return
 ' Smyèkou prochází všechny segmenty.
+        ' Index 0 is x_common, which the compile puts first in content; it is applied once after the loop.
         For intSegmIndex = 1 To objDocument.FormMainAreaNodeList.length - 1
             objXdsSegment = New CblvCrpXDSSegment
             objXdsSegment.SetContent(CType(objDocument.FormMainAreaNodeList(intSegmIndex), MSXML2.IXMLDOMElement))
@@ -456,7 +457,7 @@ Friend Class CblvCrpDocForm
             If blnDpTy Then
                 CreateSpecificScripts = CreateSpecificScripts & _
                    "   if (typeof(idx) != 'number'){" & vbCrLf & _
-                   "      dpndCnt = svcObj.prepDpnd(oSelNode, sSpRef, oSrcRootNd, sRef)" & vbCrLf & _
+                   "      dpndCnt = svcObj.prepDpnd(oSelNode, sSpRef, oSrcRefNode, sRef)" & vbCrLf & _
                    "      for (var i = 0; i < dpndCnt; i++)" & vbCrLf & _
                    "         Specify_depends_" & srnSourceSpSegNameDep & "(oSelNode, sSpRef, oSrcRefNode, sRef, i)" & vbCrLf & _
                    "      return }" & vbCrLf
