@@ -386,6 +386,7 @@ MKFLD_FAIL:
         If Not mobjMatchXslDom.load(rpSettings.AppSettings.BasicReplicFoldersSystem & "\" &
                                     rpSettings.System_Renamed.FlSystemRoleMatchDocsXsl) Then
             mobjError.AdoptContent(bdGenerateError001(rpLang("CblvCrpMaster", 3, 4)))
+            mobjRoles = Nothing
             Exit Sub
         End If
 
@@ -447,7 +448,7 @@ MKFLD_FAIL:
                 Exit Sub
             End If
 
-            objRole.NewInVersion = mobjRoles.WasTheRoleInLastVersion(objRole.Id)
+            objRole.NewInVersion = Not mobjRoles.WasTheRoleInLastVersion(objRole.Id)
 
             ' An update of part of a role merges the updated documents into the role's own files.
             ' A full build or whole-role update loads the complete files as they are.
@@ -471,8 +472,8 @@ MKFLD_FAIL:
                 End If
             End If
 
-            rXdU.ClearOnlyForMarkedNodes(objCumXDS.DocumentElement)
-            rDdU.ClearOnlyForMarkedNodes(objRoleDxsWorkFileDad.DocumentElement)
+            rXdU.ClearOnlyForMarkedNodes(objUpDateXds.DocumentElement)
+            rDdU.ClearOnlyForMarkedNodes(objDatXdsDad.DocumentElement)
 
             objUpDateXds.DocumentElement.setAttribute("role-id", objRole.Id)
             objDatXdsDad.DocumentElement.setAttribute("role-id", objRole.Id)
@@ -678,8 +679,8 @@ MKFLD_FAIL:
             Else
                 objInsertmentXDS.SetAsNew(objRole.RoleSubFolder)
                 objInsertmentXDS.CopyTo(objInsertmentXDS.Folder, objRole.RoleSubFolder, "", False, True)
-                If objCumXDS.RpError.Number <> 0 Then
-                    mobjError.AdoptContent(objCumXDS.RpError)
+                If objInsertmentXDS.RpError.Number <> 0 Then
+                    mobjError.AdoptContent(objInsertmentXDS.RpError)
                     Exit Sub
                 End If
             End If
@@ -1065,7 +1066,7 @@ MKFLD_FAIL:
                     objAppUriNd = .AppendNewElement("application")
                     objAppUriNd.setAttribute("name", strApplic)
                     For Each objSgmPack In objSgmPacks
-                        strRtNdName = objSgmPack.getAttribute("document")
+                        strRtNdName = rpU.GetAttribute(objSgmPack, "document")
                         ' A pack without its own document attribute is an object pack. It takes
                         ' the document name from its parent, and no pack-of entry is written for
                         ' it.
