@@ -158,7 +158,7 @@ Friend Class CblvCrpRoles
                 Exit Function
             End If
         End If
-        Return (mobjDatRolesLbo.SelectSingleNode("/*/role[@id=" & CStr(lngTheRoleId) & "]") IsNot Nothing)
+        Return (mobjDatRolesLbo.SelectSingleNode("/*/role[id=" & CStr(lngTheRoleId) & "]") IsNot Nothing)
     End Function
     Public ReadOnly Property RpError() As CError
         Get
