@@ -162,7 +162,8 @@ Partial Friend Class CblvCrpSelectNode
         Case "value"
           qryProps.sOrderBy = "field"
         Case "value-desc"
-          ' This sets only the direction. ORDER BY is written only when sOrderBy is non-empty.
+          ' This sorts by the field in descending order. ORDER BY is written only when sOrderBy is non-empty.
+          qryProps.sOrderBy = "field"
           qryProps.bOrdDesc = True
         Case "add-value"
           ' Add-value sorting applies only when an add-list is given.
