@@ -369,7 +369,7 @@ Partial Class CblvCrpSelectNode
 
 
 				Case "x"    'exists
-					strWfr = ""
+					strWfr = "~" & strItem
 					intItmNbr = intItmNbr + 1
 					' Collects items up to the "xr" item into strWfr. That item then becomes
 					' strPrevItm, which the next reference checks.
