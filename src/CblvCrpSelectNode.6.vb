@@ -340,8 +340,8 @@ EndFunctionOnError:
 				strCheckKeyRef = rpU.SubstrBeforeLast(strDpRef, "/") & "/s" & Right(strDpRef, 8)
 		End Select
 
-		' This test looks at the input string, not the rewritten value.
-		If strKeyNm <> "" And Left(strDpRef, 4) <> "/dp/" Then
+		' This test looks at the rewritten value, not the input string.
+		If strKeyNm <> "" And Left(strCheckKeyRef, 4) <> "/dp/" Then
 			strCheckKeyRef = "/dp" & strCheckKeyRef
 		End If
 
@@ -372,9 +372,9 @@ EndFunctionOnError:
 		' containing "[" are left as they are.
 		If InStr(1, strRef, "[") = 0 And (strRef <> "") Then strRef = rXdU.ConvertReferenceToXDSPath(strRef, False, False)
 
-		' dkey always reads from mobjSrcDocDefElm, whatever objDocDefElm is, and needs no strRef.
+		' dkey reads from objDocDefElm and needs no strRef.
 		If strKeyName = "dkey" Then
-			GetDadPathFor = rpU.GetAttribute(mobjSrcDocDefElm, "pdk-dad-path")
+			GetDadPathFor = rpU.GetAttribute(objDocDefElm, "pdk-dad-path")
 
 		ElseIf strRef = "" Then
 			Exit Function
