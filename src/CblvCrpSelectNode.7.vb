@@ -46,10 +46,10 @@ Partial Friend Class CblvCrpSelectNode
             '--- Get the cycle operand
             strOperand = arrOperands(intOpnNumber)
             ' The first character gives the operand kind. For "$", "a" and "r", the second
-            ' character is the data type letter. "c", "b", "m" and "j" end the scan at once.
+            ' character is the data type letter. "c", "m" and "j" end the scan at once.
             Select Case Left(strOperand, 1)
                 '--- boolean
-                Case "c", "b"
+                Case "c"
                     strDtChar = "b"
                     Return strDtChar
                 '--- number
@@ -177,7 +177,7 @@ Partial Friend Class CblvCrpSelectNode
             strLastOperand = arrOperands(intOpnNumber)
         Next
         '--- The return type by default is Character
-        strDtChar = "s"
+        If strDtChar = "" Then strDtChar = "s"
         Return strDtChar
     End Function
 
@@ -310,9 +310,9 @@ Partial Friend Class CblvCrpSelectNode
         '*** Getting the array nodes ***'
 
         strToJnArrNm = Mid(strItem, 5)
-        ' The path ends in "/" plus a KintPRFX-character field ID. For "000123/000456/0123456789"
-        ' after "/dp/" (length 24), intPos is 14, the field ID is chars 16 to 25, and the array
-        ' part is the first 14 chars.
+        ' The path ends in "/" plus a 9-character field ID. For "000123/000456/e00000123"
+        ' after "/dp/" (length 23), intPos is 13, the field ID is chars 15 to 23, and the array
+        ' part is the first 13 chars.
         intPos = Len(strToJnArrNm) - KintPRFX
         If intPos < 0 OrElse (Mid(strToJnArrNm, intPos + 1, 1) <> "/") Then
             Err.Raise(1, "", rpLang("CblvCrpSelectNode", 1, 3, 1, False, "", False))
