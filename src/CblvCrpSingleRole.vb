@@ -620,7 +620,7 @@ Friend Class CblvCrpSingleRole
                                         objOtherGrps.Available = True
                                         For Each objLangVersion In objLangNodes
                                             objOtherGrps.NextLangCode = objLangVersion.getAttribute("code")
-                                            objOtherGrps.LabelLang = RpTransfer.rXdU.GetLangProperty(objViewDefinElm, "label", objOtherGrps.NextLangCode)
+                                            objOtherGrps.LabelLang = RpTransfer.rXdU.GetLangProperty(objGroupElm, "label", objOtherGrps.NextLangCode)
                                         Next
                                     Next
 
@@ -648,7 +648,7 @@ Friend Class CblvCrpSingleRole
                                 ' Close the menu
                                 If objGrupMenu.CloseMainMenu = False Then
                                     ' Report error
-                                    mobjError.AdoptContent(objViewsMenu.RpError)
+                                    mobjError.AdoptContent(objGrupMenu.RpError)
                                     Exit Function
                                 End If
 
@@ -882,8 +882,8 @@ Friend Class CblvCrpSingleRole
 
                         ' Load language nodes
                         For Each objLangVersion In objLangNodes
-                            objOtherAraMenu.NextLangCode = objLangVersion.getAttribute("code")
-                            objOtherAraMenu.LabelLang = RpTransfer.rpLang("CblvCrpSingleRole", 1, 8, 2, True, objOtherAraMenu.NextLangCode)
+                            objSelAraMenu.NextLangCode = objLangVersion.getAttribute("code")
+                            objSelAraMenu.LabelLang = RpTransfer.rpLang("CblvCrpSingleRole", 1, 8, 2, True, objSelAraMenu.NextLangCode)
                         Next
                     End With
                 End With
@@ -1106,7 +1106,7 @@ Friend Class CblvCrpSingleRole
                             With objMTDMenuItem
                                 .setAttribute("label", RpTransfer.rpLang("CblvCrpSingleRole", 2, 5, 1, True))
                                 For lngVerCycle = 1 To UBound(AppLangsArr)
-                                    Call RpTransfer.rXdU.SetLangProperty(objMTDMenuItem, AppLangsArr(lngVerCycle), "label", RpTransfer.rpLang("CblvCrpSingleRole", 5, 5, 1, True, AppLangsArr(lngVerCycle)))
+                                    Call RpTransfer.rXdU.SetLangProperty(objMTDMenuItem, AppLangsArr(lngVerCycle), "label", RpTransfer.rpLang("CblvCrpSingleRole", 2, 5, 1, True, AppLangsArr(lngVerCycle)))
                                 Next
                                 .setAttribute("available", "false")
                             End With
@@ -1201,7 +1201,7 @@ Friend Class CblvCrpSingleRole
                             ' Load language nodes
                             For Each objDefLangElement In objDefLangNdLst
                                 objNewDescMenu.NextLangCode = objDefLangElement.getAttribute("code")
-                                objNewDescMenu.LabelLang = RpTransfer.rpLang("CblvCrpSingleRole", 2, 10, 1, True, objNewDescMenu.NextLangCode)
+                                objNewDescMenu.LabelLang = RpTransfer.rpLang("CblvCrpSingleRole", 1, 10, 1, True, objNewDescMenu.NextLangCode)
                             Next
                         End With
                     Else
@@ -1409,7 +1409,7 @@ Friend Class CblvCrpSingleRole
                 ' The same menu object is first a submenu item of apps-maps and is then re-pointed
                 ' to its own role-mapps-menu form for this application's documents.
                 If .SetMainMenuIn(objMenuForm.OwnerDOM, strAppName, "apps-maps", "role-mapps-menu", "", True, Me.RoleSubFolder) = False Then
-                    mobjError.AdoptContent(objXMLDoc.RpError)
+                    mobjError.AdoptContent(.RpError)
                     Exit Function
                 Else
 
@@ -1472,7 +1472,7 @@ Friend Class CblvCrpSingleRole
 
                 ' Close application menu
                 If .CloseMainMenu = False Then
-                    mobjError.AdoptContent(objXMLDoc.RpError)
+                    mobjError.AdoptContent(.RpError)
                     Exit Function
                 End If
 
@@ -1603,7 +1603,9 @@ Friend Class CblvCrpSingleRole
         ' selected.
         Call objTextDoc.SetAsNew("whole-form", Me.RoleSubFolder, "x_whole_edit")
 
-        Call objTextDoc.Save()
+        If objTextDoc.Save() = False Then
+            mobjError.AdoptContent(objTextDoc.RpError)
+        End If
     End Sub
 
     Public Sub CreateRoleIntfTems()
@@ -2007,7 +2009,7 @@ ReportError:
                                          ByRef strAttrName As Object) As String
 
         ' Check if attribute exists; if not return empty string
-        If IsDBNull(objElement.getAttributeNode(strAttrName)) Then
+        If objElement.getAttributeNode(strAttrName) Is Nothing Then
             GetElementAttribute = ""
         Else
             GetElementAttribute = objElement.getAttribute(strAttrName)
@@ -2192,7 +2194,7 @@ ReportError:
         '------------------------------
         ' INSERT DOCUMENTS UNDER GROUP
         '------------------------------
-        objOneDoc = objXDSGroupElement.selectNodes(RpTransfer.rXdU.XdsFinalDocRef & "[contains(group,'" & strPath & "')]")
+        objOneDoc = objXDSGroupElement.selectNodes(RpTransfer.rXdU.XdsFinalDocRef & "[contains(concat(',', group, ','), '," & strPath & ",')]")
         ' Documents are matched to the group by the group path name in their group text.
         For Each objImplDocEnc In objOneDoc
 
@@ -2225,7 +2227,7 @@ ReportError:
                     .setAttribute("action", "selectDocument('" + objNodeOneSub.getAttribute("name") + "','" + RpTransfer.rpU.GetChildNdText(objImplDocEnc, "short") + "')")
                     .setAttribute("dad-path", RpTransfer.rpU.GetAttribute(objImplDocEnc, "pdk-dad-path"))
                     If blnAppendFinder Then
-                        .setAttribute("separ-path", RpTransfer.rpSettings.System_Renamed.FlOutputRolesMnGrPrefix + objNumDocElement.getAttribute("name") + "." + RpTransfer.rpSettings.System_Renamed.FlOutputRolesMnGrSuffix)
+                        .setAttribute("separ-path", RpTransfer.rpSettings.System_Renamed.FlOutputRolesMnGrPrefix + strPath + "." + RpTransfer.rpSettings.System_Renamed.FlOutputRolesMnGrSuffix)
                     End If
                 End With
             End With
@@ -2440,7 +2442,7 @@ ReportError:
         ' For List
         If objSelList.SetAsNew("role-drd-lists-syst", Me.RoleSubFolder) = False Then
             ' Report error and quite
-            mobjError.AdoptContent(objSelReduct.RpError)
+            mobjError.AdoptContent(objSelList.RpError)
             Exit Sub
 
         Else
