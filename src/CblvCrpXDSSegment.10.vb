@@ -183,8 +183,9 @@ Partial Friend Class CblvCrpXDSSegment
 
                         Case "key", "fdk"
                             RpTransfer.rpU.InsertXSDAttribute(objFirstAttr, "fdk", "fkey", "", "required", "", False)
+                            If arstrSplit(lngCnt) = "key" Then RpTransfer.rpU.InsertXSDAttribute(objFirstAttr, "fsk", "fkey", "", "required", "", False)
 
-                        Case "key", "fsk"
+                        Case "fsk"
                             RpTransfer.rpU.InsertXSDAttribute(objFirstAttr, "fsk", "fkey", "", "required", "", False)
 
                         Case Else
