@@ -129,16 +129,16 @@ Partial Class CblvCrpXDSSegment
                 For Each objInflSrc In nodsOnCntAcns
                     arrstrOldInfl = Split(objInflSrc.getAttribute("count-infl"), ";")
                     ' Only the part before the first colon of each count-infl entry is kept.
-                    ' References that start with this segment's own path point inside the segment
+                    ' References to this segment's own path or below it point inside the segment
                     ' and are dropped. The others are rewritten relative to the parent.
                     For intInflNum = 0 To UBound(arrstrOldInfl)
                         arrstrOldInfl(intInflNum) = RpTransfer.rpU.SubstrBefore(arrstrOldInfl(intInflNum), ":")
-                        If Left(arrstrOldInfl(intInflNum), Len(strXpath)) <> strXpath Then
+                        If arrstrOldInfl(intInflNum) <> strXpath And Left(arrstrOldInfl(intInflNum), Len(strXpath) + 1) <> strXpath & "/" Then
                             arrstrOldInfl(intInflNum) = RpTransfer.rXdU.GetRelRefBetween(mobjSegmElm.parentNode, Nothing, , arrstrOldInfl(intInflNum))
-                            ' Duplicates are detected by a case-insensitive substring search over
-                            ' the list built so far, so each outside reference is listed once in
-                            ' mlt-infl.
-                            If InStr(1, strInflList, arrstrOldInfl(intInflNum), 1) = 0 Then
+                            ' Duplicates are detected by a case-insensitive search for the whole
+                            ' entry in the list built so far, so each outside reference is listed
+                            ' once in mlt-infl.
+                            If InStr(1, ";" & strInflList & ";", ";" & arrstrOldInfl(intInflNum) & ";", 1) = 0 Then
                                 strInflList = strInflList & _
                                     IIf(strInflList = "", "", ";") & _
                                     arrstrOldInfl(intInflNum)
@@ -216,6 +216,7 @@ Partial Class CblvCrpXDSSegment
                 End If
                 ' une uses the same encoding as alb, applied to the field named by UniqueElements.
                 strSegmSSrc = UniqueElements
+                strSelSep = ""
                 If strSegmSSrc <> "" Then
                     objXqVar = mobjSegmElm.selectSingleNode(RpTransfer.rXdU.ConvertReferenceToXDSPath(strSegmSSrc))
                     If objXqVar Is Nothing Then
