@@ -337,7 +337,7 @@ Partial Friend Class CblvCrpXDSSegment
         Next
         ' The questionnaire name is written after the children, which reuses the element at that
         ' path if one already exists.
-        If blnSave And (blnFacingIsQnry Or Not objFacingParentElm Is Nothing) Then
+        If blnSave And (blnFacingIsQnry Or Not objFacingParentElm Is Nothing) And astrQnryRefsSplit(lngSortI) <> "" Then
           MakeQnryNameSaveTempSegment(objConSegmTmpElm,
                                       CType(objFacingSegmlist(lngSortI), MSXML2.IXMLDOMElement), astrQnryRefs(1))
 
