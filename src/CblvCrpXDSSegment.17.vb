@@ -155,6 +155,7 @@ Partial Class CblvCrpXDSSegment
                         End If
 
 
+                        objParentSegmElm = objParentSegmElm.parentNode
                     Next lngIdx
 
                     strRepeatCond = strRepeatCond & "]"
@@ -376,7 +377,7 @@ Partial Class CblvCrpXDSSegment
                 If objChildSegment.RpError.Number <> 0 Then Call mobjError.AdoptContent(objChildSegment.RpError) : Exit Sub
             Next
         Else
-            mobjSegmElm.text = Me.Initial
+            objSelectElement.text = Me.Initial
         End If
 
     End Sub
