@@ -344,12 +344,12 @@ strARelativeRef & ", '.')}.png")
             strInfls = Split(strInfl, ";")
 
             For i = 0 To UBound(strInfls)
-                ' Entries whose path starts with this segment's own reference are skipped.
-                If Left(strInfls(i), intInflSk) = strSelfRef Then Continue For
                 strCBLExprs = Split(strInfls(i), ":")
+                ' Entries whose path is this segment's own reference or lies below it are skipped.
+                If strCBLExprs(0) = strSelfRef Or Left(strCBLExprs(0), intInflSk + 1) = strSelfRef & "/" Then Continue For
                 ' strRExpr records each path followed by ";" so that a path already added is not
                 ' added twice.
-                If InStr(1, strRExpr, strCBLExprs(0) & ";") = 0 Then
+                If InStr(1, ";" & strRExpr, ";" & strCBLExprs(0) & ";") = 0 Then
                     strRExpr = strRExpr & strCBLExprs(0) & ";"
                     CreateAreaInflcStrNDR = CreateAreaInflcStrNDR & ";" &
                                             rXdU.GetRelRefBetween(mobjSegmElm, Nothing, "", strCBLExprs(0))
