@@ -27,7 +27,7 @@ Partial Friend Class CblvCrpXDSSegment
                             TypeDesc = rpLang("CblvCrpXDSSegment", 1, 2, 1, True, strForLangCode, False)
                         Case "time"
                             TypeDesc = rpLang("CblvCrpXDSSegment", 1, 3, 1, True, strForLangCode, False)
-                        Case "dttp"
+                        Case "dttm"
                             TypeDesc = rpLang("CblvCrpXDSSegment", 1, 3, 1, True, strForLangCode, False)
                         Case "numb", "curr", "nkey"
                             TypeDesc = rpLang("CblvCrpXDSSegment", 1, 4, 1, True, strForLangCode, False)
