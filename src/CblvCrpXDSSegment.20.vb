@@ -168,8 +168,11 @@ Partial Friend Class CblvCrpXDSSegment
                     ' becomes "~x~ce~vn1".
                     astrCurFltr = Left(astrCurFltr, Len(astrCurFltr) - 3)
 
-                    strXPathOut = strXPathOut + "(" +
-                            TranslateFilterToXPath(astrCurFltr) + ")"
+                    strRefRel = TranslateFilterToXPath(astrCurFltr)
+                    If strRefRel = "" Then
+                        Exit Function
+                    End If
+                    strXPathOut = strXPathOut + "(" + strRefRel + ")"
                 Case "s"
                     Select Case Mid(strCurSpcEl, 2, 1)
                         Case "l"
@@ -196,8 +199,11 @@ Partial Friend Class CblvCrpXDSSegment
                         End If
                         aintCurItem = aintCurItem + 1
                     Loop
-                    strXPathOut = strXPathOut +
-                            TranslateFunctnToXPath(astrCurFltr)
+                    strRefRel = TranslateFunctnToXPath(astrCurFltr)
+                    If strRefRel = "" Then
+                        Exit Function
+                    End If
+                    strXPathOut = strXPathOut + strRefRel
                     ' The scan leaves aintCurItem one past the closing "br", and stepping back
                     ' lets Next land there. For "~fX~bl~a~br" with the function at 1, the scan
                     ' ends at 5, this sets 4, and Next moves to 5.
@@ -270,8 +276,12 @@ Partial Friend Class CblvCrpXDSSegment
                 End If
                 aintCurItem = aintCurItem + 1
             Loop
-            strXPathOut = strXPathOut +
-                    TranslateFilterToXPath(astrCurFunction) &
+            strVarExpress = TranslateFilterToXPath(astrCurFunction)
+            If strVarExpress = "" Then
+                TranslateFunctnToXPath = ""
+                Exit Function
+            End If
+            strXPathOut = strXPathOut + strVarExpress &
                         IIf(astrRcgArr(aintCurItem) = "dc", ", ", ")")
         Next
 
@@ -420,9 +430,9 @@ Partial Friend Class CblvCrpXDSSegment
 
         objSelectN = mobjSegmElm.selectSingleNode(rXdU.ConvertReferenceToXDSPath(astrVarName, False, False))
         If Not objSelectN Is Nothing Then
-            InsertRPosNode(objParElem, True, True, False)
             Select Case Left(objSelectN.getAttribute("f-type"), 3)
                 Case "drd"
+                    InsertRPosNode(objParElem, True, True, False)
                     objCovVarNd = rpU.InsertXSLChooseAndWhen(objParElem, _
                             astrVarName + "=''", False, False, "", "")
                     ' language reference must be inserted  select"
@@ -442,6 +452,7 @@ Partial Friend Class CblvCrpXDSSegment
                     ' language reference must be inserted  select"
                     objWhenElm.text = rpLang("CblvCrpXDSSegment", 3, 1, 1, True, "", False)
                 Case "txf"
+                    InsertRPosNode(objParElem, True, True, False)
                     If objSelectN.getAttribute("d-type") = "date" Then
                         rpU.InsertXSLCallTemplate(objParElem,
                                    "_date", "value", astrVarName, "", "", False, False, False)
