@@ -105,6 +105,7 @@ Partial Friend Class CblvCrpXDSSegment
             ' For file inputs the last child is the call-template, so disabled is passed as a
             ' template parameter instead of an attribute.
             If FTypePart0 = "fil" Then RpTransfer.rpU.InsertXSLWithParam(objParNd.lastChild, "disabled", "true()", False, False) Else RpTransfer.rpU.SetAttrib(objParNd.lastChild, "disabled", "")
+            If FTypePart0 = "chd" Then RpTransfer.rpU.SetAttrib(objParNd.lastChild.previousSibling.previousSibling, "disabled", "")
         Else
             If mstrEditIfVarName <> "" Then
                 strEditIfFormElem = "$" & mstrEditIfVarName & "='true'" & IIf(strPartFdk = "", "", " or (" & strPartFdk & "='' and " & strEdtIf & " > 0)")
@@ -115,6 +116,7 @@ Partial Friend Class CblvCrpXDSSegment
         ' The disabled attribute is added only at render time, when this XPath test holds.
         If strEditIfFormElem <> "" Then
             If FTypePart0 = "fil" Then RpTransfer.rpU.InsertXSLWithParam(objParNd.lastChild, "disabled", strEditIfFormElem, False, False) Else InsertProposalDisblAttr(objParNd.lastChild, strEditIfFormElem)
+            If FTypePart0 = "chd" Then InsertProposalDisblAttr(objParNd.lastChild.previousSibling.previousSibling, strEditIfFormElem)
         End If
         RpTransfer.rpU.AppendTxtNd(objParNd, CreateSrcMechTypeMark(""))
     End Sub
@@ -196,7 +198,7 @@ Partial Friend Class CblvCrpXDSSegment
                     .setAttribute("rows", FTypePart2)
                 End If
                 ' Keeps the font size when no width style was built.
-                If Not bStyle Then .setAttribute("style", style)
+                If Not bStyle Then .setAttribute("style", style & strStyle)
             End If
             If bTitle Then .setAttribute("title", "{$lg_" & Id & "_lbl}: {$lg_" & Id & "_dsc}")
         End With
