@@ -65,7 +65,7 @@ Partial Class CblvCrpXDSSegment
                 objNewItem.setAttribute("separ-path", rpU.GetChildNdText(objSegmentDefNd, "name") & "/" & rpSettings.System_Renamed.FlOutputRolesDocMenus)
                 For Each objLangNd In OwnerDocLangNodes
                     objSubMenu.NextLangCode = objLangNd.getAttribute("code")
-                    objSubMenu.LabelLang = rpU.GetAttribute(objLangNd, "label") & RpLang("CblvCrpXDSSegment", 6, 9, 1, True, objSubMenu.NextLangCode, False) & rXdU.GetLangProperty(objDescendSegm, "label", objSubMenu.NextLangCode, False) & ")"
+                    objSubMenu.LabelLang = rXdU.GetLangProperty(objSegmentDefNd, "label", objSubMenu.NextLangCode, True) & RpLang("CblvCrpXDSSegment", 6, 9, 1, True, objSubMenu.NextLangCode, False) & rXdU.GetLangProperty(objDescendSegm, "label", objSubMenu.NextLangCode, False) & ")"
                 Next
             End If
         Next
@@ -259,13 +259,13 @@ Partial Class CblvCrpXDSSegment
             ' Only elements with a pseudo-select-node child and a non-empty pseudo-area-no become
             ' pseudo key items.
             For Each objMenuItemFrMnu In objFillFK_Nds
-                objSubItemPseudoKey = objSubMenu.SetSubItem("DK" & objMenuItemFrMnu.getAttribute("id"))
                 strPseudoAreaNo = rpU.GetAttribute(objMenuItemFrMnu, "pseudo-area-no")
                 ' Appending "::" makes sure index 1 exists. So "a:b" gives "b", and a missing
                 ' pseudo-source gives "", which skips the item below.
                 strPseudoDocRoot = Split(rpU.GetAttribute(objMenuItemFrMnu, "pseudo-source") & "::", ":")(1)
                 'Pseudo auf externe Doc. soll beachtet werden für XDS_ANPASSUNG
                 If strPseudoDocRoot <> "" And strPseudoAreaNo <> "" Then
+                    objSubItemPseudoKey = objSubMenu.SetSubItem("DK" & objMenuItemFrMnu.getAttribute("id"))
                     'Reference to the xds-doc selected form (global var glblDocSelectedElm)
                     objSubItemPseudoKey.setAttribute("label", RpLang("CblvCrpXDSSegment", 7, 4, 2, True, "", False) & objMenuItemFrMnu.getAttribute("label"))
                     ' Pseudo keys pass true as a second argument to selectElement, unlike plain
