@@ -67,7 +67,7 @@ Partial Friend Class CblvCrpXDSSegment
             Case "nkey" : MaxTextLen = 12
             Case "date" : MaxTextLen = 10
             Case "time" : MaxTextLen = 8
-            Case "dttm" : MaxTextLen = 18
+            Case "dttm" : MaxTextLen = 19
             Case "numb", "curr"
                 Dim strSplDType() As String
                 ' Skips the four-letter type and the opening bracket. The limit of 3 keeps any
@@ -165,16 +165,16 @@ Partial Friend Class CblvCrpXDSSegment
                     GetJsRefresh = GetJsRefresh & "; spV[1] += '" & rpU.GetNulls(rpU.ConvertToInt(Me.DTypePart2)) & "'.substr(spV[1].length)"
                     GetJsRefresh = GetJsRefresh & "; val += ',' + spV[1]"
                 End If
-                ' Padding underscores are stripped only after grouping, and only when the format
-                ' is not "unders".
-                If blnTwinSerNmb Then GetJsRefresh = GetJsRefresh & "; val = val.replace(/_/g, '')"
+                ' Padding underscores, with the separators that follow them, are stripped only
+                ' after grouping, and only when the format is not "unders".
+                If blnTwinSerNmb Then GetJsRefresh = GetJsRefresh & "; val = val.split('_" & rpSettings.AppSettings.PagesThousandSeparator & "').join('').replace(/_/g, '')"
                 If Me.DTypePart0 = "curr" And Me.DTypePart3 <> "" Then
                     GetJsRefresh = GetJsRefresh & "; val += ' " & Me.DTypePart3 & "'"
                 End If
             ' ISO yyyy-mm-dd becomes dd.mm.yyyy.
             Case "date" : GetJsRefresh = "var spV = val.split('-'); val = spV[2] + '.' + spV[1] + '.' + spV[0]"
             Case "time" : GetJsRefresh = "var spV = (val + '.').split('.'); val = spV[0]"
-            Case "dttp" : GetJsRefresh = "var spVt = ((val + 'T').split('T')[1] + '.').split('.'), spVd = val.split('T')[0].split('-'); val = spVd[2] + '.' + spVd[1] + '.' + spVd[0] + ' ' + spVt[0];"
+            Case "dttm" : GetJsRefresh = "var spVt = ((val + 'T').split('T')[1] + '.').split('.'), spVd = val.split('T')[0].split('-'); val = spVd[2] + '.' + spVd[1] + '.' + spVd[0] + ' ' + spVt[0];"
         End Select
     End Function
     '16.02.2022 - End
