@@ -377,7 +377,7 @@ Partial Class CblvCrpXDSSegment
 	''' <remarks>returns number of digits</remarks>
 	Public ReadOnly Property InputLength() As Short
 		Get
-			InputLength = rpU.ConvStrToInt(rpU.GetWordValue(GetPropertyValue("input"), "style-class", False))
+			InputLength = rpU.ConvStrToInt(rpU.GetWordValue(GetPropertyValue("input"), "length", False))
 		End Get
 	End Property
 	
