@@ -460,6 +460,7 @@ Partial Friend Class CblvCrpXDSSegment
 			strAccessString = "full"
 		End If
 		
+		If objDAD Is Nothing Then Exit Sub
 		rpTransfer.rpU.SetAttrib(objDAD.SelectSingleNode(rpTransfer.rDdU.DadDocRef & "/array/field[@xds-id='" & Id & "']"), "access", strAccessString)
 	End Sub
 End Class
