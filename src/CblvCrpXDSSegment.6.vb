@@ -172,7 +172,7 @@ Partial Friend Class CblvCrpXDSSegment
         If strParentEditIf = "" Then 'There is no par Edit-if Dcn var
             ' From the example in method comment, the expression is like this:
             strExpTranslEIf = TranslateExpressForXSLT(EditIf, rXdU.GetOwnerDefName(mobjSegmElm), Name & "/",
-                        rXdU.GetSegmentReferenceInDocument(CType(mobjSegmElm.parentNode, IXMLDOMElement)), "")
+                        "", rXdU.GetSegmentReferenceInDocument(CType(mobjSegmElm.parentNode, IXMLDOMElement)))
         ElseIf EditIf = "" Then 'The segm belongs to a para branch having edit-if, but has no edit-if
             ' The parent's edit-if is translated without the Name & "/" prefix, because its paths
             ' do not start at this segment.
