@@ -189,7 +189,7 @@ Partial Friend Class CblvCrpXDSSegment
                     objIcon = RpTransfer.rpU.InsertElm(objAppWidthDiv, "img", False, Nothing, "", False)
                     objIcon.setAttribute("class", "elmIcn")
                     objIcon.setAttribute("src", "/icons{$gNoSf}/" & RpTransfer.rpU.GetAttribute(objAPElm, "icon"))
-                    objIcon.setAttribute("style", "vartical-align: bottom; width:16px; height: 16px;")
+                    objIcon.setAttribute("style", "vertical-align: bottom; width:16px; height: 16px;")
                     objIcon.setAttribute("alt", "")
                     ' Checkbox fields show no label text in the head, only a soft hyphen.
                     If Left(RpTransfer.rpU.GetAttribute(objAPElm, "f-type"), 3) <> "chb" Then
@@ -316,7 +316,7 @@ Partial Friend Class CblvCrpXDSSegment
                 ' it.
                 objIcon = RpTransfer.rpU.InsertElm(objChildElm.parentNode.lastChild, "img", False, Nothing, "", False)
                 objIcon.setAttribute("src", "/images{$gNoP}/ins-repeats.png")
-                objIcon.setAttribute("style", "vartical-align: bottom; width:16px; height: 16px;")
+                objIcon.setAttribute("style", "vertical-align: bottom; width:16px; height: 16px;")
                 objIcon.setAttribute("alt", "")
             Else
                 RpTransfer.rpU.AppendTxtNd(objInsBtn, strInsBtnText)
