@@ -36,10 +36,10 @@ Partial Friend Class CblvCrpXDSSegment
         ' was never set or is meta.
         InTableArea = blnInTableArea
 
+        mintActualSkey = intActualSkey
+
         If Not mblnWasSet Then Exit Sub
         If Meta Then Exit Sub
-
-        mintActualSkey = intActualSkey
 
         If mobjSegmElm.nodeName <> "text" Then
 
@@ -238,16 +238,16 @@ Partial Friend Class CblvCrpXDSSegment
         ' to the row name, so "[2]='x'" sets the text of the second row to x.
         If Trim(RpTransfer.rpU.GetWordValue(Me.RepeatBehaviour, "init-value", False)) = "" Then Exit Sub
 
-        strInitValue = Split(RpTransfer.rpU.GetWordValue(Me.RepeatBehaviour, "init-value", False), ",")
+        strInitValue = CblvCmpSpecFuns.SplitInitValues(RpTransfer.rpU.GetWordValue(Me.RepeatBehaviour, "init-value", False))
 
         For i = 0 To UBound(strInitValue)
+            objTempCurElm = Nothing
             On Error Resume Next
             objTempCurElm = objTempParentElm.selectSingleNode(objTempElm.nodeName & _
                     Trim(RpTransfer.rpU.SubstrBefore(strInitValue(i), "=")))
             On Error GoTo 0
             If Not objTempCurElm Is Nothing Then
-                ' Single quotes are removed from the value. A comma inside a value would split it
-                ' into two entries.
+                ' Single quotes are removed from the value; a comma inside a quoted value stays in it.
                 strNodePath = Replace(Trim(RpTransfer.rpU.SubstrAfter(strInitValue(i), "=")), "'", "")
                 ' Only a real change, compared without case, is marked.
                 If objTempCurElm.text <> strNodePath Then
