@@ -247,7 +247,7 @@ Partial Friend Class CblvCrpXDSSegment
             ' The {$gNoSf} part is an attribute value template and is resolved when the transform
             ' runs.
             .setAttribute("src", "/icons{$gNoSf}/" & Me.Icon)
-            .setAttribute("style", "vartical-align: bottom;")
+            .setAttribute("style", "vertical-align: bottom;")
             .setAttribute("alt", "")
         End With
 
