@@ -98,7 +98,7 @@ Partial Friend Class CblvCrpXDSSegment
 	End Property
     Public ReadOnly Property ElementWidth() As Short
 		Get
-			If mintSegmentWidth = -1 Then
+			If mintSegmentWidth <= 0 Then
 				If SegmentType <> "element" Then
 					mintSegmentWidth = -1
 				Else
@@ -126,7 +126,7 @@ Partial Friend Class CblvCrpXDSSegment
 	End Property
     Private ReadOnly Property ElemLabelWidth() As Short
 		Get
-			If mintSgLabelWidth = -1 Then
+			If mintSgLabelWidth <= 0 Then
 				If SegmentType <> "element" Then
 					mintSgLabelWidth = -1
 				Else
