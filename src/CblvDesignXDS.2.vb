@@ -289,8 +289,8 @@ Partial Friend Class CblvDesignXDS
         Dim objElm As MSXML2.IXMLDOMElement = SchmGetElem(strName)
         If objElm IsNot Nothing Then SchmGetType = objElm.parentNode.nodeName
         ' Option Compare Text makes this comparison case-insensitive, so "TRUE" also counts.
-        ' like-segment overrides the kind taken from the parent node.
-        If RpTransfer.rpU.GetAttribute(objElm, "like-segment") = "true" Then
+        ' With blnUseLikeSegment, like-segment overrides the kind taken from the parent node.
+        If blnUseLikeSegment And RpTransfer.rpU.GetAttribute(objElm, "like-segment") = "true" Then
             SchmGetType = "segment"
         Else
             ' A parent kind not listed here gives "undefined".
@@ -487,8 +487,8 @@ Partial Friend Class CblvDesignXDS
     ''' </summary>
     Public Function NvgShowPrevBranch() As Boolean
         If mobjDisplElm Is Nothing Then Exit Function
-        Dim objPrevElm As MSXML2.IXMLDOMElement = mobjDisplElm.selectSingleNode("../preceding-sibling::node()[" & ListConditions & _
-        "]/*[" & ListConditions & "]")
+        Dim objPrevElm As MSXML2.IXMLDOMElement = mobjDisplElm.selectSingleNode("../preceding-sibling::node()[(" & ListConditions & _
+        ") and *[" & ListConditions & "]][1]/*[" & ListConditions & "]")
         If objPrevElm Is Nothing Then Exit Function
         NvgShowPrevBranch = NvgOpenElem(objPrevElm)
     End Function
