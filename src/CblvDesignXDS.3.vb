@@ -308,9 +308,9 @@ Partial Friend Class CblvDesignXDS
                         rpLang("CblvDesignXDS", 2, 8, 2, False, "", False), , rpData.Caption)
             Exit Function
         End If
-        ' With an explicit target and blnDoNotUseCurrent, nothing is inserted and Nothing is
-        ' returned.
-        If Not objIntoElm Is Nothing And blnDoNotUseCurrent Then
+        ' Without an explicit target, blnDoNotUseCurrent forbids using the displayed element, so
+        ' nothing is inserted and Nothing is returned.
+        If objIntoElm Is Nothing And blnDoNotUseCurrent Then
             'selection does not deside
             GoTo ChooseElm
         End If
