@@ -123,6 +123,8 @@ Partial Friend Class CblvDesignXDS
                                         Else
                                             Exit Function
                                         End If
+                                    Else
+                                        Exit Function
                                     End If
                                 Catch
                                     Exit Function
