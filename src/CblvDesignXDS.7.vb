@@ -48,7 +48,7 @@ Partial Friend Class CblvDesignXDS
             For Each objNod As MSXML2.IXMLDOMElement In objNodLst
                 ' Collects the existing names, e.g. "(Head)(Body)"; a source child named Foot is
                 ' then copied in, Head is not.
-                strSegm = strSegm & "(" & GetSegmentName(objNod, True, False, False, False) & ")"
+                strSegm = strSegm & "(" & GetSegmentName(objNod, False, False, False, False) & ")"
             Next
             objNodLst = objFromElm.selectNodes("*")
             For Each objNod As MSXML2.IXMLDOMElement In objNodLst
@@ -260,6 +260,7 @@ ErrHand:
             Case "attribute"
                 strPropVal = rpU.GetAttribute(objNeighbElm, strNodeName)
             Case Else
+                strPropVal = ""
                 ' For a property the schema does not know, strSelectSpecif is appended to the
                 ' child name; without it the function returns "".
                 If strSelectSpecif <> "" Then
