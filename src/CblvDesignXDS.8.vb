@@ -311,7 +311,7 @@ Partial Friend Class CblvDesignXDS
 				If Len(strName) < intCharCnt Then
 					strName = strName & RpTransfer.rpU.GetSpaces(intCharCnt - Len(strName))
 				Else
-					If Len(strName) > intCharCnt Then strName = Left(strName, intCharCnt - 2) & ".."  '21.03.2008
+					If Len(strName) > intCharCnt Then strName = Left(strName, Math.Max(0, intCharCnt - 2)) & ".."  '21.03.2008
 				End If
 				GetListItemText = strName & "<" & objSegmElem.nodeName & ">" & IIf(blnChange, " *", "")
 			End If
