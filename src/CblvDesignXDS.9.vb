@@ -235,7 +235,7 @@ errHand:
         ' On a bad expression the message is kept in mstrErr, and callers still get a node list
         ' instead of Nothing.
         mstrErr = (IIf(blnXPathMode, rpLang("CblvDesignXDS", 5, 7, 1), rpLang("CblvDesignXDS", 5, 7, 2)) & vbCrLf) & Err.Description
-        GetFindListFromSet = mobjDisplElm.selectNodes("/xxx")
+        GetFindListFromSet = objDispElm.selectNodes("/xxx")
 
         On Error GoTo 0
 
@@ -267,7 +267,7 @@ errHand:
             GetFindType = "nothing"
         Else
             If strNm <> "" Then
-                If Left(mstrFndPrpNm, 1) = "~" Then
+                If Left(mstrFndPrpNm, 1) = "~" Or Right(mstrFndPrpNm, 1) = "~" Then
                     strLoc = "just"
                 ElseIf Right(mstrFndPrpNm, 1) = "*" Then
                     strLoc = "begin"
@@ -277,7 +277,7 @@ errHand:
 
             End If
             strNm = Replace(Replace(mstrFndValue, "*", ""), "~", "")
-            If Left(mstrFndValue, 1) = "~" Then
+            If Left(mstrFndValue, 1) = "~" Or Right(mstrFndValue, 1) = "~" Then
                 strTyp = "just"
             ElseIf Right(mstrFndValue, 1) = "*" Then
                 strTyp = "begin"
