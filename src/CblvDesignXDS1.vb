@@ -14,6 +14,7 @@ Partial Friend Class CblvDesignXDS
 	Dim arrRelLocs() As String
 	Dim strSchemaPart As String
 	Dim strRelLocRef As String
+	Dim strRelBase As String
 	Dim intCounter As Short
 	
 		GetAbsBaseForExternalRelRef = ""
@@ -30,7 +31,7 @@ Partial Friend Class CblvDesignXDS
 		arrRelLocs = Split(strSchemaPart, ";")
 		
 		' The loop never stops early, so the last entry of extn-rel-to that assigns a result wins.
-		' An empty result from the recursion can also overwrite a base found by an earlier entry.
+		' An empty result from the recursion keeps a base found by an earlier entry.
 		For intCounter = 0 To UBound(arrRelLocs)
 				
 			' Appending "::" guarantees that indexes 0 to 2 exist, e.g. "app" splits to {"app",
@@ -59,13 +60,13 @@ Partial Friend Class CblvDesignXDS
 						objTmpNode = RpTransfer.rpU.GetParentElement(objPropNode).parentNode.parentNode.selectSingleNode("mapp-to/@ref[.='" & strRelLocRef & "']")
 						
 							'we must repeat, whether there was a mapping for the level above
-						GetAbsBaseForExternalRelRef = GetAbsBaseForExternalRelRef(objTmpNode)
-						If GetAbsBaseForExternalRelRef = "" Then
+						strRelBase = GetAbsBaseForExternalRelRef(objTmpNode)
+						If strRelBase = "" Then
 							'hm, perhaps another app, maps to this app => next round
 						Else
 							'the level above is mapped to this app
 							'merge with rel-steps
-							GetAbsBaseForExternalRelRef = GetAbsBaseForExternalRelRef & "/" & strTmpArr(2)
+							GetAbsBaseForExternalRelRef = strRelBase & "/" & strTmpArr(2)
 						End If
 						
 					Else
@@ -270,7 +271,7 @@ Partial Friend Class CblvDesignXDS
                 ElseIf strSgmArr(intCnt1) = ".." And strRootTp = "services" Then
                     ' Stepping up inside services recomputes strTfRef, either from a take-from or
                     ' by dropping its last step.
-                    strTmpRef = RpTransfer.rpU.GetAttribute(objSgmBase.parentNode, "take-from")
+                    strTmpRef = RpTransfer.rpU.GetAttribute(objSgmBase, "take-from")
                     
                     If strTmpRef = "" Then
                         strTmpRef = RpTransfer.rpU.RemoveLastStep(strTfRef, "/")
