@@ -141,13 +141,13 @@ EndWithError:
       mobjProtlElm = AddProtNodeByElement(objSegmElm, mobjProtlElm)
       If mobjError.Number > 0 Or mobjProtlElm Is Nothing Then Exit Function
 
-      ' Registration comes before saving, so a failed save still leaves the protocol registered.
-      rpSettings.AppSettings.SetAppProtocol(strAppName, mobjFxStruct.FileName, strAppDocType)
-
+      ' Registration comes after saving, so a failed save leaves the protocol unregistered.
       If Not objProtDts.Save() Then
          mobjError.AdoptContent(objProtDts.RpError)
          Exit Function
       End If
+
+      rpSettings.AppSettings.SetAppProtocol(strAppName, mobjFxStruct.FileName, strAppDocType)
 
       Return True
 
@@ -284,7 +284,7 @@ ErrorHandler:
       strDadInfo = "array:" & objFxsElem.getAttribute("dad-id") & _
             ";xds-id:" & objFxsElem.getAttribute("xds-id")
       If Not objFxsElem.getAttributeNode("select-node") Is Nothing Then
-         strDadInfo = strDadInfo & objFxsElem.getAttribute("select-node")
+         strDadInfo = strDadInfo & ";select-node:" & objFxsElem.getAttribute("select-node")
       End If
       objNewElm.setAttribute("dad-info", strDadInfo)
 
