@@ -277,7 +277,8 @@ Friend Class CblvSettings
                         Exit Function
                     End If
                 Else
-                    If CShort(mobjAppSettings.VersionsLastVersionPropertyValue("status")) < 5 Then
+                    If CShort("0" & mobjAppSettings.VersionsLastVersionPropertyValue("status")) < 5 _
+                        And mobjAppSettings.VersionsLastVersionPropertyValue("status") <> "" Then
                         IsVersionDetailInWinCorrect = rpLang("CblvSettings", 1, 6, 1)
                         Exit Function
                     End If
@@ -338,7 +339,7 @@ Friend Class CblvSettings
                         Exit Function
                     End If
                     If intNewMinor > 99 Then
-                        IsVersionDetailInWinCorrect = "Application settings|*.xcf"
+                        IsVersionDetailInWinCorrect = rpLang("CblvSettings", 2, 2, 1)
                         Exit Function
                     End If
                     If intNewRevision > 99 Then
@@ -642,24 +643,24 @@ Friend Class CblvSettings
             Select Case strStatus
                 Case "0"
                     .CreationStepsXDSCmplCreator = rpData.CreatorName
-                    ' The stamp has the form yyyy-MM-dd hh-mm-ss, with dashes in the time part.
-                    .CreationStepsXDSCmplStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    ' The stamp has the form yyyy-MM-dd HH-mm-ss, with dashes in the time part.
+                    .CreationStepsXDSCmplStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                     If Not SaveAppAndVersionSetts() Then Exit Sub
                 Case "1"
                     .CreationStepsDADCrtCreator = rpData.CreatorName
-                    .CreationStepsDADCrtStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsDADCrtStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                     If Not SaveAppAndVersionSetts() Then Exit Sub
                 Case "2"
                     .CreationStepsCloudDistribCreator = rpData.CreatorName
-                    .CreationStepsCloudDistribStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsCloudDistribStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                     If Not SaveAppAndVersionSetts() Then Exit Sub
                 Case "3"
                     .CreationStepsPagesCrtCreator = rpData.CreatorName
-                    .CreationStepsPagesCrtStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsPagesCrtStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                     If Not SaveAppAndVersionSetts() Then Exit Sub
                 Case "4"
                     .CreationStepsInstallCreator = rpData.CreatorName
-                    .CreationStepsInstallStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsInstallStartTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                     If Not SaveAppAndVersionSetts() Then Exit Sub
                 Case Else
                     Exit Sub
@@ -805,15 +806,15 @@ Friend Class CblvSettings
         With mobjConfigVer
             Select Case strStatusDone
                 Case "1"
-                    .CreationStepsXDSCmplEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsXDSCmplEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                 Case "2"
-                    .CreationStepsDADCrtEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsDADCrtEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                 Case "3"
-                    .CreationStepsCloudDistribEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsCloudDistribEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                 Case "4"
-                    .CreationStepsPagesCrtEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsPagesCrtEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                 Case "5"
-                    .CreationStepsInstallEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "hh-mm-ss")
+                    .CreationStepsInstallEndTime = Format(Today, "yyyy-MM-dd") & " " & Format(TimeOfDay, "HH-mm-ss")
                 Case Else
                     Exit Function
             End Select
@@ -1016,6 +1017,10 @@ Friend Class CblvSettings
             Exit Function
         End If
         AppSettings.Save()
+        If AppSettings.RpError.Number <> 0 Then
+            mobjError.AdoptContent(AppSettings.RpError)
+            Exit Function
+        End If
         IsPossibleToStartCreation = True ' other checks
         Exit Function
 L0:
@@ -1028,8 +1033,8 @@ L0:
         End With
     End Function
     ''' <summary>
-    ''' Only the loaded client and valid folders are checked. The error text chosen above is not put
-    ''' into the error description.
+    ''' Only the loaded client and valid folders are checked. The error text chosen above becomes
+    ''' the error description.
     ''' </summary>
     Public Function IsPossibleToStartUpdating() As Boolean
         Dim strErrorTextForUser As String
@@ -1045,7 +1050,7 @@ L0:
         End If
         With mobjError
             .ClassName = "CblvSettings"
-            .Description = rpLang("CblvSettings", 3, 7, 1)
+            .Description = strErrorTextForUser
             .Number = 506
             .ProcedureName = "IsPossibleToStartUpdating"
         End With
