@@ -71,6 +71,7 @@ Friend Class CblvTlsMaster
       ' open likewise clears its subfolder and skips ReadyTaskDriver.
       If Not mobjToolMaster.OpenToolDriver Then
         mobjData.Settings.ActualToolName = ""
+        frmTools.SetStartView()
         mblnInitInProgress = False
         Exit Function
       End If
@@ -450,7 +451,8 @@ Friend Class CblvTlsMaster
       alert(ftLang("CblvFTsMaster", 2, 8, 1, False))
       Exit Function
     End If
-    If mobjData.Settings.ActualToolTaskSubfolder <> strSubFolder Then
+    Dim blnNewSubfolder As Boolean = (mobjData.Settings.ActualToolTaskSubfolder <> strSubFolder)
+    If blnNewSubfolder Then
       If Not CloseChangedTaskCheck(False) Then Exit Function
       ' SaveAs runs before the active subfolder changes, so the new subfolder receives the current
       ' task's values.
@@ -477,7 +479,7 @@ Friend Class CblvTlsMaster
       alert(ftLang("CblvFTsMaster", 2, 9, 1, False))
     End If
     TaskTicketInserting = True
-    If mobjData.Settings.ActualToolTaskSubfolder <> strSubFolder Then
+    If blnNewSubfolder Then
       If mobjData.Settings.ActualToolName <> "" Then mobjToolMaster.ReadyToolDriver()
       If mobjData.Settings.ActualToolTaskSubfolder <> "" Then mobjToolMaster.ReadyTaskDriver()
     End If
