@@ -105,6 +105,7 @@ Class CblvToolAddAttachs
     Private mstrDocTp As String 'uzivatelem zadany nazev dokumentu, jehoz struktura je pouzita
     Private mlngIdLen As Integer
     Private mlngCnt As Integer
+    Private mintSubLevel As Integer
 
     Public Function AddAttachs(Optional ByRef strFolderPath As String = "", Optional ByRef blnSkipPreparing As Boolean = False) As Boolean
         Dim pobjAllDocs As New CdatTlsXML
@@ -118,6 +119,7 @@ Class CblvToolAddAttachs
         Dim nodRow, nodId As MSXML2.IXMLDOMElement
         Dim pxmlToUpld As MSXML2.DOMDocument60
         Dim lngErrNo As Integer
+        Dim blnSubOk As Boolean
 
         If strFolderPath = "" Then
             strFolderPath = ftTransfer.fTools.data.GetTaskInpValue("input-folder")
@@ -187,7 +189,7 @@ Class CblvToolAddAttachs
                 ' IDs. A numeric ID is accepted only when exactly mlngIdLen digits were found.
                 If VB.Len(strId) = mlngIdLen Or mblnAlfanumId And VB.Right(strFileName, 3) <> "exe" Then
                     ' All files that yield the same ID are grouped under one id element.
-                    nodId = pobjAllDocs.SelectSingleNode("/ids/id[@value='" & strId & "']")
+                    nodId = pobjAllDocs.SelectSingleNode("/ids/id[@value=" & IIf(InStr(strId, "'") > 0, """" & strId & """", "'" & strId & "'") & "]")
                     If nodId Is Nothing Then
                         nodId = RpTransfer.rpU.InsertElm(pobjAllDocs.DocumentElement, "id", False, Nothing, "", False)
                         nodId.setAttribute("value", strId)
@@ -258,7 +260,10 @@ cn:
                 ' Subfolders recurse with preparation skipped, so the settings and templates
                 ' loaded for the top folder are reused. Each nested level recurses again while
                 ' include-subfs is "true".
-                If Not AddAttachs(strFolderPath & "\" & fllSubFoldrs(i), True) Then
+                mintSubLevel = mintSubLevel + 1
+                blnSubOk = AddAttachs(strFolderPath & "\" & fllSubFoldrs(i), True)
+                mintSubLevel = mintSubLevel - 1
+                If Not blnSubOk Then
                     Err.Raise(6, , mobjError.Description & vbCrLf)
                 End If
             Next
@@ -276,7 +281,7 @@ cn:
             AddAttachs = True
         End If
 
-        If InpValue("close-on-end") = "true" Then
+        If InpValue("close-on-end") = "true" And mintSubLevel = 0 Then
             ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolAddAttachs", 2, 1, 1, False), False)
             RpTransfer.rpU.WaitFor(400)
             End
@@ -670,7 +675,7 @@ eh:
         Dim nodDat As MSXML2.IXMLDOMNode
         Dim strDedicTemp As String = ""
 
-        ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolAddAttachs", 5, 7, 1, False) & objIDsDoc.SelectNodes("/ids/id/file[@rel-url]").length, False)
+        ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolAddAttachs", 5, 7, 1, False) & objIDsDoc.SelectNodes("/ids/id/file[@file-ref]").length, False)
 
         ' When nothing was uploaded, no request is sent and the result is True.
         If objIDsDoc.SelectNodes("/ids/id/file[@file-ref]").length > 0 Then
@@ -684,9 +689,9 @@ eh:
                     GoTo eh2
                 Else
                     'vyprazdneni templatu
-                    For Each nodChTmp In nodChCm.childNodes
-                        nodChTmp.parentNode.removeChild(nodChTmp)
-                    Next
+                    Do While Not (nodChCm.firstChild Is Nothing)
+                        nodChCm.removeChild(nodChCm.firstChild)
+                    Loop
                     'vlozeni sablony noveho dokumentu
                     nodChNew = nodChCm.appendChild(mobjTypeNewTmp.SelectSingleNode("/*/" & mstrDocTp).cloneNode(True))
                     ' "{@pdk}" is an attribute value template, so each generated document takes
@@ -727,6 +732,7 @@ eh:
         Exit Function
 ' Keeps the id list and the request in the task folder so the save can be repeated.
 eh3:
+        If strDedicTemp = "" Then strDedicTemp = Format(Today, "yyyyMMdd") & "_" & Format(TimeOfDay, "hh-mm-ss")
         'ulozeni identifikatoru
         RpTransfer.rpU.SaveDOM((objIDsDoc.DOM), (ftTransfer.fTools.data.Settings.ActualToolTaskFolder & "\datadoc-" & strDedicTemp & ".mxl"), False)
         'ulozeni requestu
@@ -755,6 +761,7 @@ eh2:
             Try
                 RpTransfer.rpU.RemoveFile(strFolderPath & "\" & nodFile.text)
             Catch exh As Exception
+                MakeError(exh.Message & vbCrLf & strFolderPath & "\" & nodFile.text, "RemoveUploadedFiles")
                 GoTo eh
             End Try
         Next
@@ -766,7 +773,7 @@ eh:
         'hlaseni chyby klienta
         If ftTransfer.fTools.Client.sError = "" Then Exit Function
         With mobjError
-            .ClassName = "CblvToolRecounter"
+            .ClassName = "CblvToolAddAttachs"
             .Description = strDescr & IIf(strDescr = "", "", vbCrLf) & ftTransfer.ftLang("CblvToolAddAttachs", 6, 6, 1, False) & ftTransfer.fTools.Client.sError
             .Number = 1000
             .ProcedureName = "unknown"
