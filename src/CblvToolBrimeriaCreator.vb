@@ -530,13 +530,17 @@ Friend Class CblvToolBrimeriaCreator
             ' The inner appendChild returns the query result placed under objOwnerElm, and the
             ' outer one moves it into branch-items. The result therefore ends up only inside
             ' branch-items.
-            objBranchElm.appendChild(objOwnerElm.appendChild(GetBranchListElm(CStr(rowData.pdkN), True)))
+            objAuxElm = GetBranchListElm(CStr(rowData.pdkN), True)
+            If objAuxElm Is Nothing Then Exit Function
+            objBranchElm.appendChild(objOwnerElm.appendChild(objAuxElm))
 
             objBranchElm = rpU.InsertElm(objOwnerElm, "branch-items-langs")
             objBranchElm.appendChild(objOwnerElm.appendChild(GetBranchLangListElm(CStr(rowData.pdkN))))
             objBranchElm = rpU.InsertElm(objOwnerElm, "parent-branch-items")
 
-            objBranchElm.appendChild(objOwnerElm.appendChild(GetBranchListElm(CStr(rowData.fdk1N), True)))
+            objAuxElm = GetBranchListElm(CStr(rowData.fdk1N), True)
+            If objAuxElm Is Nothing Then Exit Function
+            objBranchElm.appendChild(objOwnerElm.appendChild(objAuxElm))
 
             objBranchElm = rpU.InsertElm(objOwnerElm, "branch-items-sects")
 
@@ -558,7 +562,7 @@ Friend Class CblvToolBrimeriaCreator
             ' makePageForNode receives true() only when page definitions were requested.
             objBranchDom = Uts.ApplyTemplate(objOwnerElm, "", "makePageForNode:" & IIf(mblnMakePgCxDefs, "true", "false") & "()", True, , , , , , mobjMkTmp.DOM)
 
-            If mblnDebugPreview Then
+            If mblnDebugPreview AndAlso Not objBranchDom Is Nothing Then
 
                 objBranchDom.save("c:\alvaro\result.xml")
 
@@ -1299,8 +1303,6 @@ Friend Class CblvToolBrimeriaCreator
                 Call rpU.InsertXSLValueOf(objVlRr1, "$r" & strName)
             End If
 
-            Call rpU.InsertXSLCallTemplate(rpU.InsertXSLWhen(objDataElm, "$attName='" & strName & "'"), strName, "insertLabel", "$insertLabel")
-
             If lngUw > 0 Or strDlmE = strName Then
                 Call rpU.InsertXSLCallTemplate(rpU.InsertXSLWhen(objDataElm, "$attName='" & strName & "'"), strName, "insertLabel", "$insertLabel")
             End If
@@ -1763,9 +1765,9 @@ Friend Class CblvToolBrimeriaCreator
         ' multiple 'p' or 'n', so 'c' rows are left out.
         objQryElm = ftTransfer.fTools.Client.GetFxnSqlQryResult("" & "SELECT DISTINCT " & strCols & strTcl & " FROM dbo.xishd-!- as d " & strJoin & " WHERE d.xc_del = 0 AND (" & CaseXi("gnrl_itmtp", blnByBookm) & " <> 't' OR (" & CaseXi("gnrl_itmtp", blnByBookm) & " = 't' and (" & CaseXi("tblprp_mltp", blnByBookm) & " = 'p' or " & CaseXi("tblprp_mltp", blnByBookm) & " = 'n'))) AND d.fdk1 = " & strForBrPdk & " AND " & CaseXi("accs_oncmx", blnByBookm) & " = 1", "sub", True)
 
-        GetBranchListElm = objQryElm
-
         If HasTheClientError(ftLang("CblvToolBrimeriaCreator", 4, 2)) Then Exit Function
+
+        GetBranchListElm = objQryElm
 
     End Function
 
@@ -2017,7 +2019,7 @@ Friend Class CblvToolBrimeriaCreator
         ' Returns False, leaving mobjError untouched, when the client reports no error.
         If ftTransfer.fTools.Client.sError = "" Then Exit Function
         With mobjError
-            .ClassName = "CblvToolRecounter"
+            .ClassName = "CblvToolBrimeriaCreator"
             .Description = strDescr & IIf(strDescr = "", "", vbNewLine) & ftLang("CblvToolBrimeriaCreator", 4, 5) & ftTransfer.fTools.Client.sError
             .Number = 1000
             .ProcedureName = "unknown"
