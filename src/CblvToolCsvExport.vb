@@ -190,7 +190,10 @@ Friend Class CblvToolCsvExport : Implements _CblvToolCLASS
          End If
          Call Uts.SetDomPoprs(mobjDadDoc, True)
          Try
-            mobjDadDoc.load(Trim(InpValue("dad-map")))
+            If Not mobjDadDoc.load(Trim(InpValue("dad-map"))) Then
+               ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolCsvExport", 1, 8, 1, False) & Trim(InpValue("dad-map")) & vbCrLf & mobjDadDoc.parseError.reason, True)
+               Exit Function
+            End If
          Catch objE As Exception
             ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolCsvExport", 1, 8, 1, False) & Trim(InpValue("dad-map")) & vbCrLf & objE.Message, True)
             Exit Function
@@ -382,7 +385,8 @@ Friend Class CblvToolCsvExport : Implements _CblvToolCLASS
          For Each objOneRow In objRowNdLst
             strValues = strEmptyLine
             For lngR = 0 To UBound(strFldNms)
-               RpTransfer.rpU.AddStringToArray(strValues, RpTransfer.rpU.GetAttribute(objOneRow, strFldNms(lngR).Replace(mstrSearch, mstrInstead)), False, False, False)
+               RpTransfer.rpU.AddStringToArray(strValues, RpTransfer.rpU.GetAttribute(objOneRow, strFldNms(lngR)), False, False, False)
+               If InStr(strValues(lngR), mstrSearch) > 0 Then strValues(lngR) = strValues(lngR).Replace(mstrSearch, mstrInstead)
                ' Line breaks become spaces so one record stays on one physical line. CrLf is
                ' replaced first so it yields one space, not two.
                If InStr(strValues(lngR), vbLf) > 0 Or InStr(strValues(lngR), vbCr) > 0 Or InStr(strValues(lngR), vbCrLf) > 0 Then
