@@ -166,6 +166,14 @@ Friend Class CblvToolCsvFilling
 		mstrA2Inp = Trim(InpValue("and-pair-to"))
 		mstrB1Inp = Trim(InpValue("or-pair-to"))
 		mstrB2Inp = Trim(InpValue("or-and-pair-to"))
+		mblnA1Ini = False
+		mblnA2Ini = False
+		mblnB1Ini = False
+		mblnB2Ini = False
+		mstrA1Ini = ""
+		mstrA2Ini = ""
+		mstrB1Ini = ""
+		mstrB2Ini = ""
 		' A1 is required whenever any other pair input is set. B2 additionally needs B1.
 		If mstrA1Inp = "" And _
 		(mstrA2Inp <> "" Or _
@@ -581,19 +589,19 @@ E_Handle:
 		Dim blnParts(3) As Boolean
 		GetXQryForLine = ""
 		If mstrA1Inp <> "" Then
-			strParts(0) = "@a1='" & GetPairVal(mstrA1Inp) & "'"
+			strParts(0) = "@a1=" & XPathLiteral(GetKeyVal(mstrA1Inp, mblnA1Ini, mstrA1Ini))
 			blnParts(0) = True
 		End If
 		If mstrA2Inp <> "" Then
-			strParts(1) = "@a2='" & GetPairVal(mstrA2Inp) & "'"
+			strParts(1) = "@a2=" & XPathLiteral(GetKeyVal(mstrA2Inp, mblnA2Ini, mstrA2Ini))
 			blnParts(1) = True
 		End If
 		If mstrB1Inp <> "" Then
-			strParts(2) = "@b1='" & GetPairVal(mstrB1Inp) & "'"
+			strParts(2) = "@b1=" & XPathLiteral(GetKeyVal(mstrB1Inp, mblnB1Ini, mstrB1Ini))
 			blnParts(2) = True
 		End If
 		If mstrB2Inp <> "" Then
-			strParts(3) = "@b2='" & GetPairVal(mstrB2Inp) & "'"
+			strParts(3) = "@b2=" & XPathLiteral(GetKeyVal(mstrB2Inp, mblnB2Ini, mstrB2Ini))
 			blnParts(3) = True
 		End If
 		If Not blnParts(0) And _
@@ -621,7 +629,7 @@ E_Handle:
 	End Function
 	''' <summary>
 	''' A dialog value is the default, and a non-empty value in the line's matching column overrides
-	''' it. The id row entry must equal the bare id exactly.
+	''' it. The id row entry is compared without its "-suffix".
 	''' </summary>
 	Private Function GetPairVal(ByRef strXdsId As String) As String
 		Dim strNewVal As String
@@ -637,7 +645,7 @@ E_Handle:
 			Next intIndex
 		End If
 		For intIndex = 0 To UBound(mstrIds)
-			If strXdsId = mstrIds(intIndex) Then 'jestli neni pair element
+			If strXdsId = RpTransfer.rpU.SubstrBefore(mstrIds(intIndex) & "-", "-") Then 'jestli neni pair element
 				strNewVal = mobjCsv.GetLineItem(intIndex)
 				If strNewVal <> "" Then GetPairVal = strNewVal
 				Exit For
@@ -723,6 +731,8 @@ E_Handle:
 		Not blnArrPart(2) And _
 		Not blnArrPart(3) Then
 			ftTransfer.fTools.AddFormInfo(ftTransfer.ftLang("CblvToolCsvFilling", 4, 5, 1, False), True)
+			mobjRowsDoc = New MSXML2.DOMDocument60
+			SelectDataRows = True
 			Exit Function
 		Else
 			strPart = "("
@@ -784,6 +794,15 @@ E_Handle:
         Dim strRaw As String = If(strVal, "")
         If strColQuot = "" And Not System.Text.RegularExpressions.Regex.IsMatch(strRaw, "^ *[-+]?([0-9]+(\.[0-9]*)?|\.[0-9]+)([eE][-+]?[0-9]+)? *\z") Then strColQuot = "'"
         Return strColQuot & Replace(strRaw, "'", "''") & strColQuot
+    End Function
+    Private Function XPathLiteral(ByVal strVal As String) As String
+        If InStr(1, strVal, "'") = 0 Then Return "'" & strVal & "'"
+        If InStr(1, strVal, """") = 0 Then Return """" & strVal & """"
+        Return "concat('" & Replace(strVal, "'", "',""'"",'") & "')"
+    End Function
+    Private Function GetKeyVal(ByRef strXdsId As String, ByVal blnInit As Boolean, ByVal strInit As String) As String
+        GetKeyVal = GetPairVal(strXdsId)
+        If GetKeyVal = "" And blnInit Then GetKeyVal = strInit
     End Function
     ''' <summary>
     ''' Parses one pair or fill spec and resolves its table column. Input "12345678-2=abc" leaves
