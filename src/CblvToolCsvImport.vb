@@ -371,6 +371,15 @@ Friend Class CblvToolCsvImport
         mlngPairPdkId = 0
         mblnFormtLoaded = False
 
+        mblnA1Ini = False
+        mblnA2Ini = False
+        mblnB1Ini = False
+        mblnB2Ini = False
+        mstrA1Ini = ""
+        mstrA2Ini = ""
+        mstrB1Ini = ""
+        mstrB2Ini = ""
+
         mstrA1 = strA1t.Clone
         mstrA2 = strA1t.Clone
         mstrB1 = strA1t.Clone
@@ -928,7 +937,7 @@ Friend Class CblvToolCsvImport
                         NewOne = mobjSaveElm.parentNode.appendChild(mobjSaveElm.cloneNode(True))
                     End If
 
-                    If InStr(strXtcFileNm, ".") >= 0 Then
+                    If InStr(strXtcFileNm, ".") > 0 Then
                         ' Mid(10001 + n, 2) yields a 4-digit, 1-based chunk number. For example
                         ' chunk index 0 gives "0001" and index 11 gives "0012", so "x.csv" becomes
                         ' "x_0001.csv".
@@ -1288,6 +1297,7 @@ err1:
         Dim lngPdkId As Long
         Dim blnErr As Boolean = False
         Dim strFormatPrepr As String = ""
+        Dim strEmptyVal As String = ""
 
         On Error GoTo err1
 
@@ -1433,8 +1443,8 @@ err1:
 
         If blnErr Then
 
-            strValue = ""
-            fTools.Utils.GetOkValue(strValue, objStcElm, strValProAct, "", "", False)
+            strEmptyVal = ""
+            fTools.Utils.GetOkValue(strEmptyVal, objStcElm, strValProAct, "", "", False)
             mlngErrorsCounter += 1
 
         End If
@@ -1551,7 +1561,7 @@ err1:
             Else
                 If AnElm IsNot Nothing Then
 
-                    fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 6, 1, False) & mobjInCsv.ActualLineIndex + 1 & ftLang("CblvToolCsvImport", 5, 6, 2, False), False)
+                    fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 6, 1, False) & Mid(RpTransfer.rpU.GetAttribute(OneElm, "dkey"), 2) & ftLang("CblvToolCsvImport", 5, 6, 2, False), False)
 
                     OneElm.parentNode.removeChild(OneElm)
 
@@ -1559,7 +1569,7 @@ err1:
 
                     If mblnDsbIns Then
 
-                        fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 7, 1, False) & mobjInCsv.ActualLineIndex + 1 & ftLang("CblvToolCsvImport", 5, 7, 2, False), False)
+                        fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 7, 1, False) & Mid(RpTransfer.rpU.GetAttribute(OneElm, "dkey"), 2) & ftLang("CblvToolCsvImport", 5, 7, 2, False), False)
 
                         lngUpdsCount += 1
 
@@ -1567,7 +1577,7 @@ err1:
 
                     Else
 
-                        fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 8, 1, False) & mobjInCsv.ActualLineIndex + 1 & ftLang("CblvToolCsvImport", 5, 8, 2, False), False)
+                        fTools.AddFormInfo(ftLang("CblvToolCsvImport", 5, 8, 1, False) & Mid(RpTransfer.rpU.GetAttribute(OneElm, "dkey"), 2) & ftLang("CblvToolCsvImport", 5, 8, 2, False), False)
 
                         lngUpdsCount += 1
 
@@ -1634,25 +1644,25 @@ err1:
         ' A1 counts only when this document carries a p- value. The other ids count when the file
         ' collected any value or a fixed one is set.
         If mstrA1Inp <> "" And Not IsDBNull(objDocElm.getAttribute("p-" & mstrA1Inp)) Then
-            strCnd(0) = "@a1='" & RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA1Inp) & "'"
+            strCnd(0) = "@a1=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA1Inp))
             blnIfUpd(0) = True
         End If
 
         If mstrA2Inp <> "" And (UBound(mstrA2) >= 0 Or mblnA2Ini) Then
-            strCnd(1) = "@a2='" & RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA2Inp) & "'"
+            strCnd(1) = "@a2=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA2Inp))
             blnIfUpd(1) = True
 
         End If
 
         If mstrB1Inp <> "" And (UBound(mstrB1) >= 0 Or mblnB1Ini) Then
-            strCnd(2) = "@b1='" & RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB1Inp) & "'"
+            strCnd(2) = "@b1=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB1Inp))
             blnIfUpd(2) = True
 
         End If
 
 
         If mstrB2Inp <> "" And (UBound(mstrB2) >= 0 Or mblnB2Ini) Then
-            strCnd(3) = "@b2='" & RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB2Inp) & "'"
+            strCnd(3) = "@b2=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB2Inp))
             blnIfUpd(3) = True
 
         End If
@@ -1934,6 +1944,14 @@ err1:
             strOut(intIdx) = SqlVal(strVals(intIdx), strQuote)
         Next
         Return Join(strOut, ",")
+
+    End Function
+
+    Private Function XPathLit(ByVal strVal As String) As String
+
+        If InStr(strVal, "'") = 0 Then Return "'" & strVal & "'"
+        If InStr(strVal, """") = 0 Then Return """" & strVal & """"
+        Return "concat('" & Replace(strVal, "'", "',""'"",'") & "')"
 
     End Function
 
