@@ -291,7 +291,7 @@ Friend Class CblvToolExportFiles
             If InStr(1, strIdentVal, "_") = 0 Then GoTo ErrPrepareIdentifier
         Else
             strErrMsg = ftTransfer.ftLang("CblvToolExportFiles", 2, 7, 1, False)
-            If Left(strIdentVal, 1) <> "" Then GoTo ErrPrepareIdentifier
+            If Left(strIdentVal, 1) = "_" Then GoTo ErrPrepareIdentifier
         End If
         '
         PrepareIdentifier = strIdentVal
