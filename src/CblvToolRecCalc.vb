@@ -133,7 +133,7 @@ Friend Class CblvToolRecCalc
 
                         objXProtChldElm = SetXProtNode(objXProtElm, "bracket", , , strExpressCopy2)
 
-                        varPartVal = CountExpress(strExpressCopy2, objDocElem, objMatchElm, objVariables, objXProtElm, intLevel + 1)
+                        varPartVal = CountExpress(strExpressCopy2, objDocElem, objMatchElm, objVariables, objXProtChldElm, intLevel + 1)
 
                     Case "~f"
 
@@ -470,7 +470,7 @@ Friend Class CblvToolRecCalc
 
                 objXProtArgElm = SetXProtNode(objFnXProtElm, "argument",, , strArgument)
 
-                avarArgsValue(UBound(avarArgsValue) - 1) = CountExpress(strArgument, objDocElem, objMatchElm, objVariables, objFnXProtElm, intLevel + 1)
+                avarArgsValue(UBound(avarArgsValue) - 1) = CountExpress(strArgument, objDocElem, objMatchElm, objVariables, objXProtArgElm, intLevel + 1)
 
             End If
 
@@ -770,7 +770,7 @@ Friend Class CblvToolRecCalc
 
             Case "number", "n"
 
-                CVarValToStr = varVal.doubleVal
+                CVarValToStr = varVal.numberVal
 
             Case "boolean", "b"
 
@@ -1064,7 +1064,7 @@ Friend Class CblvToolRecCalc
 
             Case "number", "long", "double"
 
-                varTime.stringVal = CVarValToStr(varTime)
+                varTime.stringVal = CVarValToDbl(varTime)
                 varTime.valType = "string"
 
             Case Else
@@ -1204,8 +1204,8 @@ Friend Class CblvToolRecCalc
             If Not (ftTransfer.fTools.Utils.ConvStrToInt(arr(2)) > 99 Or ftTransfer.fTools.Utils.ConvStrToInt(arr(2)) < 0) AndAlso
                Not (ftTransfer.fTools.Utils.ConvStrToInt(arr(1)) > 12 Or ftTransfer.fTools.Utils.ConvStrToInt(arr(1)) < 0) AndAlso
                Not (ftTransfer.fTools.Utils.ConvStrToInt(arr(0)) > 31 Or ftTransfer.fTools.Utils.ConvStrToInt(arr(0)) < 0) Then
-                FnConvPNCtoDate.valType = "date"
-                FnConvPNCtoDate.dateVal = CDate(strAux)
+                FnConvPNCtoDate.valType = "number"
+                FnConvPNCtoDate.numberVal = CDate(strAux).ToOADate()
                 FnConvPNCtoDate = FnDateToSerial(FnConvPNCtoDate)
                 Exit Function
             End If
@@ -1513,7 +1513,7 @@ Friend Class CblvToolRecCalc
         End If
 
         If valA.valType = "string" And valB.valType = "string" Then
-            If valA.doubleVal = valB.doubleVal Then IsAEqualB = True
+            If valA.stringVal = valB.stringVal Then IsAEqualB = True
         End If
 
         If valA.valType = "date" And valB.valType = "date" Then
@@ -1525,7 +1525,7 @@ Friend Class CblvToolRecCalc
         End If
 
         If valA.valType = "boolean" And valB.valType = "boolean" Then
-            If valA.doubleVal = valB.doubleVal Then IsAEqualB = True
+            If valA.boolVal = valB.boolVal Then IsAEqualB = True
         End If
 
         If valA.valType = "double" Then
