@@ -225,6 +225,7 @@ Friend Class CblvToolReqResp
                     End If
                     Return True
                 Else
+                    strFileLoaded = rpU.SubstrBeforeLast(strFileLoaded, "\") & "\" & mstrFiles(0)
                     If Not xmlDoc.load(strFileLoaded) Then GoTo NoReq
                 End If
             End If
