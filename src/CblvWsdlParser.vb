@@ -163,6 +163,7 @@ ExitFunction:
         If objSchmElm Is Nothing Then
             objSchmElm = objWsdl.SelectSingleNode("/*/wsdl:types/xsd:schema[xsd:import[@namespace='" & strTgtNSUri & "']]")
         End If
+        Dim xeFirstSchm As MSXML2.IXMLDOMElement = objSchmElm
         If Not objSchmElm Is Nothing Then
             If Not InsertOneSchemaByNodeFromWsdl(objSchmElm, objWsdl) Then GoTo ExitFunction
         End If
@@ -171,12 +172,22 @@ ExitFunction:
             ' The remaining schemas are added afterwards. Those with no targetNamespace get the
             ' WSDL's own targetNamespace through the third argument.
             For Each schemaEl In .selectNodes("/*/wsdl:types/xsd:schema[not(@targetNamespace='" & strTgtNSUri & "')]")
-                If Not InsertOneSchemaByNodeFromWsdl(schemaEl, objWsdl, strTgtNSUri) Then GoTo ExitFunction
+                If Not schemaEl Is xeFirstSchm And Not IsSchemaNsListed(rpU.GetAttribute(schemaEl, "targetNamespace")) Then
+                    If Not InsertOneSchemaByNodeFromWsdl(schemaEl, objWsdl, strTgtNSUri) Then GoTo ExitFunction
+                End If
             Next
         End With
         GetOneWsdlSchemas = True
 
 ExitFunction:
+    End Function
+    Private Function IsSchemaNsListed(ByVal strTnsUri As String) As Boolean
+        Dim lngX As Long
+        If strTnsUri = "" Then Return False
+        For lngX = 0 To UBound(mobjXsdSchemaList)
+            If rpU.GetAttribute(mobjXsdSchemaList(lngX).DocumentElement, "targetNamespace") = strTnsUri Then Return True
+        Next
+        Return False
     End Function
     Private Function InsertOneSchemaByNodeFromWsdl(ByRef objSchmElm As MSXML2.IXMLDOMElement, ByRef objWsdl As CdatXML, Optional ByVal strTnsUriIfMissing As String = "") As Boolean
         Dim strNsDeclar() As String = {}
@@ -579,7 +590,7 @@ ExitFunction:
                 mobjPP.AddLine(rpLang("CblvWsdlParser", 4, 3) & strName)
                 If rpU.IsItValidQName(strName) Then
                     xeOper = xePortTypeDowndn.selectSingleNode("wsdl:operation[@name='" & strName & "']")
-                    If xeOprnDowndn Is Nothing Then
+                    If xeOper Is Nothing Then
                         mobjPP.AddLine(rpLang("CblvWsdlParser", 4, 4))
                         GoTo ExitFunction
                     End If
@@ -766,7 +777,7 @@ ExitFunction:
             xeReqPrnt.setAttribute("name", strReqName)
             xeSvcFtrs = Nothing
         Else
-            xeSvcFtrs = DirectCast(objRqGrpElm.selectSingleNode("pd:service-features[@binding-style='" & tpeBSinfo.sOperBindStyle & "' and @address-location='" & tpeBSinfo.sLocation & "']"), MSXML2.IXMLDOMElement)
+            xeSvcFtrs = DirectCast(xeReqPrnt.selectSingleNode("pd:service-features[@binding-style='" & tpeBSinfo.sOperBindStyle & "' and @address-location='" & tpeBSinfo.sLocation & "']"), MSXML2.IXMLDOMElement)
         End If
         ' Service features are written before the early return below, so a request met again
         ' through another port still records that port's location and style.
@@ -942,7 +953,7 @@ ExitFunction:
                 'ns of the "element" attrib's value, defined in this protocol, is required to be the same as the Xsd.TagName
                 'used in the Xsd scema.
                 'Získá doc. namespace
-                xeProtocDef = mobjXsdSchema.MakeProtocolNdBy(objParentElm, strElAttrib, GetNameSpaceByName(rpU.SubstrBefore(strElAttrib, ":")), False, mstrAppName, True, False)
+                xeProtocDef = mobjXsdSchema.MakeProtocolNdBy(objParentElm, strElAttrib, GetNameSpaceByName(rpU.SubstrBefore(strElAttrib, ":"), objPartElm), False, mstrAppName, True, False)
                 If xeProtocDef Is Nothing Then
                     inErr = mobjXsdSchema.RpError.Description
                     GoTo ExitFunction
@@ -1158,7 +1169,9 @@ ExitFunction:
                             inErr = rpLang("CblvWsdlParser", 2, 9, 1) & strImportedSchema
                             GoTo ExitFunction
                         End Try
-                        mobjWsdlImps(dblI).DocumentElement.appendChild(docXSD.documentElement.firstChild.appendChild(mobjWsdlImps(dblI).DocumentElement))
+                        docXSD.documentElement.setAttribute("targetNamespace", strTnsName)
+                        docXSD.documentElement.firstChild.appendChild(mobjWsdlImps(dblI).DocumentElement)
+                        .DOM.appendChild(docXSD.documentElement)
                         RefreshSelectionNSs(.DOM)
                     ElseIf mobjWsdlImps(dblI).SelectSingleNode("/wsdl:definitions") Is Nothing Then
                         inErr = rpLang("CblvWsdlParser", 2, 10, 1) & strLocation & rpLang("CblvWsdlParser", 2, 10, 2)
