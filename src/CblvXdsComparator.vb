@@ -111,11 +111,15 @@ Friend Class CblvXdsComparator
 
         With objDatNewXds
             If .Save("complete") = False Then
+                MarkChangesInMergeXds = False
                 With Me.mobjError
                     .AdoptContent(mobjDatNewXDS.RpError)
                 End With
+                Exit Function
             End If
         End With
+
+        If Not mblnAnyHidenError Then Exit Function
 
         With Me.mobjError
             .ClassName = "CblvCmpMaster"
@@ -669,14 +673,14 @@ Friend Class CblvXdsComparator
                             End If
                         Next
                         If blnElementAdded Then Me.mobjSpecFuns.SetUpdateAttrib(objContElm, "new")
+                    Next
 
-                        ' remove the attribute "x-lbo-check" to clear the attributes from temp string
-                        For Each objLboElm In objContListLbo
-                            ' MSXML getAttribute returns a null variant for a missing attribute,
-                            ' which reaches .NET as DBNull, so this test means the attribute is
-                            ' present.
-                            If Not IsDBNull(objLboElm.getAttribute("x-lbo-check")) Then objLboElm.removeAttribute("x-lbo-check")
-                        Next
+                    ' remove the attribute "x-lbo-check" to clear the attributes from temp string
+                    For Each objLboElm In objContListLbo
+                        ' MSXML getAttribute returns a null variant for a missing attribute,
+                        ' which reaches .NET as DBNull, so this test means the attribute is
+                        ' present.
+                        If Not IsDBNull(objLboElm.getAttribute("x-lbo-check")) Then objLboElm.removeAttribute("x-lbo-check")
                     Next
                 Else
                     ' check the SUBCONTENT only
