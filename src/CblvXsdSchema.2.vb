@@ -199,7 +199,7 @@ Partial Friend Class CblvXsdSchema
 
                 Else
 
-                    If Not ParseXsdChildren(objXsdElementNd, objChFctCh, objChSpecif) Then
+                    If Not ParseXsdChildren(objXsdElmRefNd, objChFctCh, objChSpecif) Then
                         Exit Function
                     End If
 
@@ -332,7 +332,7 @@ Partial Friend Class CblvXsdSchema
                 End If
 
                 If objChSpecif.maxOccursLng > 1 And Not objChSpecif.maxOccursUnb Then
-                    strTmp = strTmp & IIf(strTmp = "", "", ";") & "max-count:" & objChSpecif.maxOccursLng & ";"
+                    strTmp = strTmp & "max-count:" & objChSpecif.maxOccursLng & ";"
 
                 End If
 
@@ -418,9 +418,7 @@ GoError:
             .Reference = objChSpecif.mappToRef
         End With
 
-        On Error GoTo 0
-
-        Exit Function
+        Resume GoRemove
 
 ' A node whose children or base type could not be added is detached from its parent, so no
 ' half-built branch stays in the tree. Returning Nothing then stops the caller's loop as well.
