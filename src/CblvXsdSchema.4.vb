@@ -149,6 +149,7 @@ ErrPrc:
 		Err.Raise(223, , rpLang("CblvXsdSchema", 3, 1))
 		
 		objXsdNodes = SelectXsdChildNdLst(objXsdParent, "*", "")
+		ParseXsdChildren = True
 		' A node without schema children, such as an element of a built-in type, has nothing to
 		' parse and counts as parsed.
 		If objXsdNodes.length = 0 Then ParseXsdChildren = True
@@ -333,7 +334,7 @@ ErrPrc:
 		objXsdSimpleType = SelectXsdChild(objXsdRestriction, "simpleType", "")
 		
 		If IsDBNull(objXsdRestriction.getAttribute("base")) Then
-			If Not (objXsdSimpleType Is Nothing) Then _
+			If objXsdSimpleType Is Nothing Then _
 			Err.Raise(205, , rpLang("CblvXsdSchema", 3, 8, 1, False, "", False))
 			objRestrOnComplx = False
 		Else
