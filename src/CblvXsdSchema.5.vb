@@ -21,9 +21,9 @@ Partial Friend Class CblvXsdSchema
         Dim strItemName As String = ""
         Dim bolFound As Boolean
 
-        ' lngOrigCount is ByRef, so the caller sees the raised value. For example, UBound 4 with
-        ' lngOrigCount 3 becomes 5.
-        If UBound(objItems) >= lngOrigCount Then lngOrigCount = UBound(objItems) + 1
+        ' lngOrigCount is ByRef, so the caller sees the lowered value. For example, UBound 2 with
+        ' lngOrigCount 5 becomes 3.
+        If UBound(objItems) < lngOrigCount Then lngOrigCount = UBound(objItems) + 1
 
         For i As Integer = 0 To lngOrigCount - 1
             lngItemCount = i
@@ -49,13 +49,13 @@ Partial Friend Class CblvXsdSchema
                     bolFound = False
 
                     If objCurrItem IsNot Nothing Then
-                        If Not IsDBNull(objItem.getAttribute("name")) Then
-                            If strItemName = objItem.getAttribute("name") Then
+                        If Not IsDBNull(objCurrItem.getAttribute("name")) Then
+                            If strItemName = objCurrItem.getAttribute("name") Then
                                 bolFound = True
                                 Exit For
                             End If
-                        ElseIf Not IsDBNull(objItem.getAttribute("ref")) Then
-                            If strItemName = objItem.getAttribute("ref") Then
+                        ElseIf Not IsDBNull(objCurrItem.getAttribute("ref")) Then
+                            If strItemName = objCurrItem.getAttribute("ref") Then
                                 bolFound = True
                                 Exit For
                             End If
