@@ -151,7 +151,8 @@ Partial Class CblvXsdSchema
                         If Trim(RpTransfer.rpU.GetAttribute(objSibling, "minOccurs")) = "0" Or objSibling.baseName = "choice" Then strMinOccurs = "0"
                         If RpTransfer.rpU.GetAttribute(objSibling, "maxOccurs") = "unbounded" Then
                             strMaxOccurs = "unbounded"
-                        ElseIf RpTransfer.rpU.ConvAttrToLngLng(objSibling, "maxOccurs") > 1 And strMaxOccurs <> "unbounded" Then
+                        ElseIf RpTransfer.rpU.ConvAttrToLngLng(objSibling, "maxOccurs") > 1 And strMaxOccurs <> "unbounded" _
+                            AndAlso RpTransfer.rpU.ConvAttrToLngLng(objSibling, "maxOccurs") > RpTransfer.rpU.ConvStrToLng(strMaxOccurs) Then
                             strMaxOccurs = RpTransfer.rpU.GetAttribute(objSibling, "maxOccurs")
                         End If
                         ' Only the nearest choice ancestor with a nonzero "gr" attribute sets
