@@ -118,11 +118,11 @@ Partial Friend Class CblvXsdSchema
                         objElemElm.setAttribute("data", "type:varchar;max-length:" & CStr(pckFctCh.Length) & ";" & strPtrn)
                     End If
                 ElseIf pckFctCh.maxLengthSet Then
-                    If intCharsLenght > rpU.ConvertToLng(pckFctCh.maxLength) And intCharsLenght <> 0 Then pckFctCh.maxLengthSet = intCharsLenght <> 0
-                    If strDataType = "char" Then
-                        strDataType = "varc"
-                    ElseIf strDataType = "char" And pckFctCh.maxLength >= 900 Then
+                    If intCharsLenght < rpU.ConvertToLng(pckFctCh.maxLength) And intCharsLenght <> 0 Then pckFctCh.maxLength = intCharsLenght
+                    If strDataType = "char" And pckFctCh.maxLength >= 900 Then
                         strDataType = "text"
+                    ElseIf strDataType = "char" Then
+                        strDataType = "varchar"
                     End If
                     objElemElm.setAttribute("data", "type:" & strDataType & ";max-length:" & CStr(pckFctCh.maxLength) & ";" & strPtrn)
                 Else
