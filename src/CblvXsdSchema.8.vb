@@ -85,6 +85,15 @@ Partial Friend Class CblvXsdSchema
                   Err.Raise(181, "", rpLang("CblvXsdSchema", 7, 7, 1, False, "", False))
                End If
 
+               SetXsdSelectionPrefix(objImportSc, False)
+               If Not blnNextLevel Then
+                  ' The included file's own includes and redefines are merged into it first, so
+                  ' their relative locations resolve against that file's folder. The nested calls
+                  ' pass blnNextLevel True, so they do not recurse again.
+                  If Not PutInNextSchemas(objImportSc, "include", strNsTmp, True) Then Exit Function
+                  If Not PutInNextSchemas(objImportSc, "redefine", strNsTmp, True) Then Exit Function
+               End If
+
                ' Form defaults are copied only while the base has none, so the first included
                ' schema that declares one sets it.
                If strBaseAtFrDef = "" And rpU.GetAttribute(objImportSc.documentElement, "attributeFormDefault") <> "" Then
@@ -109,17 +118,8 @@ Partial Friend Class CblvXsdSchema
                      objBaseSchema.documentElement.appendChild(objImprtElm.cloneNode(True))
                   End If
                Next
-               ' The processed include element is removed before the nested calls scan
-               ' objBaseSchema again.
+               ' The processed include element is removed from objBaseSchema.
                objIncldElm.parentNode.removeChild(objIncldElm)
-
-               If Not blnNextLevel Then
-                  ' The included file's location becomes the base, so relative locations in the
-                  ' copied elements resolve against that file's folder. The nested calls pass
-                  ' blnNextLevel True, so they do not recurse again.
-                  If Not PutInNextSchemas(objBaseSchema, "include", strNsTmp, True) Then Exit Function
-                  If Not PutInNextSchemas(objBaseSchema, "redefine", strNsTmp, True) Then Exit Function
-               End If
 
                If Not PutInNextSchemas(objImportSc, "import", strNsTmp) Then Exit Function
             Next
@@ -168,6 +168,8 @@ Partial Friend Class CblvXsdSchema
                   End If
 
                   SetXsdSelectionPrefix(objImportSc, False)
+                  If Not PutInNextSchemas(objImportSc, "include", strNsTmp) Then Exit Function
+                  If Not PutInNextSchemas(objImportSc, "redefine", strNsTmp) Then Exit Function
                   objImprtElm = mobjXsdImpt.documentElement.appendChild(objImportSc.documentElement.cloneNode(True))
                   ' The list is selected again so GetSchemaRootByTgtNs can find the schema just
                   ' appended.
@@ -180,8 +182,6 @@ Partial Friend Class CblvXsdSchema
                   rpU.AddStringToArray(mstrImpdTgNs, strNsCurImp, False, False, Not mblnWasAnyI)
                   mblnWasAnyI = True
 
-                  If Not PutInNextSchemas(objImportSc, "include", strNsTmp) Then Exit Function
-                  If Not PutInNextSchemas(objImportSc, "redefine", strNsTmp) Then Exit Function
                   If Not PutInNextSchemas(objImportSc, "import", strNsTmp) Then Exit Function
 
                Else
