@@ -193,7 +193,7 @@ Partial Friend Class CblvXsdSchema
             For Each objNsNdAttr In objNsCollSel
                objNsNdAttr.value = strNewPrfx
             Next
-            If lngSr < 1 Then
+            If Not objNdNs Is Nothing Then
                objNsCollSer.setAttribute("name", strNewPrfx)
             End If
          End If
@@ -420,13 +420,13 @@ Partial Friend Class CblvXsdSchema
 
       If mobjError.Number > 0 Or mobjProtlElm Is Nothing Then Exit Function
 
-      ' The protocol is registered in settings before the file is saved. A failed save below
-      ' therefore leaves the registration in place.
-      rpSettings.AppSettings.SetAppProtocol(strAppName, mobjXsdMain.FileName, strSchemaName, False, False, strAppDocType)
+      ' The protocol is registered in settings after the file is saved, so a failed save leaves
+      ' it unregistered.
       If Not objSchemaPrt.Save("", "", "", 0, "", False) Then
          mobjError.AdoptContent(objSchemaPrt.RpError)
          Exit Function
       End If
+      rpSettings.AppSettings.SetAppProtocol(strAppName, mobjXsdMain.FileName, strSchemaName, False, False, strAppDocType)
       MakeOnlySchemaProtocol = True
 
 
@@ -436,9 +436,9 @@ set_Label:
       With mobjError
          .ClassName = "CblvXsdSchema"
          .Description = "Tvorba protokolu schematu se nezdařila. " & Err.Description
-         ' Err.Number must fit in a Short. CShort raises an overflow for larger codes, and that
-         ' overflow escapes the handler.
-         .Number = CShort(Err.Number)
+         ' Only the low 16 bits of Err.Number are kept, so large codes such as HRESULTs fit in a
+         ' Short.
+         .Number = BitConverter.ToInt16(BitConverter.GetBytes(Err.Number), 0)
          .ProcedureName = "MakeOnlySchemaProtocol"
       End With
 
