@@ -20,6 +20,7 @@ Partial Friend Class CdatAppSets
         Dim strString As String
 
         LoadVersionList = False
+        objXMLAdd.async = False
         If objXMLAdd.load(UpdateListDestin) = False Then
             ' If the updates list cannot be loaded, Yes builds a new list, No lets the user pick
             ' another versions folder and Cancel gives up. MsgBoxResult and DialogResult share the
@@ -107,6 +108,7 @@ Partial Friend Class CdatAppSets
 
         Dim objXMLAdd As New MSXML2.DOMDocument60
         Dim objXMLVersions As MSXML2.IXMLDOMElement
+        Dim objXMLStamps As MSXML2.IXMLDOMElement
         Dim strString As String = ""
 
         ' Each save starts with no error, so one from an earlier save or upload is not reported
@@ -118,6 +120,7 @@ Partial Friend Class CdatAppSets
             Exit Sub
         End If
 
+        objXMLStamps = mobjXMLAppSets.documentElement.cloneNode(False)
         Try
             ' The stamp attributes only track state in memory. They are stripped so they are not
             ' written to disk, and they are set again after a successful save.
@@ -166,6 +169,10 @@ Partial Friend Class CdatAppSets
             LsvRegsProposalSave()
         Catch ex As Exception
             mobjError.AdoptContent(bdGenerateError006(rpLang("CdatAppSets", 1, 1) & strString & vbNewLine & UpdateListDestin))
+            If objXMLAdd.selectSingleNode("/*/versions[version]") Is Nothing = False Then mobjXMLAppSets.documentElement.appendChild(objXMLVersions)
+            For Each objAttr As MSXML2.IXMLDOMAttribute In objXMLStamps.attributes
+                mobjXMLAppSets.documentElement.setAttribute(objAttr.name, objAttr.value)
+            Next
             Exit Sub
         End Try
 
@@ -457,6 +464,7 @@ L0:
         ' result is then False.
         If strDefLang = "" Then
             BasicCustomerLangsElm.setAttribute("default", strCode)
+            Changed = True
             Exit Function
         ElseIf strDefLang = strCode Then
             Exit Function
@@ -468,6 +476,7 @@ L0:
         rpU.InsertElm(BasicCustomerLangsElm, "lang").text = strCode
 
         'znacka zmeny:
+        Changed = True
         BasicCustomerAddOtherLang = True
     End Function
 
