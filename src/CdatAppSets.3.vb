@@ -405,6 +405,7 @@ Partial Friend Class CdatAppSets
             rpU.SetAttribute(CType(mobjXMLAppSets.selectSingleNode(
              "/application_settings/basic/server-folders"), IXMLDOMElement),
              "xsett-src-srv-ref", Value, "")
+            Changed = True
         End Set
     End Property
 
