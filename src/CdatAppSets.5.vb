@@ -285,9 +285,9 @@ Partial Friend Class CdatAppSets
         End Get
         Set(ByVal sngNewValue As Short)
             If sngNewValue < 0 Then sngNewValue = 1
-            mobjXMLAppSets.selectSingleNode( _
-                "/application_settings/html-pages/doc-form-details/auto-txa-char-len").text = _
-                    CStr(sngNewValue)
+            rpU.SetChildNdText(CType( _
+                mobjXMLAppSets.selectSingleNode("/application_settings/html-pages/doc-form-details"), MSXML2.IXMLDOMElement), _
+                    "auto-txa-char-len", CStr(sngNewValue))
             Changed = True
         End Set
     End Property
