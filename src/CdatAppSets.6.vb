@@ -245,6 +245,9 @@ Partial Friend Class CdatAppSets
                                        Optional strSchemaFile As String = "") _
                     As String
 
+        If Not mblnLoaded Then
+            Return ""
+        End If
         ' Returns the element attribute of the protocol matching application, name and, when
         ' given, file.
         Return rpU.GetAttribute(AppTypeElem.selectSingleNode(
