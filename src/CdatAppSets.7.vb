@@ -219,7 +219,9 @@ Partial Friend Class CdatAppSets
         If Not CheckAppTypesNode() Then Return Nothing
 
         objSetElm = _
-            AppTypeElem.selectSingleNode("type[text()='" & strAppAndType & "']")
+            AppTypeElem.selectSingleNode( _
+                      "type[@application='" & rpU.SubstrBefore(strAppAndType, ":") & _
+                      "' and @document='" & rpU.SubstrAfter(strAppAndType, ":") & "']")
         If Not objSetElm Is Nothing Then
             objSetElm.setAttribute("file", strFileName)
             SetAppTypeFileName = True
