@@ -35,6 +35,7 @@ Partial Friend Class CdatAppSets
         If objNode Is Nothing Then Exit Function
         objNode.parentNode.removeChild(objNode)
         mblnChanged = True
+        BranchRemove = True
     End Function
     Public Function BranchRemove(ByVal intNo As Long) As Boolean
         Dim objNode As MSXML2.IXMLDOMElement = Me.BranchGet(intNo)
@@ -42,6 +43,7 @@ Partial Friend Class CdatAppSets
         If objNode Is Nothing Then Exit Function
         objNode.parentNode.removeChild(objNode)
         mblnChanged = True
+        BranchRemove = True
     End Function
     Public Function BranchGet(ByVal strCode As String) As MSXML2.IXMLDOMElement
         BranchGet = Nothing
@@ -266,7 +268,10 @@ Partial Friend Class CdatAppSets
     Public Sub SrvCfgRemoveSetting(ByRef strSettName As String)
         Dim objSetNode As MSXML2.IXMLDOMElement
         objSetNode = SrvCfgGetSettingElem(strSettName)
-        If objSetNode IsNot Nothing Then objSetNode.parentNode.removeChild(objSetNode)
+        If objSetNode IsNot Nothing Then
+            objSetNode.parentNode.removeChild(objSetNode)
+            mblnChanged = True
+        End If
     End Sub
 
     Private ReadOnly Property UpdateListDestin() As String
@@ -381,6 +386,7 @@ Partial Friend Class CdatAppSets
                 With mobjLsvRegs
                     If Not .Load("syst-lsv-regs", "", "", 0, "", False, False) Then
                         If Not .SetAsNew("syst-lsv-regs", "", "", 0, "", False) Then
+                            mobjLsvRegs = Nothing
                             LsvRegsElem = Nothing
                             Exit Property
                         End If
