@@ -159,9 +159,9 @@ Friend Class CdatTXT
 
         SetDestinByType(strType, strRoleF, strDcName, strSpecNm, "", blnLastButOne)
 
-        ' Content counts as required only when there is no alternative folder and an empty file is
+        ' Content counts as required when there is an alternative folder to try or an empty file is
         ' not allowed; otherwise an empty read still counts as loaded.
-        Load = LoadFrom(mstrFolder & "\" & mstrFileName, mstrAlterFld = "" And Not blnEmptyIsNotError)
+        Load = LoadFrom(mstrFolder & "\" & mstrFileName, mstrAlterFld <> "" Or Not blnEmptyIsNotError)
 
         If Not Load And mstrAlterFld <> "" Then
 
