@@ -207,6 +207,9 @@ Friend Class CdatUpdater
     End If
     If strOffLineReqsFolder = "" Then
       If Not EnsureQuavarelClient() Then Exit Function
+    ElseIf Not rpU.MakeFolderWay(strOffLineReqsFolder) Then
+      mstrError = rpLang("CdatUpdater", 1, 2, 1) & " " & strOffLineReqsFolder
+      Exit Function
     End If
     For lngR = 0 To UBound(strRequests)
       ' The target name keeps the path below the updater subfolder. Separators become "-" to
@@ -218,7 +221,10 @@ Friend Class CdatUpdater
       ' If no name can be taken, a numbered name is used, for example index 5 gives "request-005".
       If strToName = "" Then strToName = "request-" & Right("000" & lngR, 3) & ".quavarel-request"
       strToName = strToName.Replace("\", "-").Replace("/", "-")
-      rpU.CopyFile(strRequests(lngR), strOffLineReqsFolder & "\" & strToName)
+      If Not rpU.CopyFile(strRequests(lngR), strOffLineReqsFolder & "\" & strToName) Then
+        mstrError = rpLang("CdatUpdater", 1, 5, 1) & " " & strRequests(lngR)
+        Exit Function
+      End If
     Next
     CopyUpdateRequestFiles = True
   End Function
@@ -312,6 +318,8 @@ Friend Class CdatUpdater
           If blnIsBeta Then
             objSourCommentsElm.setAttribute("beta", "true")
           End If
+        Else
+          objSourCommentsElm = objTargCommentsElm.selectSingleNode("*[local-name()='update' and @number=" & lngNewUpdNo & "]")
         End If
         'add area name
         If InStr(rpU.GetAttribute(objSourCommentsElm, "area"), strArea, vbTextCompare) <= 0 Then
@@ -852,6 +860,7 @@ Friend Class CdatUpdater
   Public Function UpdateAreaBranchTransfer(ByVal strArea As String, Optional ByVal lngFromVersion As Long = 0, Optional ByVal strBeta As String = "all") As Boolean
     Dim objUpdElm As MSXML2.IXMLDOMElement
     Dim objUpdsElm As MSXML2.IXMLDOMNodeList
+    Dim lngU As Long
 
     UpdateAreaBranchTransfer = False
     frmDownloading.Hide()
@@ -865,7 +874,8 @@ Friend Class CdatUpdater
     If lngFromVersion = 0 Then
       If Not TransferOneFileListSet(strArea) Then Exit Function
     End If
-    For Each objUpdElm In objUpdsElm
+    For lngU = objUpdsElm.length - 1 To 0 Step -1
+      objUpdElm = objUpdsElm(lngU)
       If Not TransferOneFileListSet(strArea, rpU.ConvStrToLngLng(rpU.GetChildNdAttr(objUpdElm, "fu:folders/fu:area[@name='" & strArea & "']", "version"))) Then Exit Function
     Next
     UpdateAreaBranchTransfer = True
@@ -922,7 +932,7 @@ Friend Class CdatUpdater
       'load the download request document
       mstrTransfFolder = strTransfFolder
       If Not objFileDom.load(mstrTransfFolder & "/" & rpU.GetAttribute(objFileElm, "name")) Then
-        Err.Raise(0, , rpLang("CdatUpdater", 3, 3, 1) & objRequestDom.parseError.reason)
+        Err.Raise(0, , rpLang("CdatUpdater", 3, 3, 1) & objFileDom.parseError.reason)
       End If
 
       'prepare sequence of calling of the request items
@@ -1031,6 +1041,7 @@ Friend Class CdatUpdater
         Exit Function
       End If
     Catch ex As Exception
+      mstrError = ex.ToString
       TransferFromAFile = False
       Exit Function
     End Try
@@ -1057,7 +1068,7 @@ Friend Class CdatUpdater
         UseOrigSkeyAt("table_properties/output_process_node", objResultElm, objResElm)
         UseOrigSkeyAt("access/section_name", objResultElm, objResElm)
       Catch ex As Exception
-        MakeError(rpLang("CdatUpdater", 5, 2, 1) & lngId & rpLang("CdatUpdater", 5, 2, 2) & vbNewLine & Err.ToString, "MakeOneNode", 371, True)
+        MakeError(rpLang("CdatUpdater", 5, 2, 1) & lngId & rpLang("CdatUpdater", 5, 2, 2) & vbNewLine & ex.ToString, "MakeOneNode", 371, True)
         Exit Function
       End Try
       ' When no parent is given, the parent and the branch prefix are read from the stored record.
