@@ -205,7 +205,7 @@ Friend Class CdatXML
                 Case "doc-intf-src"
                     mstrFileName = Replace(.System_Renamed.FlOutputRolesDocIntfSrcTemp, "[name]", strSpecName, , , vbTextCompare)
                     mstrTempFileNm = .System_Renamed.FlSystemTempsIntfSrc
-                Case "doc-mapp-get, extdc-mapp-get, doc-mapp-set, extdc-mapp-set"
+                Case "doc-mapp-get", "extdc-mapp-get", "doc-mapp-set", "extdc-mapp-set"
                     mstrFileName = Replace(.System_Renamed.FlOutputRolesDocIntfSrcTemp, "[name]", strSpecName, , , vbTextCompare)
                     mstrTempFileNm = .System_Renamed.FlSystemTempsIntfSrc
 
@@ -791,10 +791,11 @@ ErrorHandler:
         End If
 
         mstrDestin = strDestin
-        ' Clearing type and alternate folder means Save tries only this path, with no fallback and
-        ' no special handling of "devl-errors".
+        ' Clearing type, alternate folder and last-but-one flag means Save tries only this path,
+        ' with no fallback and no special handling of "devl-errors".
         mstrAlterFld = ""
         mstrType = ""
+        mblnLboFile = False
         ' http and ftp destinations are split on "/" after converting any "\"; local ones are
         ' split on the last "\" or "/".
         If RpTransfer.rpU.IsItHttpPath(mstrDestin) Or LCase(Left(mstrDestin, 4)) = "ftp:" Then
