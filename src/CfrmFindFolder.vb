@@ -102,6 +102,7 @@ Friend Class CfrmFindFolder
         'Set the flags for referenced source objects to False
         mblnFolderWayRefSet = False
         mblnChoiceARefSet = False
+        mblnChoiceBRefSet = False
         mblnChoiceCRefSet = False
 
         'Clear out the strings for the label and wizard objects
