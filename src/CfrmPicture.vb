@@ -13,7 +13,9 @@ Friend Class CfrmPicture
             .Label1.Text = ""
             .Label2.Text = ""
             ' Drops the image of a previous page so it is not shown while this page is built.
+            Dim oldImage As System.Drawing.Image = .Image2.Image
             .Image2.Image = Nothing
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             '
         End With
         '
@@ -112,7 +114,9 @@ Friend Class CfrmPicture
         '
         Set(ByVal Value As String)
             '
+            Dim oldImage As System.Drawing.Image = RpTransfer.rpFrmLdr.Wizard.Image2.Image
             RpTransfer.rpFrmLdr.Wizard.Image2.Image = System.Drawing.Image.FromFile(Value)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             ' The size is fixed in pixels and not multiplied by PanelIndexW10, unlike the
             ' positions. StretchImage fits any picture into 307x155, so its aspect ratio can
             ' change. FromFile throws when the file is missing or is not an image.
