@@ -779,6 +779,13 @@ Namespace Global.MSXML2
                 Return mstrResponseText
             End Get
         End Property
+
+        ' the interface's vtable gaps (getResponseHeader, getAllResponseHeaders; responseXML): no call reaches them
+        Private Sub _VtblGap1_2() Implements IXMLHTTPRequest._VtblGap1_2
+        End Sub
+
+        Private Sub _VtblGap2_1() Implements IXMLHTTPRequest._VtblGap2_1
+        End Sub
     End Class
 
 End Namespace

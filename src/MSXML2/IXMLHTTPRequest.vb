@@ -23,6 +23,7 @@ Public Interface IXMLHTTPRequest
     <DispId(2)>
     Sub setRequestHeader(<Runtime.InteropServices.[In], Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal bstrHeader As String,
                          <Runtime.InteropServices.[In], Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal bstrValue As String)
+    Sub _VtblGap1_2()
     ' HRESULT send([In, Optional] VARIANT varBody);
     <DispId(5)>
     Sub send(<Runtime.InteropServices.[In], Runtime.InteropServices.Optional, Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByVal varBody As Object)
@@ -40,6 +41,7 @@ Public Interface IXMLHTTPRequest
     '        );
     <DispId(8)>
     ReadOnly Property statusText() As <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> String
+    Sub _VtblGap2_1()
     ' HRESULT responseText(
     '            [Out, Retval] BSTR* pbstrBody
     '        );
