@@ -142,7 +142,7 @@ Public Class CmpAreaTests
         File.WriteAllText(strWf & "/app/shop.xds", "<XDS><Group_Definitions><DocGroup name='shop'/></Group_Definitions><Final_Definitions><Definition_Group><DocumentDef><name>users</name><group>shop</group><users-register>true</users-register><content>" &
                           "<area name='login'><element name='userid' data='type:varchar' mapp-to-user='userid'/><element name='password' data='type:varchar' mapp-to-user='password'/><element name='role' data='type:number' mapp-to-user='role'/></area>" &
                           "<area name='person'><element name='displayname' data='type:varchar' mapp-to-user='displayname'/><element name='email' data='type:varchar' mapp-to-user='email'/><element name='lang' data='type:varchar' mapp-to-user='lang'/>" &
-                          "<element name='mail_profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/></area></content></DocumentDef></Definition_Group></Final_Definitions></XDS>")
+                          "<element name='mail_profile' data='type:key' source='foreign:x_mail_profile:/general/name' mapp-to-user='mail_profile'/><element name='note' data='type:text;max-length:40000' initial='abc'/></area></content></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         RpTransfer.rpData.WorkFolder = strWf
         Assert.True(RpTransfer.rpSettings.LoadSystemAndLanguage())
         Assert.True(RpTransfer.rpSettings.NewClientApp(True))
@@ -155,6 +155,8 @@ Public Class CmpAreaTests
         Dim objXds As New CdatXDS
         Assert.True(objXds.Load("complete"))
         Assert.Equal(3, objXds.DOM.selectNodes("//DocumentDef[name='users']/content/area[@source='own::' and @xsource-way='none' and @short and @icon]").length)
+        ' a text longer than a 16-bit length keeps its initial value
+        Assert.Equal("abc", objXds.DOM.selectSingleNode("//DocumentDef[name='users']/content/area/element[@name='note']/@initial").text)
         ' the analysis window's counts for the version: the three areas and x_common's addition area
         Assert.Contains(RpTransfer.rpLang("CblvCmpAnalyse", 1, 1, 2) & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 1) & "4" & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 2) & "4" & vbCrLf, New CblvCmpAnalyse().CountCompleteSegments(False, "users"))
     End Sub
