@@ -211,7 +211,7 @@ Partial Friend Class CblvCrpDocEnclosure
         objXslAttribElement.setAttribute("name", strXSLTName)
         ' The list always starts with a comma and each name is added only once. The copy loop
         ' below reads it back from index 1.
-        If InStr(1, strXSLTList, "," & strXSLTName) = 0 Then
+        If InStr(1, strXSLTList & ",", "," & strXSLTName & ",") = 0 Then
             strXSLTList = strXSLTList & "," & strXSLTName
         End If
     Else
@@ -273,7 +273,7 @@ Partial Friend Class CblvCrpDocEnclosure
                              objWorkTableBodyDOM_table.CreateElement("xsl:call-template"))
             strXSLTName = CStr(objRootRepeatableSrcSgmt.getAttribute("xslt"))
             objXslAttribElement.setAttribute("name", strXSLTName)
-            If InStr(1, strXSLTList, "," & strXSLTName) = 0 Then
+            If InStr(1, strXSLTList & ",", "," & strXSLTName & ",") = 0 Then
                 strXSLTList = strXSLTList & "," & strXSLTName
             End If
             'after the max width for the column is determined
@@ -334,7 +334,7 @@ Partial Friend Class CblvCrpDocEnclosure
                              objWorkTableBodyDOM_table.CreateElement("xsl:call-template"))
             strXSLTName = CStr(objSpecNdInRootDef.getAttribute("xslt"))
             objXslAttribElement.setAttribute("name", strXSLTName)
-            If InStr(1, strXSLTList, "," & strXSLTName) = 0 Then
+            If InStr(1, strXSLTList & ",", "," & strXSLTName & ",") = 0 Then
                 strXSLTList = strXSLTList & "," & strXSLTName
             End If
             'adds this width to the total width of the <table>
