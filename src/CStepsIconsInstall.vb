@@ -102,9 +102,10 @@ Friend Class CStepsIconsInstall
         If mobjMainSteps(mintSubToMainConvert(mintActualSubStepAbsNo)).Status <> "done" Then
             Exit Sub
         End If
-        ' Next on the last sub-step closes without saving and leaves WizCompl False.
+        ' Next on the last sub-step closes without saving and marks the wizard complete.
         If mintActualSubStepAbsNo >= mintSubToMainConvert(0) Then
             Call CStepsCLASS_CloseWiz((True))
+            mblnWizCompl = True
             Exit Sub
         End If
 
