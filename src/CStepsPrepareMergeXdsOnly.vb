@@ -111,6 +111,7 @@ Friend Class CStepsPrepareMergeXdsOnly
             If mintActualSubStepAbsNo >= mintSubToMainConvert(0) Then
                 'wizard done
                 _CStepsCLASS_CloseWiz(True)
+                mblnWizCompl = True
             Else
                 _CStepsCLASS_IncrementAbsStepNo()
                 ' Sub-steps whose PrepareStepFace returns False are skipped. Moving past the last
