@@ -413,7 +413,7 @@ Class CblvToolLookForXdsIds
 	Private Function HasTheClientError(Optional ByRef strDescr As String = "") As Boolean
 		If ftTransfer.fTools.Client.sError = "" Then Exit Function
 		With mobjError
-			.ClassName = "CblvToolRecounter"
+			.ClassName = "CblvToolLookForXdsIds"
 			.Description = strDescr & IIf(strDescr = "", "", vbCrLf) & ftTransfer.ftLang("CblvToolLookForXdsIds", 2, 7, 1, False) & ftTransfer.fTools.Client.sError
 			.Number = 1000
 			.ProcedureName = "unknown"
