@@ -212,6 +212,20 @@ Public Class ToolRunTests
         End Using
     End Sub
 
+    ''' <summary>A line paired (pair-to) on a value with an apostrophe updates the document of that value.</summary>
+    <Fact>
+    Public Sub CsvImportPairsALineOnAValueWithAnApostrophe()
+        Using objBench As New ToolsBench
+            objBench.Save("<invoice dkey='#1'><general><number>F'1</number><qty>3</qty></general></invoice>")
+            Dim strIn As String = PickCsvImport(objBench)
+            Dim strIds As String = CsvIds(objBench, "invoice", "/general/number", "/general/qty")
+            File.WriteAllText(strIn & "/p.csv", strIds & vbCrLf & "Number;Qty" & vbCrLf & "F'1;5" & vbCrLf)
+            objBench.SetInput("pair-to", strIds.Split(";"c)(0))
+            objBench.RunCommand("import-data")
+            Assert.Equal({"gnrl_nmbr=F'1;gnrl_qty=5"}, objBench.Rows("SELECT gnrl_nmbr as 'gnrl_nmbr', gnrl_qty as 'gnrl_qty' FROM dbo.invc-!- ORDER BY pdk"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DuplicityReducerRemovesTheDuplicateAndMovesItsReferencesToTheKeptDocument()
         Using objBench As New ToolsBench
@@ -325,6 +339,12 @@ Public Class ToolRunTests
             Assert.Equal(3, File.ReadAllText(strOut & "/invc.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None).Length)
             Assert.False(File.Exists(strOut & "/invc_xc_add.csv"))   ' the additions only with incl-xadds
             Assert.False(File.Exists(strOut & "/xishd.csv"))         ' the system documents only with incl-xsyst
+
+            ' a value holding the delimiter has it swapped, so the line keeps its columns
+            objBench.Save("<invoice dkey='#4'><general><number>F;3</number><qty>2</qty></general></invoice>")
+            objBench.SetInput("export-type", "port")
+            objBench.RunCommand("export-data")
+            Assert.Equal({"number;qty", "F-1;3", "F,3;2"}, File.ReadAllText(strOut & "/invoices.csv").TrimEnd().Split({vbCrLf}, StringSplitOptions.None))
         End Using
     End Sub
 
