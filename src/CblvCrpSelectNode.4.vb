@@ -86,7 +86,7 @@ Partial Friend Class CblvCrpSelectNode
                strQkoInfoList(iCnt) = "CONVERT(varchar, " & strQkoInfoList(iCnt) & ", 104)"
             Case "time"
                strQkoInfoList(iCnt) = "CONVERT(varchar, " & strQkoInfoList(iCnt) & ", 108)"
-            Case "dttp"
+            Case "dttm"
                strQkoInfoList(iCnt) = "CONVERT(varchar, " & strQkoInfoList(iCnt) & ", 113)"
             Case "numb", "curr", "nkey"
                strQkoInfoList(iCnt) = "CAST(" & strQkoInfoList(iCnt) & " as varchar)"
