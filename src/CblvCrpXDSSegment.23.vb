@@ -172,7 +172,7 @@ Partial Class CblvCrpXDSSegment
             With objBtnElm
                 objImgElm = rpU.InsertElm(objBtnElm, "img", False, Nothing, "", False)
                 objImgElm.setAttribute("src", "/images{$gNoP}/filter.png")
-                objImgElm.setAttribute("style", "vartical-align: bottom; width:16px; height: 16px;")
+                objImgElm.setAttribute("style", "vertical-align: bottom; width:16px; height: 16px;")
                 ' In a no-table area the handler receives one more element level up. The same rule
                 ' is applied at 163, 193 and 226.
                 objImgElm.setAttribute("onclick", "udoc.driv.clearFlt(this.parentElement" & IIf(IsItNoTableArea, ".parentElement", "") & ")")
@@ -235,7 +235,7 @@ Partial Class CblvCrpXDSSegment
             objImgElm = rpU.InsertElm(objParElm, "IMG", False, Nothing, "", False)
             With objImgElm
                 .setAttribute("src", "/images{$gNoP}/form-o.png")
-                .setAttribute("style", "vartical-align: bottom; width:16px; height: 16px;")
+                .setAttribute("style", "vertical-align: bottom; width:16px; height: 16px;")
                 .setAttribute("onmouseover", "udoc.driv.genFrm=true")
                 .setAttribute("onmouseout", "udoc.driv.genFrm=false")
                 .setAttribute("title", rpLang("CblvCrpXDSSegment", 5, 6, 1, True, "", False) & strLabel & "'.")
@@ -246,7 +246,7 @@ Partial Class CblvCrpXDSSegment
             objImgElm = rpU.InsertElm(objParElm, "IMG", False, Nothing, "", False)
             With objImgElm
                 .setAttribute("src", "/images{$gNoP}/newdoc.png")
-                .setAttribute("style", "vartical-align: bottom; width:16px; height: 16px;")
+                .setAttribute("style", "vertical-align: bottom; width:16px; height: 16px;")
             End With
         End If
 
