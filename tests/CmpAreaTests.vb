@@ -136,6 +136,30 @@ Public Class CmpAreaTests
     End Sub
 
     <Fact>
+    Public Sub FunctionInstructionNeedsTheRequiredArgumentsOfItsFunction()
+        OpenTestApp()
+        Dim objMaster As New CblvCmpMaster
+        Dim objFns As New MSXML2.DOMDocument60
+        Assert.True(objFns.load(Path.Combine(ShippedWorkFolder(), "functions.xml")))
+        objFns.setProperty("SelectionNamespaces", "xmlns:fns='http://www.alvaro.com/replicator/functions'")
+        RpTransfer.rpData.FnListElem = objFns.documentElement
+        Try
+            Dim objDom As New MSXML2.DOMDocument60
+            objDom.loadXML("<XDS><DocumentDef><name>order</name><cba><action name='calc'><function name='hasFunction'/><function name='hasFunction'><argument name='sFunction'/></function></action></cba></DocumentDef></XDS>")
+            Dim objInstr As New CblvCmpInstruction
+            ' hasFunction requires sFunction: without it the instruction is refused with error 133
+            objInstr.SetContent(objDom.selectSingleNode("//function[1]"), Nothing, "", "order")
+            Assert.False(objInstr.CheckInstr())
+            Assert.Equal(133, objInstr.RpError.Number)
+            objInstr = New CblvCmpInstruction
+            objInstr.SetContent(objDom.selectSingleNode("//function[2]"), Nothing, "", "order")
+            Assert.True(objInstr.CheckInstr(), objInstr.RpError.Description)
+        Finally
+            RpTransfer.rpData.FnListElem = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WizardCompletionStepCompletesTheAreasAndTheAnalysisCountsThem()
         Dim strWf As String = CopyOfWorkFolder(OpenTestApp() & "-wf")
         Directory.CreateDirectory(strWf & "/app/vers")
