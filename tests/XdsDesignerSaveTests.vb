@@ -247,4 +247,29 @@ Public Class XdsDesignerSaveTests
         Assert.Equal(strBefore, objDsg.DisplElm.selectSingleNode("Element_Templates").xml)
     End Sub
 
+    <Fact>
+    Public Sub XdsInAFolderWithAnApostropheOpensAndItsOutsideChangeIsCompared()
+        Dim objDsg As CblvDesignXDS = StartDesigner()
+        Dim strXds As String = mstrWf & "\o'neil\shop.xds"
+        Directory.CreateDirectory(mstrWf & "\o'neil")
+        File.Move(AppXds(), strXds)
+        Assert.True(objDsg.XdsLoadSingle(strXds), objDsg.RpError)
+        File.WriteAllText(strXds, File.ReadAllText(strXds))
+        Dim strText As String = Nothing
+        OnMessageBox(Sub(s) strText = s)
+        Assert.True(objDsg.XdsChangesCompare(strXds), objDsg.RpError)
+        Assert.NotNull(strText)
+    End Sub
+
+    <Fact>
+    Public Sub DraftIsStillSavedAfterABackupOfIt()
+        Dim objDsg As CblvDesignXDS = StartDesigner()
+        Assert.True(objDsg.XdsLoadSingle(AppXds()), objDsg.RpError)
+        Dim strDraft As String = New CDatDesignedXDS().DraftFileDestin
+        If File.Exists(strDraft) Then File.Delete(strDraft)
+        Assert.True(objDsg.XdsSaveDraftSet(True))
+        Assert.True(objDsg.XdsSaveDraftSet(False), objDsg.RpError)
+        Assert.True(File.Exists(strDraft), strDraft)
+    End Sub
+
 End Class
