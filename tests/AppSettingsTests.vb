@@ -194,9 +194,11 @@ Public Class AppSettingsTests
         "<xs:element name='shipment'><xs:complexType><xs:sequence>" &
         "<xs:element name='number' type='xs:token'/><xs:element name='weight' type='xs:decimal'/><xs:element name='sent' type='xs:dateTime'/>" &
         "<xs:element name='priority'><xs:simpleType><xs:restriction base='xs:string'><xs:enumeration value='low'/><xs:enumeration value='high'/></xs:restriction></xs:simpleType></xs:element>" &
-        "<xs:element name='item' type='sh:item' minOccurs='0' maxOccurs='unbounded'/>" &
+        "<xs:element name='item' type='sh:item' minOccurs='0' maxOccurs='unbounded'/><xs:element name='sender' type='sh:sender'/>" &
         "</xs:sequence><xs:attribute name='id' type='xs:int' use='required'/></xs:complexType></xs:element>" &
         "<xs:complexType name='item'><xs:sequence><xs:element name='code' type='xs:string'/><xs:element name='count' type='xs:unsignedShort'/></xs:sequence></xs:complexType>" &
+        "<xs:complexType name='party'><xs:sequence><xs:element name='name' type='xs:string'/><xs:element name='phone' type='xs:string' minOccurs='0'/></xs:sequence></xs:complexType>" &
+        "<xs:complexType name='sender'><xs:complexContent><xs:restriction base='sh:party'><xs:sequence><xs:element name='name' type='xs:string'/></xs:sequence></xs:restriction></xs:complexContent></xs:complexType>" &
         "</xs:schema>"
 
     Private Const FXS_DEPOT As String =
@@ -286,6 +288,9 @@ Public Class AppSettingsTests
             Assert.Equal("true", Att(.selectSingleNode("pd:element[@name='item']"), "multiple"))
         End With
         Assert.Equal("number", Att(objProt.SelectSingleNode("//pd:element[@by-type='true']/pd:element[@name='count']"), "content-value"))
+        ' a restricted complex type keeps the base's elements it names and drops the others
+        Assert.Equal("string", Att(objProt.SelectSingleNode("//pd:element[@by-type='true']/pd:element[@name='name']"), "content-value"))
+        Assert.Null(objProt.SelectSingleNode("//pd:element[@name='phone']"))
         Assert.True(objProt.Load("prot-sch-protocol", APP, "", 0, "depot"))
         Assert.Contains("by-fxs=""true""", objProt.DOM.xml)
         Assert.Contains("<element name=""stock"" label=""Stock"" multiple=""true""", objProt.DOM.xml)
