@@ -292,7 +292,10 @@ Exit1:
 
     End Function
 
-    Private Function XPathLiteral(ByVal strValue As String) As String
+    ' Builds an XPath string literal for the given value, quoting it so that any
+    ' apostrophes or double quotes inside it are kept as text.
+    Public Function XPathLiteral(ByVal objValue As Object) As String
+        Dim strValue As String = "" & objValue
         If InStr(strValue, "'") = 0 Then Return "'" & strValue & "'"
         If InStr(strValue, """") = 0 Then Return """" & strValue & """"
         Return "concat('" & strValue.Replace("'", "',""'"",'") & "')"

@@ -311,7 +311,7 @@ Partial Friend Class CReplicUtilities
                 Case "v" 'STATIC EXP VALUES
                     Dim strCurrentOperandUnitActualValue As String = Mid(strCurrentOperandUnit, 3)
                     Select Case Mid(strCurrentOperandUnit, 2, 1)
-                        Case "s" : strETranslated = strETranslated & IIf(InStr(strCurrentOperandUnitActualValue, "'") > 0, """" & strCurrentOperandUnitActualValue & """", "'" & strCurrentOperandUnitActualValue & "'")
+                        Case "s" : strETranslated = strETranslated & XPathLiteral(strCurrentOperandUnitActualValue)
                         Case "n" : strETranslated = strETranslated & strCurrentOperandUnitActualValue
                         Case "t" : strETranslated = strETranslated & ("true")
                         Case "f" : strETranslated = strETranslated & ("false")

@@ -27,16 +27,16 @@ Partial Friend Class CblvCmpDocumentDefs
         'check availability relevant historiacal segment:
         If blnInViewDoc Then
             objHistElem = objHistParentElem.selectSingleNode( _
-                       "./*[@name=" & XPathLiteral(objSegmElem.getAttribute("name")) & "]")
+                       "./*[@name=" & rpU.XPathLiteral(objSegmElem.getAttribute("name")) & "]")
         Else
             objHistElem = objHistParentElem.selectSingleNode( _
-                       "./*[@short=" & XPathLiteral(objSegmElem.getAttribute("short")) & "]")
+                       "./*[@short=" & rpU.XPathLiteral(objSegmElem.getAttribute("short")) & "]")
         End If
         If objHistElem Is Nothing Then
             'maybe, name was changed, but definition not:
             If Not blnInViewDoc Then
                 objHistElem = objHistParentElem.selectSingleNode( _
-                             "./*[@name=" & XPathLiteral(objSegmElem.getAttribute("name")) & "]")
+                             "./*[@name=" & rpU.XPathLiteral(objSegmElem.getAttribute("name")) & "]")
             End If
             ' When neither short nor name matches, the segment is new. A deep clone goes through
             ' PrepareForHistoryXDS because that method strips attributes and children in place,
@@ -392,16 +392,6 @@ ErrorExit:
         'leaf ok - one call more back
         PrepareForHistoryXDS = objSegmElem
 
-    End Function
-
-
-    ' Builds an XPath string literal for the given value, quoting it so that any
-    ' apostrophes or double quotes inside it are kept as text.
-    Private Function XPathLiteral(ByVal objValue As Object) As String
-        Dim strValue As String = "" & objValue
-        If InStr(strValue, "'") = 0 Then Return "'" & strValue & "'"
-        If InStr(strValue, """") = 0 Then Return """" & strValue & """"
-        Return "concat('" & Replace(strValue, "'", "', ""'"", '") & "')"
     End Function
 
 

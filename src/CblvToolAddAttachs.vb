@@ -189,7 +189,7 @@ Class CblvToolAddAttachs
                 ' IDs. A numeric ID is accepted only when exactly mlngIdLen digits were found.
                 If VB.Len(strId) = mlngIdLen Or mblnAlfanumId And VB.Right(strFileName, 3) <> "exe" Then
                     ' All files that yield the same ID are grouped under one id element.
-                    nodId = pobjAllDocs.SelectSingleNode("/ids/id[@value=" & IIf(InStr(strId, "'") > 0, """" & strId & """", "'" & strId & "'") & "]")
+                    nodId = pobjAllDocs.SelectSingleNode("/ids/id[@value=" & RpTransfer.rpU.XPathLiteral(strId) & "]")
                     If nodId Is Nothing Then
                         nodId = RpTransfer.rpU.InsertElm(pobjAllDocs.DocumentElement, "id", False, Nothing, "", False)
                         nodId.setAttribute("value", strId)

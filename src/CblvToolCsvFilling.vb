@@ -589,19 +589,19 @@ E_Handle:
 		Dim blnParts(3) As Boolean
 		GetXQryForLine = ""
 		If mstrA1Inp <> "" Then
-			strParts(0) = "@a1=" & XPathLiteral(GetKeyVal(mstrA1Inp, mblnA1Ini, mstrA1Ini))
+			strParts(0) = "@a1=" & RpTransfer.rpU.XPathLiteral(GetKeyVal(mstrA1Inp, mblnA1Ini, mstrA1Ini))
 			blnParts(0) = True
 		End If
 		If mstrA2Inp <> "" Then
-			strParts(1) = "@a2=" & XPathLiteral(GetKeyVal(mstrA2Inp, mblnA2Ini, mstrA2Ini))
+			strParts(1) = "@a2=" & RpTransfer.rpU.XPathLiteral(GetKeyVal(mstrA2Inp, mblnA2Ini, mstrA2Ini))
 			blnParts(1) = True
 		End If
 		If mstrB1Inp <> "" Then
-			strParts(2) = "@b1=" & XPathLiteral(GetKeyVal(mstrB1Inp, mblnB1Ini, mstrB1Ini))
+			strParts(2) = "@b1=" & RpTransfer.rpU.XPathLiteral(GetKeyVal(mstrB1Inp, mblnB1Ini, mstrB1Ini))
 			blnParts(2) = True
 		End If
 		If mstrB2Inp <> "" Then
-			strParts(3) = "@b2=" & XPathLiteral(GetKeyVal(mstrB2Inp, mblnB2Ini, mstrB2Ini))
+			strParts(3) = "@b2=" & RpTransfer.rpU.XPathLiteral(GetKeyVal(mstrB2Inp, mblnB2Ini, mstrB2Ini))
 			blnParts(3) = True
 		End If
 		If Not blnParts(0) And _
@@ -794,11 +794,6 @@ E_Handle:
         Dim strRaw As String = If(strVal, "")
         If strColQuot = "" And Not System.Text.RegularExpressions.Regex.IsMatch(strRaw, "^ *[-+]?([0-9]+(\.[0-9]*)?|\.[0-9]+)([eE][-+]?[0-9]+)? *\z") Then strColQuot = "'"
         Return strColQuot & Replace(strRaw, "'", "''") & strColQuot
-    End Function
-    Private Function XPathLiteral(ByVal strVal As String) As String
-        If InStr(1, strVal, "'") = 0 Then Return "'" & strVal & "'"
-        If InStr(1, strVal, """") = 0 Then Return """" & strVal & """"
-        Return "concat('" & Replace(strVal, "'", "',""'"",'") & "')"
     End Function
     Private Function GetKeyVal(ByRef strXdsId As String, ByVal blnInit As Boolean, ByVal strInit As String) As String
         GetKeyVal = GetPairVal(strXdsId)

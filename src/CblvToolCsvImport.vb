@@ -1644,25 +1644,25 @@ err1:
         ' A1 counts only when this document carries a p- value. The other ids count when the file
         ' collected any value or a fixed one is set.
         If mstrA1Inp <> "" And Not IsDBNull(objDocElm.getAttribute("p-" & mstrA1Inp)) Then
-            strCnd(0) = "@a1=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA1Inp))
+            strCnd(0) = "@a1=" & RpTransfer.rpU.XPathLiteral(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA1Inp))
             blnIfUpd(0) = True
         End If
 
         If mstrA2Inp <> "" And (UBound(mstrA2) >= 0 Or mblnA2Ini) Then
-            strCnd(1) = "@a2=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA2Inp))
+            strCnd(1) = "@a2=" & RpTransfer.rpU.XPathLiteral(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrA2Inp))
             blnIfUpd(1) = True
 
         End If
 
         If mstrB1Inp <> "" And (UBound(mstrB1) >= 0 Or mblnB1Ini) Then
-            strCnd(2) = "@b1=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB1Inp))
+            strCnd(2) = "@b1=" & RpTransfer.rpU.XPathLiteral(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB1Inp))
             blnIfUpd(2) = True
 
         End If
 
 
         If mstrB2Inp <> "" And (UBound(mstrB2) >= 0 Or mblnB2Ini) Then
-            strCnd(3) = "@b2=" & XPathLit(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB2Inp))
+            strCnd(3) = "@b2=" & RpTransfer.rpU.XPathLiteral(RpTransfer.rpU.GetAttribute(objDocElm, "p-" & mstrB2Inp))
             blnIfUpd(3) = True
 
         End If
@@ -1944,14 +1944,6 @@ err1:
             strOut(intIdx) = SqlVal(strVals(intIdx), strQuote)
         Next
         Return Join(strOut, ",")
-
-    End Function
-
-    Private Function XPathLit(ByVal strVal As String) As String
-
-        If InStr(strVal, "'") = 0 Then Return "'" & strVal & "'"
-        If InStr(strVal, """") = 0 Then Return """" & strVal & """"
-        Return "concat('" & Replace(strVal, "'", "',""'"",'") & "')"
 
     End Function
 
