@@ -399,7 +399,7 @@ Friend Class CBlvData
 
                 If JustInstalled Or Not blnUseWorkFolder Then
                     frmMain.Visible = True
-                    If MsgBox("The folder »" & WorkFolder & "« is not valid or available work folder. Do you want to install it to run replicator? If no, please select another.", vbYesNo, Caption) <> MsgBoxResult.Yes Then
+                    If MsgBox("The folder »" & WorkFolder & "« is not valid or available work folder. Do you want to install it to run replicator? If no, please select another.", vbYesNo, Caption) <> MsgBoxResult.Yes Or rpSettings.FusReplicatorDevelop Then
                         FolderSelect.SelectedFolder = WorkFolder
                         If Not FolderSelect.ShowSpec(True) Then
                             End
@@ -439,7 +439,7 @@ Friend Class CBlvData
             ' Updates only when the service offers a newer application area than the folder
             ' records and nothing was installed in this run.
             If Not JustInstalled And rpUpdater.GetAvailableAreaVersionNo(CAPTN_STR_SMALL, False, "all") > rpSettings.FusReplicatorVersion Then
-                mblnIsIniXMLPossible = DoReplicInstallOrUpdate(True)
+                Call DoReplicInstallOrUpdate(True)
             Else
                 rpSettings.FusAnyUpdateError = False
             End If
