@@ -20,9 +20,9 @@ Friend Class CblvCmpDocumentDefs
 
 
     Public Function GetTempElm(ByRef strTempName As String) As MSXML2.IXMLDOMElement
-        ' Option Compare Text makes this test case-insensitive, so a name differing only in case
-        ' from the cached one returns the cached element.
-        If strTempName = mstrLastBsOnNm Then
+        ' Binary comparison keeps this test case-sensitive, matching the XML lookup,
+        ' so only the exact cached name returns the cached element.
+        If StrComp(strTempName, mstrLastBsOnNm, CompareMethod.Binary) = 0 Then
             GetTempElm = mobjLastBsOnElm
         Else
             GetTempElm = mobjDatMergeXDS.SelectSingleNode(rXdU.XdsFinalDocRef & "[name='" & strTempName & "']")
@@ -43,6 +43,7 @@ Friend Class CblvCmpDocumentDefs
 
         If objDocument Is Nothing Then
             'we got it from default so it's certainly defined
+            HasDefined = True
         Else
             HasDefined = (objDocument.selectSingleNode("./" & strParameterName) IsNot Nothing)
         End If
