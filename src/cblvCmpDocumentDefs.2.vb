@@ -92,7 +92,7 @@ Partial Class CblvCmpDocumentDefs
                 ' This searches all final documents, without the update condition, so names must
                 ' be unique across the whole design. More than one hit is required because the
                 ' document matches itself.
-                If mobjDatMergeXDS.DOM.selectNodes(rXdU.XdsFinalDocRef & "[name='" & strName & "' or short='" & strShort & "']").length > 1 Then
+                If mobjDatMergeXDS.DOM.selectNodes(rXdU.XdsFinalDocRef & "[name=" & rpU.XPathLiteral(strName) & " or short=" & rpU.XPathLiteral(strShort) & "]").length > 1 Then
                     With mobjError
                         .ClassName = "CblvCmpDocumentDefs"
                         .Description = rpLang("CblvCmpDocumentDefs", 1, 2, 1) & _
