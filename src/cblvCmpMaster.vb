@@ -194,6 +194,7 @@ Friend Class CblvCmpMaster
         End If
 
         CompleteGroups()
+        If mobjError.Number <> 0 Then Exit Sub
 
         frmMain.WizardAddDoneItem(rpLang("CblvCmpMaster", 1, 9, 1, False, "", False))
         SolveLexiconSources()
@@ -358,9 +359,10 @@ Friend Class CblvCmpMaster
         ' EndOfCompletation runs before MakeDadInputXDS, which strips the merged definitions down
         ' and drops mobjMergeXDS.
         EndOfCompletation()
+        If mobjError.Number <> 0 Then Exit Sub
 
         If Not MakeDadInputXDS() Then
-            mobjError.AdoptContent(mobjDocuments.RpError)
+            If mobjError.Number = 0 Then mobjError.AdoptContent(mobjDocuments.RpError)
             Exit Sub
         End If
 
@@ -1632,7 +1634,7 @@ L0:
         ' Returns the section names that start with the given name and "_", joined by ";". For
         ' example, "|7100|7100_a|7100_b|" and "7100" give "7100_a;7100_b".
         intPos = InStr(intPos, mstrSections, "|" & strSectName & "_")
-        Do While intPos > 1
+        Do While intPos > 0
             strDerived = strDerived & strSeparator & rpU.SubstrBefore(Mid(mstrSections, intPos + 1), "|")
             intPos = InStr(intPos + 1, mstrSections, "|" & strSectName & "_")
             strSeparator = ";"
@@ -1936,7 +1938,7 @@ ErrExit:
         ' The helper parameters and attributes are cleared above, so the saved "complete" file
         ' holds none of them.
         If Not SaveCompletedXDS() Then
-            mobjError.AdoptContent(mobjDocuments.RpError)
+            If mobjError.Number = 0 Then mobjError.AdoptContent(mobjDocuments.RpError)
             mobjError.Description = rpLang("CblvCmpMaster", 5, 1, 1, False, "", False) _
                 & mobjError.Description
             Exit Sub
