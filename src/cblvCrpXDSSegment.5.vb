@@ -101,6 +101,7 @@ Partial Friend Class CblvCrpXDSSegment
 	Sub SetDocDadAdminFilter(ByRef objRole As CblvCrpSingleRole, ByRef objDAD As CdatDAD, ByRef objVerDadDom As MSXML2.DOMDocument60)
         Dim strFilExpr As String = ""
         Dim strFilQuer As String = ""
+        Dim strStoredQuer As String = ""
 
         Dim objAdmFilters As MSXML2.IXMLDOMNodeList
         Dim objAdmFilt As MSXML2.IXMLDOMElement
@@ -142,12 +143,14 @@ Partial Friend Class CblvCrpXDSSegment
                         "admin-filter", strFilExpr)
         'generate the filter values
         objSelectStrNd = New CblvCrpSelectNode
+        strStoredQuer = strFilQuer
         ' Without all-arrays, only basic arrays at distance 0 get a filter.
         objArrBasCols = objDAD.SelectNodes(RpTransfer.rDdU.DadDocRef & "[@name='" & Name _
                                 & "']/array[@basic = 'True'" & IIf(blnAllArrs, "", " and @distance = 0") & "]")
         For Each objArrBasCol In objArrBasCols
             'get array repr. string
             If objArrBasCol.getAttribute("distance") = "0" Then
+                strFilQuer = strStoredQuer
                 'get  col.-xpath
                 strElemExpr = "/dp/" & (objArrBasCol.getAttribute("id") + "/p") _
                           & RpTransfer.rpU.GetAttribute(CType(objArrBasCol.selectSingleNode("field[@xds-id=0]"),  _
@@ -173,9 +176,8 @@ Partial Friend Class CblvCrpXDSSegment
                 End While
                 strElemExpr = "/dp/" & (objFldOrVNewCol.getAttribute("id") + strElemExpr + "/p") _
                           & strFirstFieldXPath
-                ' Nested arrays always build their own query. Distance-0 arrays keep strFilQuer as
-                ' it stands: the stored filter-query, or a query built for an earlier array in
-                ' this loop.
+                ' Nested arrays always build their own query. Distance-0 arrays start from the
+                ' stored filter-query, and build their own query when it is empty.
                 strFilQuer = ""
             End If
             If strFilQuer = "" Then
