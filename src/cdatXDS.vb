@@ -69,8 +69,8 @@ Class CdatXDS
         End If
     End Function
     Public Sub SetAsNew(Optional ByRef strType As String = "")
-        ' Asynchronous loading
-        mobjDOM.async = True
+        ' Synchronous loading
+        mobjDOM.async = False
 
         'Set initial node to "XDS"
         mobjDOM.loadXML("<?xml version='1.0' encoding='utf-8'?><XDS><Group_Definitions/>" &
@@ -115,9 +115,10 @@ Class CdatXDS
             Me.FileName)
         Catch ex As Exception
             mobjError.AdoptContent(bdGenerateError001(rpLang("CdatXDS", 1, 6, 1) & ex.ToString))
+            Exit Function
         End Try
-        ' True is returned whenever the document was loaded, even if the save threw. The failure
-        ' is then only in RpError.
+        ' True is returned only when the document was loaded and the save did not throw. A failure
+        ' is recorded in RpError.
         SaveOrigSeparFile = True
     End Function
     Public Function SetContent(ByRef objDom As MSXML2.DOMDocument60, _
@@ -136,7 +137,7 @@ Class CdatXDS
     Public Sub SetAsNewWith(ByRef objOtherDocElem As MSXML2.IXMLDOMElement)
         mobjDOM = New MSXML2.DOMDocument60
         'Add processing instruction
-        mobjDOM.createProcessingInstruction("xml", "version='1.0' encoding='utf-8'")
+        mobjDOM.appendChild(mobjDOM.createProcessingInstruction("xml", "version='1.0' encoding='utf-8'"))
 
         ' A deep clone, so the source document is left untouched.
         mobjDOM.appendChild(objOtherDocElem.cloneNode(True))
