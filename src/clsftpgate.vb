@@ -224,10 +224,13 @@ Friend Class CdatFtpGate
                         ElseIf astrSteps(lngStep) = ".." Then
                             If Not mobjFTP.ChangeWorkingDirectoryUp Then Err.Raise(0, , rpLang("CdatFtpGate", 1, 2, 1, False, "", False))
                             If Not mobjActFldMapElm Is Nothing Then
-                                mobjActFldMapElm = mobjActFldMapElm.parentNode
                                 ' Going above the root element reaches the document node, so the
                                 ' map position snaps back to the root element.
-                                If Not mobjActFldMapElm.nodeType = MSXML2.DOMNodeType.NODE_ELEMENT Then mobjActFldMapElm = mobjFoldersDom.documentElement
+                                If mobjActFldMapElm.parentNode.nodeType = MSXML2.DOMNodeType.NODE_ELEMENT Then
+                                    mobjActFldMapElm = mobjActFldMapElm.parentNode
+                                Else
+                                    mobjActFldMapElm = mobjFoldersDom.documentElement
+                                End If
                             End If
                         Else
                             ' In this mode no folder is ever created. A step missing from both
@@ -253,7 +256,11 @@ Friend Class CdatFtpGate
                                         ' A name found only in the listing is entered only when it
                                         ' is not the last step. This way a final step that names a
                                         ' file leaves the working directory at its parent.
-                                        If UBound(astrSteps) > lngStep Then blnAlreadyChanged = True
+                                        If UBound(astrSteps) > lngStep Then
+                                            objFoundElm = rpU.InsertElm(mobjActFldMapElm, "folder", False, Nothing, "", False)
+                                            objFoundElm.setAttribute("name", astrSteps(lngStep))
+                                            blnAlreadyChanged = True
+                                        End If
                                     Else
                                         objFoundElm = rpU.InsertElm(mobjActFldMapElm, "folder", False, Nothing, "", False)
                                         objFoundElm.setAttribute("name", astrSteps(lngStep))
@@ -285,6 +292,7 @@ Friend Class CdatFtpGate
                                     ' or already existed on the server.
                                     objFoundElm = rpU.InsertElm(mobjActFldMapElm, "folder", False, Nothing, "", False)
                                     objFoundElm.setAttribute("name", astrSteps(lngStep))
+                                    If Not blnAlreadyChanged Then mobjActFldMapElm = objFoundElm
                                 Else
                                     blnAlreadyChanged = True
                                 End If
