@@ -9,7 +9,10 @@ Public Class dlgDevBranches
   Private Sub dlgDevBranches_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
     ' The Add and Remove buttons have DialogResult.Cancel; this flag keeps the dialog open after
     ' them.
-    If mblnSkipClosing Then e.Cancel = True
+    If mblnSkipClosing Then
+      e.Cancel = True
+      mblnSkipClosing = False
+    End If
   End Sub
   Private Sub dlgDevBranches_Load(sender As Object, e As EventArgs) Handles Me.Load
     lblInfo.Text = rpLang("dlgDevBranches", 51, 1, 1, False, "", False)
@@ -33,7 +36,7 @@ Public Class dlgDevBranches
       ' Starts at 1 because entry 0 is always DEFAULT_STRING.
       For x = 1 To lstNames.Items.Count - 1
         If rpU.StartsWith(lstNames.Items(x), strNo) Then
-          cmbUsedInInstance.Enabled = False
+          cmbUsedInInstance.Enabled = True
           lstNames.SelectedIndex = x
           mblnDrivs = blnDrivs
           Exit Sub
@@ -74,11 +77,12 @@ Public Class dlgDevBranches
     Dim strFullCode As String
     If SelectedNo = 0 Then
       If MsgBox(rpLang("dlgDevBranches", 1, 5, 1, False, "", False),
-       MsgBoxStyle.YesNo, rpData.Caption) <> MsgBoxResult.Yes Then Exit Sub
+       MsgBoxStyle.YesNo, rpData.Caption) <> MsgBoxResult.Yes Then mblnSkipClosing = True : Exit Sub
       strFullCode = ""
     Else
       strFullCode = SelectedCode
     End If
+    mblnSkipClosing = True
 
     Dim strNew As String = GetBrCode()
     If strNew = "" Then Exit Sub
@@ -218,6 +222,7 @@ Public Class dlgDevBranches
       txtValue.Enabled = True
       txtValue.Focus()
     End If
+    mblnSkipClosing = True
   End Sub
 
   Private Sub txtValue_LostFocus(sender As Object, e As EventArgs) Handles txtValue.LostFocus
