@@ -147,8 +147,8 @@ Public Class dlgDocTypes
         If lstItems.Items.Count = 0 Then
             txtSearchName.Focus()
         Else
-            ' The first item is preselected so that OK has a selection without any click.
-            lstItems.SelectedIndex = 0
+            ' When nothing is selected, the first item is preselected so that OK has a selection without any click.
+            If lstItems.SelectedIndex < 0 Then lstItems.SelectedIndex = 0
             lstItems.Focus()
         End If
     End Sub
