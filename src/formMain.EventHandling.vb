@@ -192,7 +192,7 @@ Partial Friend Class frmMain
             End If
 
             If Not OUTxml.SaveAs(strSubFolderFromXML & "\" & strIDFromXML) Then
-                MsgBox(rpLang("frmMain", 5, 5, 1, False, "", False) & logStrDir & "\" & arrVLFiles(f) & rpLang("frmMain", 5, 5, 1, False, "", False) & strSubFolderFromXML & "\" & strIDFromXML, MsgBoxStyle.OkOnly, rpData.Caption)
+                MsgBox(rpLang("frmMain", 5, 5, 1, False, "", False) & logStrDir & "\" & arrVLFiles(f) & rpLang("frmMain", 5, 5, 2, False, "", False) & strSubFolderFromXML & "\" & strIDFromXML, MsgBoxStyle.OkOnly, rpData.Caption)
                 Exit Sub
             End If
 
