@@ -132,6 +132,7 @@ Friend Class frmActResCheckSett
 		If intSlctdPsn >= ResultCheckNodes.length Then intSlctdPsn = ResultCheckNodes.length - 1
 		
 		' RefreshQueryList clamps the old selection to the shortened list.
+		RefreshQueryList()
 		RefreshView()
 	End Sub
 	
