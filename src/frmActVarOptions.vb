@@ -140,6 +140,8 @@ Friend Class frmActVarOptions
 		
 		If Not mblnDrivs Then Exit Sub
 		
+		' Only a toggle by the user keeps the items shown; while hidden, the caller has just assigned Options.
+		If Me.Visible Then mstrOptions = Options
 		RefreshView()
 		
 	End Sub
@@ -242,8 +244,7 @@ Friend Class frmActVarOptions
         lstOptions.Items.Clear()
 		lstValues.Items.Clear()
 		
-		' The lists are rebuilt from the string last assigned to Options, not from the items shown
-		' now.
+		' The lists are rebuilt from mstrOptions, not from the items shown now.
 		If mstrOptions <> "" Then
 			pom = Split(mstrOptions, "|")
 			For i = 0 To UBound(pom)
