@@ -64,6 +64,7 @@ Friend Class frmActionTest
                 If mobjFileDOM.load(SelActDestin) = False Then
                     MsgBox(rpLang("frmActionTest", 1, 2, 1, False, "", False) & vbNewLine & mobjFileDOM.parseError.reason & rpLang("frmActionTest", 1, 2, 2, False, "", False) & mobjFileDOM.parseError.line & rpLang("frmActionTest", 1, 2, 3, False, "", False) & mobjFileDOM.parseError.linepos & ")" & vbNewLine & mobjFileDOM.parseError.srcText, MsgBoxStyle.OkOnly, rpData.Caption)
                     mblnFileExists = False
+                    mobjFileElm = Nothing
                 Else
                     mblnFileExists = True
                     mblnSettChanged = False
@@ -554,7 +555,7 @@ err_Renamed:
                     rpU.AppendPart(objApplDoc.documentElement, objInpDoc, False)
                 Case "file"
                     'nastav objApplDoc, existuje i na serveru vyzadovany soubor? Priloha, atp
-                    If objInpElm.getAttribute("in-file-name") = "" Then
+                    If rpU.GetAttribute(objInpElm, "in-file-name") = "" Then
                         MsgBox(rpLang("frmActionTest", 3, 7, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
                         Exit Function
                     End If
