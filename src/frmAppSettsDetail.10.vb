@@ -266,7 +266,7 @@ Partial Friend Class frmAppSettsDetail
         mstrIntrCfgNmRefs = strTmpNameRefs
         mstrIntrCfgXPRefs = strTmpXPathRefs
         If lngCurrInd >= 0 Then : lstIntrCfgList.SelectedIndex = CInt(lngCurrInd)
-        Else : lstIntrCfgList.SelectedIndex = 0 : lstIntrCfgList.Focus()
+        ElseIf lstIntrCfgList.Items.Count > 0 Then : lstIntrCfgList.SelectedIndex = 0 : lstIntrCfgList.Focus()
         End If
         RefreshIntrCfgEditFields()
         mblnDrivsOff = blnOldDrivesOff
@@ -312,7 +312,7 @@ Partial Friend Class frmAppSettsDetail
             strTmpRef = strParentXRef & IIf(strParentXRef = "", "", "/") & objChilds.item(lngCnt).nodeName
             ' strTmpXPath : Compound Name (or descriptor) for the given node
             strTmpXPath = strParentRef & IIf(strParentRef = "", "", ".") & Replace(objChilds.item(lngCnt).nodeName, "-", "")
-            If objChilds.item(lngCnt).selectNodes("*") Is Nothing And objChilds.item(lngCnt).selectNodes("@*") Is Nothing Then
+            If objChilds.item(lngCnt).selectNodes("*").length = 0 And objChilds.item(lngCnt).selectNodes("@*").length = 0 Then
                 ' OK, it is ground level, adding the corres
                 rpU.AddStringToArray(strXPathRefs, strTmpRef)
                 rpU.AddStringToArray(strNameRefs, strTmpXPath)
