@@ -182,7 +182,7 @@ Partial Friend Class frmAppSettsDetail
         If strProtoFilePath = "" Then Exit Sub
         Try
             If Not objProto.load(strProtoFilePath) _
-            Then Err.Raise(0, , objProto.parseError.reason)
+            Then Throw New Exception(objProto.parseError.reason)
             ' Without this namespace mapping, the "pd:" prefix in the XPath below cannot be
             ' resolved.
             objProto.setProperty("SelectionNamespaces", "xmlns:pd='" & rpData.NsActProtD & "'")
