@@ -9,6 +9,8 @@ Partial Friend Class frmAppSettsDetail
         ' While this flag is set, text changes are not written into the settings.
         If mblnStopWriteChange Then Exit Sub
         ' CShort raises an OverflowException for values outside -32768 to 32767.
+        If rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text) < Short.MinValue _
+        Or rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text) > Short.MaxValue Then Exit Sub
         rpSettings.AppSettings.SyntaxNamesMinLength = CShort(rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text))
         'nothing more needed, because no calculation needed
     End Sub
@@ -180,7 +182,7 @@ Partial Friend Class frmAppSettsDetail
         End If
 
         'check the settings and ask to save changes if needed
-        If Not IsTheClosePossible(Not mblnSkipCloseAlert, False) Then
+        If Not IsTheClosePossible(Not mblnSkipCloseAlert, mblnSkipCloseAlert) Then
             'stop the form from being closed
             e.Cancel = True
         End If
