@@ -177,7 +177,7 @@ Partial Friend Class frmAppSettsDetail
         lblFldAppServices.Text = rpLang("frmAppSettsDetail", 51, 79, 1, False, "", False)
         ToolTip1.SetToolTip(cmdFldAppServicesAddWsdl, rpLang("frmAppSettsDetail", 51, 79, 2, False, "", False))
         lblFldAppSchemas.Text = rpLang("frmAppSettsDetail", 51, 80, 1, False, "", False)
-        ToolTip1.SetToolTip(cmdFldAppSchemasAdd, rpLang("frmAppSettsDetail", 51, 79, 2, False, "", False))
+        ToolTip1.SetToolTip(cmdFldAppSchemasAdd, rpLang("frmAppSettsDetail", 51, 80, 2, False, "", False))
         lblFldAppProtcs.Text = rpLang("frmAppSettsDetail", 51, 78, 1, False, "", False)
         ToolTip1.SetToolTip(cmdFldAppProtcsAdd, rpLang("frmAppSettsDetail", 51, 78, 2, False, "", False))
         lblFldAppTypes.Text = rpLang("frmAppSettsDetail", 51, 230, 1, False, "", False)
