@@ -148,6 +148,7 @@ Partial Friend Class frmAppSettsDetail
     Private Sub cmdFldAppTypesAdd_Click(sender As Object, e As EventArgs) Handles cmdFldAppTypesAdd.Click
         Dim strRelativeElemName As String
         strRelativeElemName = SelectElementTypeFromFile()
+        If strRelativeElemName = "" OrElse rpU.SubstrAfter(strRelativeElemName, ":") = "" Then Exit Sub
 
         ' The text after ":" is the element type name. The prefix only chooses the mask flag.
         rpSettings.AppSettings.SetAppType(ApplicationName, rpU.SubstrAfter(strRelativeElemName, ":"), ApplicSchemaFile, False, rpU.StartsWith(strRelativeElemName, "fxs:"))
@@ -165,7 +166,7 @@ Partial Friend Class frmAppSettsDetail
         ' SelectElementTypeFromFile returns "fxs:<name>" or "xsd:<name>". It returns "" after it
         ' has already shown its own message. The prefix decides which parser builds the protocol.
         blnIsXsvMask = rpU.StartsWith(strRelativeElemName, "fxs:")
-        If strRelativeElemName = "" Then Exit Sub
+        If rpU.SubstrAfter(strRelativeElemName, ":") = "" Then Exit Sub
 
         If blnIsXsvMask Then
             xps = New CblvFxsParser
