@@ -829,7 +829,10 @@ Partial Friend Class frmAppSettsDetail
 		
 		If mblnStopWriteChange Then Exit Sub
 		
-		' Naming limits go through the 64-bit helper, so text beyond Integer range still converts.
+		' Naming limits go through the 64-bit helper. Values outside Short range are not stored,
+		' since the Short setting would raise OverflowException for them.
+		If rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text) < Short.MinValue _
+		Or rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text) > Short.MaxValue Then Exit Sub
 		rpSettings.AppSettings.SyntaxNamesMaxLength = rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text)
 		
 	End Sub
@@ -838,6 +841,8 @@ Partial Friend Class frmAppSettsDetail
 		
 		If mblnStopWriteChange Then Exit Sub
 		
+		If rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text) < Short.MinValue _
+		Or rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text) > Short.MaxValue Then Exit Sub
 		rpSettings.AppSettings.SyntaxNamesXsdRecsLevel = rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text)
 		
 	End Sub
@@ -846,9 +851,12 @@ Partial Friend Class frmAppSettsDetail
 		
 		If mblnStopWriteChange Then Exit Sub
 		
-		' CInt narrows the 64-bit result to Integer. The entered value must fit in Integer range,
-		' because CInt raises OverflowException for anything outside it.
-		rpSettings.AppSettings.SyntaxOtherStartXdsId = CInt(rpU.ConvStrToLngLng(txtCmpOthStartXdsId.Text))
+		' CInt narrows the 64-bit result to Integer. Values outside Integer range are not stored,
+		' since CInt would raise OverflowException for them.
+		Dim lngStartXdsId = rpU.ConvStrToLngLng(txtCmpOthStartXdsId.Text)
+		If lngStartXdsId >= Integer.MinValue AndAlso lngStartXdsId <= Integer.MaxValue Then
+			rpSettings.AppSettings.SyntaxOtherStartXdsId = CInt(lngStartXdsId)
+		End If
 		
 	End Sub
 	
