@@ -44,6 +44,15 @@ Friend Class frmChooseDefs
       MsgBox(rpLang("frmChoseDefs", 1, 3), MsgBoxStyle.OkOnly, rpData.Caption)
       Exit Function
     End If
+    mblnDrivs = False
+    If mobjChks IsNot Nothing Then
+      For Each objOldChk As CheckBox In mobjChks
+        If objOldChk IsNot Nothing Then
+          lstChkOptions.Controls.Remove(objOldChk)
+          objOldChk.Dispose()
+        End If
+      Next
+    End If
     ReDim mobjChks(mobjNodes.length - 1)
     For Each mobjXEl In mobjNodes
       lngTmp = lngTmp + 1
@@ -196,6 +205,7 @@ Friend Class frmChooseDefs
     If blnDenied Then
       mblnDrivs = False
       Me.mobjChks(e.Index).Checked = IIf(rpU.GetAttribute(mobjXEl, "used") = "true", 1, 0)
+      e.NewValue = IIf(rpU.GetAttribute(mobjXEl, "used") = "true", CheckState.Checked, CheckState.Unchecked)
       mblnDrivs = True
       Exit Sub
     End If
@@ -212,6 +222,7 @@ Friend Class frmChooseDefs
         Exit Sub
       End If
       mblnOkStatus = False
+      RefreshViewSubLists()
     End If
   End Sub
 
