@@ -209,7 +209,7 @@ Friend Class frmCmpAnalyse
         ' i je start reference
 
         ' Nacist konec
-        For k = txtResult.SelectionStart - 1 To Len(txtResult.Text) - 1
+        For k = Math.Max(i, txtResult.SelectionStart - 1) To Len(txtResult.Text) - 1
             Select Case Mid(txtResult.Text, k, 1)
                 Case """", " " ' A zaroven i mezera
                     Exit For
