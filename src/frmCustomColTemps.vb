@@ -77,12 +77,12 @@ Friend Class frmCustomColTemps
 
 	Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click
 		Dim strName As String
-		Dim xelTem As MSXML2.IXMLDOMElement = rpSettings.AppSettings.StylesAdd(strName, "")
+		Dim xelTem As MSXML2.IXMLDOMElement
 		xelTem = Nothing
 		' Passing Nothing makes EditTempXml append the new template after the existing ones.
 		If EditTempXml(xelTem) = False Then Exit Sub
 		mblnChange = True
-		xelTem = mobjTemps.DOM.lastChild
+		xelTem = mobjTemps.DocumentElement.lastChild
 		strName = rpU.GetAttribute(xelTem, "name")
 		ReadTemsList()
 		SelectItemByName(strName)
