@@ -617,6 +617,7 @@ Friend Class frmLoader
             mfrmViewBox = Nothing
             mfrmViewComplXDS = Nothing
             mfrmWizard = Nothing
+            mfrmXdsDsgSetts = Nothing
       End Sub
 
       ''' <summary>
