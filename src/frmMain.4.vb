@@ -264,6 +264,7 @@ Partial Friend Class frmMain
                     .Title = strDialogTitle
                     .InitialDirectory = strInitFolder
                     .FileName = strFileName
+                    .Filter = strFilter
 
                     If .ShowDialog = System.Windows.Forms.DialogResult.Cancel Then Exit Function
 
