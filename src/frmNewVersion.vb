@@ -81,6 +81,7 @@ Friend Class frmNewVersion
                 txtMajor.Text = "01"
                 txtMinor.Text = "00"
                 txtRevision.Text = "00"
+                Exit Sub
             End If
 
             Dim curMajor As Short
