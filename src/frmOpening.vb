@@ -32,7 +32,7 @@ Friend Class frmOpening
                 ' leave the label blank.
                 Refresh()
                 System.Windows.Forms.Application.DoEvents()
-                If Not rpFrmLdr.ViewComplXDS.EnsureXDS(rpData.SubfldOfSelectVers) Then Exit Sub
+                If Not rpFrmLdr.ViewComplXDS.EnsureXDS(rpData.SubfldOfSelectVers) Then Hide() : Exit Sub
                 rpFrmLdr.ViewComplXDS.ShowDialog()
 
             Case "not-complete-xds"
