@@ -176,7 +176,7 @@ Friend Class frmRefMaker
 
         If Not blnNameSet Then
             MsgBox(RpTransfer.rpLang("frmRefMaker", 1, 1, 1, False, "", False), , RpTransfer.rpData.Caption)
-            mblnLoaded = False
+            mblnLoaded = True
             Exit Function
         End If
 
@@ -843,6 +843,7 @@ Friend Class frmRefMaker
 		Dim objSelOptElm As MSXML2.IXMLDOMElement
 		
         Dim delim As String = ""
+        mintLastDocIndex = cmbNameList.SelectedIndex
         If mstrListType = "areatemps" Then
             mobjSegmentElm = mobjAnalyse.GetArTmpDefElm(cmbNameList.Items(cmbNameList.SelectedIndex))
         Else
