@@ -150,6 +150,8 @@ Friend Class frmRequestResponse
 		If Not CheckSaving Then
 			Exit Sub
 		End If
+		mblnReqChanged = False
+		mblnFileChanged = False
 		Me.Close()
 	End Sub
 	
@@ -254,7 +256,7 @@ Friend Class frmRequestResponse
 		
 		'saves into request response dom
 		mobjRespDOM = New MSXML2.DOMDocument60
-		mobjRespDOM.createProcessingInstruction("xml", "version=""1.0"" encoding=""utf-8""")
+		mobjRespDOM.appendChild(mobjRespDOM.createProcessingInstruction("xml", "version=""1.0"" encoding=""utf-8"""))
 		mobjRespDOM.appendChild(objXmlElRes)
 		
 	End Sub
@@ -283,6 +285,7 @@ Friend Class frmRequestResponse
 	
 	Private Sub cmdTlOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTlOpen.Click
 		Dim strFileSource As String
+		Dim objNewReqDOM As New MSXML2.DOMDocument60
 		If Not CheckSaving Then
 			Exit Sub
 		End If
@@ -291,9 +294,10 @@ Friend Class frmRequestResponse
 			Exit Sub
 		End If
 		
-		If Not mobjReqDOM.load(strFileSource) Then
-			MsgBox(rpLang(C_THIS_FORM, 2, 1, 1, False, "", False) & mobjReqDOM.parseError.reason & vbCrLf & mobjReqDOM.parseError.srcText, MsgBoxStyle.OKOnly, rpData.Caption)
+		If Not objNewReqDOM.load(strFileSource) Then
+			MsgBox(rpLang(C_THIS_FORM, 2, 1, 1, False, "", False) & objNewReqDOM.parseError.reason & vbCrLf & objNewReqDOM.parseError.srcText, MsgBoxStyle.OKOnly, rpData.Caption)
 		Else
+			mobjReqDOM = objNewReqDOM
 			mstrFileDestin = strFileSource
 			RefreshView(True)
 			mblnFileChanged = False
