@@ -148,10 +148,9 @@ Friend Class frmSiteFile
             ' nic nedělat
         Else
             Try
-                ' Example: refs "/a.css" and "/b.js" give file[@ref='/a.css' or @ref='/b.js']. A
-                ' ref containing an apostrophe makes the query invalid. The exception is swallowed
-                ' and the empty list is returned.
-                strQuery = "file[@ref='" + Join(arrstrSelected, "' or @ref='") + "']"
+                ' Example: refs "/a.css" and "/b.js" give file[@ref='/a.css' or @ref='/b.js']. Each
+                ' ref is written as an XPath literal, so an apostrophe keeps the query valid.
+                strQuery = "file[@ref=" + Join(Array.ConvertAll(Of String, String)(arrstrSelected, AddressOf rpU.XPathLiteral), " or @ref=") + "]"
                 xnListSelected = SiteFilesElem.selectNodes(strQuery)
             Catch ex As Exception
                 ' in this case do nothing
@@ -378,11 +377,8 @@ Friend Class frmSiteFile
     Private Sub cmdDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDownload.Click
         Dim intI As Long
         Dim strArrRefs() As String
-        Dim strRet As String
-        Dim doc As MSXML2.DOMDocument60
+        Dim bytFile() As Byte
         strArrRefs = GetListOfSelectedRefs()
-        doc = New MSXML2.DOMDocument60
-        strRet = ""
 
         chlFIleList.Select()
 
@@ -395,21 +391,17 @@ Friend Class frmSiteFile
                 Exit Sub
             End If
 
-            ' A synchronous load, so the return value of load tells whether the file arrived.
-            doc.async = False
             For intI = 0 To UBound(strArrRefs)
-                ' Each file is fetched through an MSXML DOM document, so only content that parses
-                ' as XML can be downloaded; anything else fails load. The first failure ends the
-                ' loop.
+                ' Each file is copied byte for byte, whatever its content. A file that does not
+                ' arrive leaves the local copy as it was. The first failure ends the loop.
                 Try
-                    ' nahrát soubor dle seznamu
-                    If Not doc.load(rpSettings.AppSettings.BasicServerFoldersSrvName & strArrRefs(intI)) Then Err.Raise(0)
                     ' vytvořit strukturu složek pro nahrání souboru
                     rpU.MakeFolderWay(SiteFilesFolder & strArrRefs(intI).Replace("/", "\"), False, True)
-                    ' uložit soubor
-                    strRet = rpU.SaveDOM(doc, SiteFilesFolder & strArrRefs(intI).Replace("/", "\"), False)
-                    ' Raising with strRet carries SaveDOM's error text into the message.
-                    If strRet <> "" Then Err.Raise(0, , strRet)
+                    ' nahrát a uložit soubor dle seznamu
+                    Using wc As New System.Net.WebClient
+                        bytFile = wc.DownloadData(rpSettings.AppSettings.BasicServerFoldersSrvName & strArrRefs(intI))
+                    End Using
+                    IO.File.WriteAllBytes(SiteFilesFolder & strArrRefs(intI).Replace("/", "\"), bytFile)
                 Catch ex As Exception
                     Call MsgBox(bdGenerateError(1, ex.Message & "; " & strArrRefs(intI), "", "", "").Description, MsgBoxStyle.OkOnly, rpData.Caption)
                     Exit Sub
@@ -433,7 +425,7 @@ Friend Class frmSiteFile
         ' highlighted only the note is cleared, and txtFileRef keeps its text.
         If -1 < chlFIleList.SelectedIndex Then
             txtFileRef.Text = chlFIleList.Items(chlFIleList.SelectedIndex)
-            txtNote.Text = rpU.GetAttribute(SiteFilesElem.selectSingleNode("file[@ref='" & chlFIleList.Items(chlFIleList.SelectedIndex) & "']"), "note")
+            txtNote.Text = rpU.GetAttribute(SiteFilesElem.selectSingleNode("file[@ref=" & rpU.XPathLiteral(chlFIleList.Items(chlFIleList.SelectedIndex)) & "]"), "note")
         Else
             txtNote.Text = ""
 
@@ -469,7 +461,9 @@ Friend Class frmSiteFile
             RefreshFileList()
 
             ' save to the file
-            mobjSiteFiles.Save("", "", "", 0, "", False)
+            If Not mobjSiteFiles.Save("", "", "", 0, "", False) Then
+                MsgBox(mobjSiteFiles.RpError.Description, MsgBoxStyle.OkOnly, rpData.Caption)
+            End If
 
         End If
 
@@ -486,7 +480,7 @@ Friend Class frmSiteFile
 
         If -1 < chlFIleList.SelectedIndex Then
             ' The note changes in memory only; mblnNoteChng makes ToClose save it.
-            rpU.SetAttribute(SiteFilesElem.selectSingleNode("file[@ref='" & chlFIleList.Items(chlFIleList.SelectedIndex) & "']"), "note", txtNote.Text, "")
+            rpU.SetAttribute(SiteFilesElem.selectSingleNode("file[@ref=" & rpU.XPathLiteral(chlFIleList.Items(chlFIleList.SelectedIndex)) & "]"), "note", txtNote.Text, "")
             mblnNoteChng = True
         End If
 
