@@ -170,6 +170,8 @@ Friend Class frmSqlSelectMaker
 		' The copy is inserted before the original, so it takes intIndex and the original moves to
 		' intIndex + 1. The selection below therefore lands on the copy.
 		objCol = objCol.parentNode.insertBefore(objCol.cloneNode(True), objCol)
+		mblnFileChanged = True
+		txtResultSelect.Text = ""
 		RefreshView()
 		lstCols.Focus()
 		lstCols.SelectedIndex = intIndex
@@ -379,6 +381,7 @@ Friend Class frmSqlSelectMaker
 	Private Sub cmdTlOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTlOpen.Click
 		
 		Dim strTmp As String
+		Dim objTmpDOM As New DOMDocument60
 		
 		If Not CheckSaving() Then Exit Sub
 		With frmMain
@@ -388,9 +391,10 @@ Friend Class frmSqlSelectMaker
 		
 		' mstrFileDestin moves to the new file only when it parses, so later saves never target a
 		' file that failed to load.
-		If Not mobjFileDOM.load(strTmp) Then
-            MsgBox(rpLang("frmSqlSelectMaker", 2, 7, 1, False, "", False) & mobjFileDOM.parseError.reason & vbCrLf & mobjFileDOM.parseError.srcText, MsgBoxStyle.OkOnly, rpData.Caption)
+		If Not objTmpDOM.load(strTmp) Then
+            MsgBox(rpLang("frmSqlSelectMaker", 2, 7, 1, False, "", False) & objTmpDOM.parseError.reason & vbCrLf & objTmpDOM.parseError.srcText, MsgBoxStyle.OkOnly, rpData.Caption)
 		Else
+			mobjFileDOM = objTmpDOM
 			mstrFileDestin = strTmp
 			RefreshView()
 		End If
@@ -443,7 +447,7 @@ Friend Class frmSqlSelectMaker
 		If Not mblnUseDrivers Or txtFindName.Text = "" Then Exit Sub
 		' Jumps to the first document whose name starts with the typed text. When the combo cannot
 		' be moved there, the search box is cleared and focus goes to the combo.
-		objNode = mobjComplXDS.selectSingleNode(rXdU.XdsFinalDocRef & "/name[starts-with(text(),'" & txtFindName.Text & "')]")
+		objNode = mobjComplXDS.selectSingleNode(rXdU.XdsFinalDocRef & "/name[starts-with(text()," & rpU.XPathLiteral(txtFindName.Text) & ")]")
 		If objNode Is Nothing Then Exit Sub
 		FlOutlineDocName = objNode.text
         If cmbNameList.SelectedIndex < 0 OrElse objNode.text <> cmbNameList.Items.Item(cmbNameList.SelectedIndex) Then
