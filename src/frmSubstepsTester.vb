@@ -98,9 +98,9 @@ Public Class frmSubstepsTester
 
                     ' Extrakction of where, pages and sorting paramas from the definition 
                     objSavednode = rpU.AstQuavarelClient.GetXMLFromServer(docFromServer.documentElement, "", False, False, False, Nothing, False, "")
-                    If objSavednode Is Nothing Then Err.Raise(1, rpLang("frmSubstepsTester", 1, 2, 1, False, "", False))
+                    If objSavednode Is Nothing Then Err.Raise(1, , rpLang("frmSubstepsTester", 1, 2, 1, False, "", False))
                     objSavednode = objSavednode.selectSingleNode("/response/parse-api-request")
-                    If objSavednode.getAttribute("type") = "error" Then Err.Raise(1, rpLang("frmSubstepsTester", 1, 2, 1, False, "", False) & objSavednode.getAttribute("detail") & vbCrLf & rpU.GetAttribute(objSavednode.selectSingleNode("error"), "detail"))
+                    If objSavednode.getAttribute("type") = "error" Then Err.Raise(1, , rpLang("frmSubstepsTester", 1, 2, 1, False, "", False) & objSavednode.getAttribute("detail") & vbCrLf & rpU.GetAttribute(objSavednode.selectSingleNode("error"), "detail"))
                     procApi.bContent = True
 
                     procApi.sWhereSql = rpU.GetAttribute(objSavednode.selectSingleNode("where"), "sql")
@@ -110,7 +110,7 @@ Public Class frmSubstepsTester
 
                     procApi.sPageSql = rpU.GetAttribute(objSavednode.selectSingleNode("page"), "sql")
                     procApi.sPageUrl = rpU.GetAttribute(objSavednode.selectSingleNode("page"), "url")
-                    If procApi.sPageUrl = "no-page" Then procApi.sPageUrl = ""
+                    If procApi.sPageSql = "no-page" Then procApi.sPageSql = ""
 
                     procApi.sSortSql = rpU.GetAttribute(objSavednode.selectSingleNode("sort"), "sql")
                     procApi.sSortUrl = rpU.GetAttribute(objSavednode.selectSingleNode("sort"), "url")
@@ -127,7 +127,7 @@ Public Class frmSubstepsTester
             End If
 
             If Not docSavedInput.load(strSourceFld & strBuildName & "settings.mxl") Then MsgBox(rpLang("frmSubstepsTester", 1, 3, 1, False, "", False) & strSourceFld & strBuildName & "settings.mxl") : Exit Sub
-            docFromServer.load(txtRequestDestin.Text)
+            If Not docFromServer.load(txtRequestDestin.Text) Then Err.Raise(1, , txtRequestDestin.Text & vbCrLf & docFromServer.parseError.reason)
             docFromServer.save(strSaveFld & "\00_A-input.xml")
 
         Catch ex As Exception
@@ -207,6 +207,7 @@ Public Class frmSubstepsTester
                             Case "content"
                                 Call docSavedSubstepInput.documentElement.appendChild(objInputStepNode.firstChild.cloneNode(True))
                             Case Else
+                                docSavedSubstepSource.async = False
                                 If Not docSavedSubstepSource.load(strSaveFld & "\" & GetFSMark(CStr(objInputStepNode.getAttribute("from"))) & "_C-result.xml") Then
                                     MsgBox("Substep " & sAaReq & vbCrLf & rpLang("frmSubstepsTester", 1, 8, 1, False, "", False) & "'" & strSaveFld & "\" & GetFSMark(CStr(objInputStepNode.getAttribute("from"))) & "_C-result.xml'.")
                                     Exit Sub
@@ -616,7 +617,7 @@ zero:
         Dim nodeInit As MSXML2.IXMLDOMElement
 
         ' Here is selected the relevant server setts from the inits node
-        nodeInit = mobjWorkDom.selectSingleNode("/inits/init[" & IIf(strServer = "", "", "@server='" & strServer.Replace("'", "") & "'") & IIf(strServer <> "" And strFolder <> "", " and ", "") & IIf(strFolder = "", "", "@action-folder='" & strFolder.Replace("'", "") & "'") & "]")
+        nodeInit = mobjWorkDom.selectSingleNode("/inits/init[" & IIf(strServer = "" And strFolder <> "", "", "@server='" & strServer.Replace("'", "") & "'") & IIf(strServer <> "" And strFolder <> "", " and ", "") & IIf(strFolder = "", "", "@action-folder='" & strFolder.Replace("'", "") & "'") & "]")
         If nodeInit Is Nothing Then Exit Sub
 
         collServers = mobjWorkDom.documentElement.selectNodes("init")
