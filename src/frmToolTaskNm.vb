@@ -40,6 +40,7 @@ Friend Class frmToolTaskNm
                 If fTools.data.Settings.ActualToolTaskElem Is Nothing Then
                     alert(ftLang("frmALL", 2, 5, 1))
                     Me.Hide()
+                    Exit Sub
                 End If
                 txtLabel.Text = fTools.data.Settings.ActualToolTaskLabel
                 txtSubFolder.Text = fTools.data.Settings.ActualToolTaskSubfolder
