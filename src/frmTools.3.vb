@@ -197,7 +197,6 @@ Partial Friend Class frmTools
 		End If
 		
 		objTxa.Height = GetHeight(mintPosTxa(intNo, 5))
-		objTxa.Width = GetWidth(mintPosTxa(intNo, 3))
 	End Sub
 	
 	Private Sub SelectLastInsertedTask()
@@ -234,7 +233,7 @@ Partial Friend Class frmTools
 		objLst = SelectLst(intNo)
 		objLstLbl = SelectLstLbl(intNo)
 		
-		If objLst Is Nothing Or objLstLbl Is Nothing Then Exit Sub
+		If objLst Is Nothing Or objLstLbl Is Nothing Then mblnDrivers = blnSetDrivers : Exit Sub
 		
 		objLst.Visible = True
 		objLstLbl.Visible = True
@@ -295,7 +294,7 @@ Partial Friend Class frmTools
 		objCmb = SelectCmb(intNo)
 		objCmbLbl = SelectCmbLbl(intNo)
 		
-		If objCmb Is Nothing Or objCmbLbl Is Nothing Then Exit Sub
+		If objCmb Is Nothing Or objCmbLbl Is Nothing Then mblnDrivers = blnSetDrivers : Exit Sub
 		
 		objCmb.Visible = True
 		objCmbLbl.Visible = True
@@ -340,7 +339,7 @@ Partial Friend Class frmTools
 		
 		Dim objCmb As ComboBox
 		objCmb = SelectCmb(intNo)
-		If objCmb Is Nothing Then Exit Sub
+		If objCmb Is Nothing Then mblnDrivers = blnSetDrivers : Exit Sub
 		' The selected text is read before the items are cleared, because clearing drops the
 		' selection. It is matched back by text, not by index.
 		If objCmb.SelectedIndex >= 0 Then strSelValue = objCmb.Items.Item(objCmb.SelectedIndex)
@@ -412,7 +411,7 @@ Partial Friend Class frmTools
 		
 		Dim objLst As ListBox
 		objLst = SelectLst(intNo)
-		If objLst Is Nothing Then Exit Sub
+		If objLst Is Nothing Then mblnDrivers = blnSetDrivers : Exit Sub
 		' The selected text is read before the items are cleared, because clearing drops the
 		' selection. It is matched back by text, not by index.
 		If objLst.SelectedIndex >= 0 Then strSelValue = objLst.Items.Item(objLst.SelectedIndex)
