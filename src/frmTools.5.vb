@@ -232,6 +232,7 @@ Partial Friend Class frmTools
         If fTools.data.Settings.ToolList Is Nothing Then
             mblnOpened = False
             frmMain.ToolsHide()
+            mblnDrivers = blnOldDriverValue
         Else
             ' In "common" mode one label is shown for each tool. In any other mode only the actual
             ' tool gets a label.
