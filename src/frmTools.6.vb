@@ -114,7 +114,7 @@ Partial Friend Class frmTools
                     mobjNdLstTypeCmb(intNo, 1) <> "" Then strAttr = mobjNdLstTypeCmb(intNo, 1)
             Case "list"
                 If intNo > 2 Then Return lngIndex
-                objNdLst = mobjNdLstCmb(intNo)
+                objNdLst = mobjNdLstLst(intNo)
                 If mobjNdLstTypeLst(intNo, 0) = "element" And
                     mobjNdLstTypeLst(intNo, 1) <> "[text]" And
                     mobjNdLstTypeLst(intNo, 1) <> "" Then strAttr = mobjNdLstTypeLst(intNo, 1)
@@ -168,7 +168,7 @@ Partial Friend Class frmTools
                 If lstBox Is Nothing Then Return GetListValue
                 If lstBox.SelectedIndex < lngIndex Then Return GetListValue
                 strBoxText = lstBox.Items(lngIndex)
-                objNdLst = mobjNdLstCmb(intNo)
+                objNdLst = mobjNdLstLst(intNo)
                 lstSort(0) = mobjNdLstTypeLst(intNo, 0)
                 lstSort(1) = mobjNdLstTypeLst(intNo, 1)
                 lstSort(2) = mobjNdLstTypeLst(intNo, 2)
