@@ -66,7 +66,7 @@ Partial Friend Class frmViewComplXDS
     ''' </summary>
     Private mlngFndItm As Integer
     ''' <summary>
-    ''' Set once role.xds has been copied for preview; empty means the next preview copies it.
+    ''' The XDS last copied to role.xds for preview; another path means the next preview copies it.
     ''' </summary>
     Private mstrCmpXdsPath As String
 
@@ -169,11 +169,12 @@ Partial Friend Class frmViewComplXDS
         ' Appending "/" makes a path without "/" yield its whole text, so "DOC/a" and "DOC" both
         ' give "DOC".
         strTempPath = RpTransfer.rpU.SubstrBefore(Me.txtPath.Text & "/", "/")
-        ' role.xds is copied only on the first preview, and later previews reuse it while
-        ' mstrCmpXdsPath is set. A failed copy resets the field, so the next preview tries again.
+        ' role.xds is copied whenever the loaded version's XDS differs from the one last copied,
+        ' and later previews reuse it. A failed copy resets the field, so the next preview tries again.
+        Dim strVersXdsPath As String = RpTransfer.rpSettings.AppSettings.BasicReplicFoldersVersions & "\" & mstrVersionOfLoadedXDS & "\" & RpTransfer.rpSettings.System_Renamed.SfDevelop & "\" & RpTransfer.rpSettings.System_Renamed.FlDevlXDS
         Select Case mstrCmpXdsPath
-            Case ""
-                mstrCmpXdsPath = RpTransfer.rpSettings.AppSettings.BasicReplicFoldersVersions & "\" & RpTransfer.rpData.SubfldOfSelectVers & "\" & RpTransfer.rpSettings.System_Renamed.SfDevelop & "\" & RpTransfer.rpSettings.System_Renamed.FlDevlXDS
+            Case Is <> strVersXdsPath
+                mstrCmpXdsPath = strVersXdsPath
                 If Not RpTransfer.rpU.CopyFile(mstrCmpXdsPath, strInitPreviewXmlPath & "\" & "role.xds", False) Then
                     strHelpMsg = "frmViewComplXDS"
                     Dim strHelpMsgEl1 As String = RpTransfer.rpLang(strHelpMsg, 1, 3, 1, False, "", False)
