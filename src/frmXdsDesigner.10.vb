@@ -494,7 +494,7 @@ FndInnerEndFnd:
                                                       txtFndReplaceVal.Text &
                                                       Mid(Me.TxtPropValue(mintFoundProp).Text, shtPositn + Len(strFndVal) + 1)
 
-                mintSubPrIdx = shtPositn + Len(txtFndReplaceVal.Text)
+                mintSubPrIdx = shtPositn + Len(txtFndReplaceVal.Text) + 1
 
             Else
 
