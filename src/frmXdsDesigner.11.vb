@@ -569,6 +569,7 @@ Partial Friend Class frmXdsDesigner
 		myAlertShow(RpTransfer.rpLang("frmXdsDesigner", 4, 5, 1, False, "", False))
 		BackupDraft = mobjDsg.XdsSaveDraftSet(True, False)
 		myAlertHide()
+		If Not BackupDraft And blnErrorBox Then ShowPossibleDsgError()
 		
 	End Function
 	
