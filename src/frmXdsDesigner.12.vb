@@ -62,6 +62,8 @@ Partial Friend Class frmXdsDesigner
                 Exit For
             End If
         Next
+        ' The caller refreshes the element and bookmark views.
+        If blnAnyBkd Then RefreshChgView(True)
         ShowPossibleDsgError()
     End Sub 'InsertBySpecBookmarks
     Private Sub InsertBySelectedBookmark(Optional ByRef blnMove As Boolean = False)
