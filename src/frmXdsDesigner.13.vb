@@ -152,10 +152,10 @@ FindElemExit:
         ' happens later from the box, which reads and clears the flag.
         If MsgBox(RpTransfer.rpLang("frmXdsDesigner", 5, 3, 1, False, "", False), vb.vbYesNoCancel) = MsgBoxResult.Yes Then
             ShowItemAddingBox(mobjDsg.DisplElm, pctChildren, lstChdList)
-        End If
 
-        'xd 3
-        mblnOpenOnAdd = True
+            'xd 3
+            mblnOpenOnAdd = True
+        End If
 
     End Sub
 
