@@ -264,6 +264,7 @@ Partial Friend Class frmXdsDesigner
             ' the element lands right after its next sibling; with A, B, C and A selected, the
             ' reference is C and the order becomes B, A, C. With only one following sibling the
             ' reference is Nothing.
+            intIdx = CShort(objElem.selectNodes("preceding-sibling::*").length + 1)
             objInsPoint = objElem.selectSingleNode("following-sibling::*[2]")
             If mobjDsg.EdtMoveElem(objElem, objElem.parentNode, objInsPoint, False, intIdx, intIdx + 1) Then
                 ' Selection and refresh changes raise control events; with DsgDrivs False,
