@@ -546,9 +546,9 @@ EventExitSub:
     oElem = mobjDsg.SchmGetPropElem(oNode, strPartName)
     If rpU.GetAttribute(oElem, "content") <> "expression" And rpU.GetAttribute(oElem, "refs") = "" Then Exit Sub
 
-    ' If the level never reaches zero, the loop runs past either end of the text and exits with no
+    ' If the level never reaches zero, the loop stops at either end of the text and exits with no
     ' change.
-    Do While intCrPos >= 0 And intCrPos <= intPLen
+    Do While intCrPos + intStp >= 1 And intCrPos + intStp <= intPLen
       strChr = Mid(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp, 1), 1)
       If strChr = "(" Then
         intLevel = intLevel + 1
@@ -564,11 +564,11 @@ EventExitSub:
         ' Example: in "f(a)", moving right over "(" finds the match at position 4, so the text
         ' briefly becomes "f(a#". Moving left over ")" gives "f#a)". Max(…, 1) keeps every Mid
         ' start at 1 or more.
-        TxtPropValue(intPropIdx).Text = Strings.Left(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp - 1, 1)) + "#" +
+        TxtPropValue(intPropIdx).Text = Strings.Left(TxtPropValue(intPropIdx).Text, intCrPos + intStp - 1) + "#" +
                                         Mid(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp + 1, 1))
         TxtPropValue(intPropIdx).SelectionStart = intLocCrPos
         rpU.WaitFor(900)
-        TxtPropValue(intPropIdx).Text = Strings.Left(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp - 1, 1)) & IIf(intStp = 1, ")", "(") & Mid(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp + 1, 1))
+        TxtPropValue(intPropIdx).Text = Strings.Left(TxtPropValue(intPropIdx).Text, intCrPos + intStp - 1) & IIf(intStp = 1, ")", "(") & Mid(TxtPropValue(intPropIdx).Text, rpU.Max(intCrPos + intStp + 1, 1))
         TxtPropValue(intPropIdx).SelectionStart = intLocCrPos
         DsgDrivs = blnTxtChanged
         Exit Sub
