@@ -58,7 +58,7 @@ Partial Friend Class frmXdsDesigner
         pctChanged.Top = nTop
         If WinListsDisplayChanged = True Then
             pctChanged.Height = nList2Height
-            lstChgList.Height = nList2Height - (15) - 0
+            lstChgList.Height = nList2Height - W10x(15) - 0
             nTop = nTop + nList2Height + WinSizesFrmsMargin
         Else
             pctChanged.Height = (W10x(16)) + 0
