@@ -282,11 +282,11 @@ Partial Friend Class frmXdsDesigner
                         ' related application only
                         shtIntPP = rpU.GetStartQNamePosition(strTxtValue, shtApChar, True)
                         ' This steps back to the character before the name start. Mid is 1-based
-                        ' and rejects a start below 1, so a position of 1 is left as it is.
-                        If shtIntPP > 1 Then shtIntPP = shtIntPP - 1
+                        ' and rejects a start below 1, so a position of 1 (nothing before it) gives 0 and is not checked.
+                        If shtIntPP > 1 Then shtIntPP = shtIntPP - 1 Else shtIntPP = 0
                         ' A name character just before the current name means a document name is
                         ' there. Its application types are offered instead of the purposes.
-                        If rpU.IsItQNameChar(Mid(strTxtValue, shtIntPP, 1), 0, True, True, False) Then
+                        If shtIntPP > 0 AndAlso rpU.IsItQNameChar(Mid(strTxtValue, shtIntPP, 1), 0, True, True, False) Then
                             strAdditionalHelp = "document"
                             strIncQName = rpU.GetActualQName(strTxtValue, shtIntPP, False, True, False)
                         Else
