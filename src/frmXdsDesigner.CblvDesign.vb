@@ -557,8 +557,7 @@ Partial Friend Class frmXdsDesigner
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
 		
-		' Enter runs FindFieldValue here as well as in KeyPress.
-		If KeyCode = System.Windows.Forms.Keys.Enter Then FndValueKeyServer((KeyCode))
+		' Enter runs FindFieldValue in KeyPress.
 		KeyUpServer((KeyCode), Shift, 0)
 	End Sub
 	
@@ -572,7 +571,7 @@ Partial Friend Class frmXdsDesigner
 		If Not DsgDrivs Then
 		Else
 			' KeyPress fires before the character reaches the text box, so the cached replace text
-			' does not yet include this keystroke.
+			' does not yet include this keystroke; KeyUp caches it again with the keystroke.
 			mobjDsg.FndCacheReplc = txtFndReplaceVal.Text
 			' Typing in the replace box turns FndCacheXpMode off, as typing in the value box does.
 			mobjDsg.FndCacheXpMode = False
@@ -585,6 +584,7 @@ Partial Friend Class frmXdsDesigner
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
 		
+		If DsgDrivs Then mobjDsg.FndCacheReplc = txtFndReplaceVal.Text
 		KeyUpServer((KeyCode), Shift, 0)
 	End Sub
 	
@@ -651,8 +651,7 @@ Partial Friend Class frmXdsDesigner
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
 		
-        ' Enter is also handled in KeyPress, so FindFieldValue can run twice for one press.
-        If KeyCode = System.Windows.Forms.Keys.Enter Then FndValueKeyServer((KeyCode))
+        ' Enter is handled in KeyPress.
         KeyUpServer(KeyCode, Shift, 0)
     End Sub
 
