@@ -437,7 +437,7 @@
         Me.lblSzsFrmsMrgn.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.lblSzsFrmsMrgn.Size = New System.Drawing.Size(180, 26)
         Me.lblSzsFrmsMrgn.TabIndex = 22
-        Me.lblSzsFrmsMrgn.Text = "Výška s. potomků (body)"
+        Me.lblSzsFrmsMrgn.Text = "Okraje rámců (body)"
         Me.lblSzsFrmsMrgn.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'PictureBox1
