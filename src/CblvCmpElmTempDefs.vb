@@ -288,7 +288,7 @@ Friend Class CblvCmpElmTempDefs
     Public Function GetTempElm(ByRef strTempName As String) As MSXML2.IXMLDOMElement
         'Gets the Template from the XML object. The cache permits doing the operation less expensively in some cases.
         'It checks wether the defintion has ever been selected to base on before
-        If strTempName = mstrLastBsOnNm Then
+        If StrComp(strTempName, mstrLastBsOnNm, CompareMethod.Binary) = 0 Then
             GetTempElm = mobjLastBsOnElm
         Else
             GetTempElm = CType(Me.mobjXMLetd.SelectSingleNode( _
