@@ -377,7 +377,7 @@ Friend Class CblvCmpAreaTempDefs
     '-- internal: access to RPXDS of the temaplte def element
     Public Function GetTempElm(ByRef strTempName As String) As MSXML2.IXMLDOMElement
         '---improvement part , fix log: 1000350204 >> 6-7
-        If strTempName = mstrLastBsOnNm Then
+        If StrComp(strTempName, mstrLastBsOnNm, CompareMethod.Binary) = 0 Then
             Return Me.mobjLastBsOnElm
         End If
         GetTempElm = CType(mobjXMLatd.SelectSingleNode("/Area_Templates/Area_Defs_Group/AreaDef[name='" & strTempName & "']"), MSXML2.IXMLDOMElement)
