@@ -183,6 +183,13 @@ Public Class CmpAreaTests
         Assert.Equal("abc", objXds.DOM.selectSingleNode("//DocumentDef[name='users']/content/area/element[@name='note']/@initial").text)
         ' the analysis window's counts for the version: the three areas and x_common's addition area
         Assert.Contains(RpTransfer.rpLang("CblvCmpAnalyse", 1, 1, 2) & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 1) & "4" & RpTransfer.rpLang("CblvCmpAnalyse", 1, 2, 2) & "4" & vbCrLf, New CblvCmpAnalyse().CountCompleteSegments(False, "users"))
+        ' a complete XDS that can't be saved (a folder stands in its place) fails the step, and the status stays "0"
+        File.Delete(objXds.Folder & "/xds.xml")
+        Directory.CreateDirectory(objXds.Folder & "/xds.xml")
+        objMaster = New CblvCmpMaster
+        objMaster.CompleteXDS()
+        Assert.Equal(6, objMaster.RpError.Number)
+        Assert.Equal("0", RpTransfer.rpSettings.ConfigVer.CreationStatus)
     End Sub
 
 End Class
