@@ -162,6 +162,17 @@ Public Class DownloadTests
         Assert.Equal(UPDATED_FUS, RpTransfer.rpSettings.FusReplicatorVersion)
     End Sub
 
+    ''' <summary>An offered update that fails (a file it brings can't be written) keeps the work folder for the start.</summary>
+    <Fact>
+    Public Sub StartWhoseUpdateFailsKeepsTheWorkFolder()
+        Dim strWork As String = CopyOfWorkFolder()
+        File.Delete(strWork & "/temps/x-common.xml")
+        Directory.CreateDirectory(strWork & "/temps/x-common.xml")
+        StartOn(strWork)
+        Assert.Contains("Download error", mlstMessages(0))
+        Assert.Equal(strWork, RpTransfer.rpData.WorkFolder)
+    End Sub
+
     ''' <summary>A folder whose fus.xcf already records the newest version is not updated.</summary>
     <Fact>
     Public Sub StartUpdateCheckLeavesAFolderAtTheNewestVersion()
