@@ -130,4 +130,27 @@ Public Class FormsTests
         Assert.Equal(strBefore, File.ReadAllText(strLastXds))
     End Sub
 
+    <Fact>
+    Public Sub VarOptionsKeepTheEditsAcrossTheDropdownToggleAndShowTheNextStepsOwn()
+        Dim frm As frmActVarOptions = RpTransfer.rpFrmLdr.ActVarOptions
+        ' as frmActStep's options button opens it
+        frm.Options = "a:Alpha" : frm.DocRefType = False : frm.UseOpts = True
+        WhenShown(Sub()
+                      frm.txtOption.Text = "Beta" : frm.txtValue.Text = "b"
+                      frm.cmdAdd.PerformClick()
+                      Click(frm.chkUseSelect)
+                      Click(frm.chkUseSelect)
+                      frm.cmdOK.PerformClick()
+                  End Sub)
+        frm.ShowDialog()
+        Assert.Equal("a:Alpha|b:Beta", frm.Options)
+        ' the next step's options, without the dropdown
+        frm.Options = "x:Xray" : frm.UseOpts = False
+        WhenShown(Sub() frm.cmdOK.PerformClick())
+        frm.ShowDialog()
+        Assert.Equal("x:Xray", frm.Options)
+        frm.Dispose()
+        RpTransfer.rpFrmLdr.ActVarOptionsLoaded = False
+    End Sub
+
 End Class
