@@ -153,4 +153,35 @@ Public Class FormsTests
         RpTransfer.rpFrmLdr.ActVarOptionsLoaded = False
     End Sub
 
+    <Fact>
+    Public Sub ActionTestDisablesTheStepsOfAProcedureWhoseSettingsDoNotParse()
+        Dim strDefs As String = OpenTestApp() & "/app/" & RpTransfer.rpSettings.System_Renamed.SfActions & "/" & RpTransfer.rpSettings.System_Renamed.SfTransforms & "/"
+        Dim strSettings As String = "/settings." & RpTransfer.rpSettings.System_Renamed.FlxTestSuffix
+        For Each strName As String In {"good", "bad"}
+            Directory.CreateDirectory(strDefs & strName)
+            File.WriteAllText(strDefs & strName & strSettings, "<action-steps label='' notes=''/>")
+        Next
+        Dim frm As frmActionTest = RpTransfer.rpFrmLdr.ActionTest
+        Dim objErr As Exception = Nothing
+        Dim blnAdd As Boolean = True
+        Using New Answerer
+            WhenShown(Sub()
+                          File.WriteAllText(strDefs & "bad" & strSettings, "<action-steps")
+                          Try
+                              frm.lstActions.SelectedItem = "good"
+                              frm.lstActions.SelectedItem = "bad"
+                          Catch ex As Exception
+                              objErr = ex
+                          End Try
+                          blnAdd = frm.cmdAdd.Enabled
+                          frm.cmdClose.PerformClick()
+                      End Sub)
+            frm.ShowDialog()
+        End Using
+        frm.Dispose()
+        RpTransfer.rpFrmLdr.ActionTestLoaded = False
+        Assert.Null(objErr)
+        Assert.False(blnAdd)
+    End Sub
+
 End Class
