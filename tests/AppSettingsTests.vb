@@ -460,6 +460,19 @@ Public Class AppSettingsTests
     End Sub
 
     <Fact>
+    Public Sub NamingNumbersBeyondTheirTypeAreNotStored()
+        OpenNewApp()
+        Dim lstSaid As List(Of String) = InSettings(
+            {Page(Function(f) f.lblCaptionD2), Sub(f) f.txtCmpNmsMinLength.Text = "40000",
+             Sub(f) f.txtCmpNmsMaxLength.Text = "40000", Sub(f) f.txtCmpOthStartXdsId.Text = "3000000000"})
+        Assert.Empty(lstSaid)
+        With RpTransfer.rpSettings.AppSettings
+            Assert.Equal({3S, 255S}, {.SyntaxNamesMinLength, .SyntaxNamesMaxLength})
+            Assert.Equal(10000000, .SyntaxOtherStartXdsId)
+        End With
+    End Sub
+
+    <Fact>
     Public Sub SaveAfterAFailedUploadSucceeds()
         Dim strApp As String = OpenNewApp()
         With RpTransfer.rpSettings
