@@ -239,12 +239,17 @@ Public Class AppServerTests
                                              Click(frmFiles.cmdUpload)
                                              strUploaded = File.ReadAllText(strOnServer)
                                              File.WriteAllText(strOnServer, "<languages><language code='en'/></languages>")
+                                             File.WriteAllText(srv.DataFolder & "/site/shared/other/site.css", "p { color: navy }")
+                                             frmFiles.txtFileRef.Text = "/shared/other/site.css"
+                                             Click(frmFiles.cmdAddToList)
                                              frmFiles.chlFIleList.SetItemChecked(0, True)
+                                             frmFiles.chlFIleList.SetItemChecked(1, True)
                                              Click(frmFiles.cmdDownload)
                                          End Sub)
             End Using
             Assert.Equal("<languages><language code='cs'/></languages>", strUploaded)
-            Assert.Contains("code=""en""", File.ReadAllText(strLocal))
+            Assert.Equal("<languages><language code='en'/></languages>", File.ReadAllText(strLocal))
+            Assert.Equal("p { color: navy }", File.ReadAllText(strWf & "/app/app-site-files/shared/other/site.css"))
             Click(frm.cmdClose)
         End Using
     End Sub
