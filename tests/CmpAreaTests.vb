@@ -109,7 +109,12 @@ Public Class CmpAreaTests
         frm.Show()
         Application.DoEvents()
         Dim strText As String = frm.txtResult.Text
+        ' a click just after a reference's first slash picks the whole reference
+        frm.txtResult.SelectionStart = strText.IndexOf("/XDS/") + 1
+        Click(frm.txtResult)
+        Dim strRef As String = frm.RefToShow
         frm.Close()
+        Assert.StartsWith("/XDS/Final_Definitions/", strRef)
         Assert.Contains("/XDS/Final_Definitions/Definition_Group/DocumentDef[name='order']/content/area[@name='head']/area[@name='inner']" & vbCrLf, strText)
         Assert.Contains("no source", strText)
         Assert.DoesNotContain("was late", strText)
