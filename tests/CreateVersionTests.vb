@@ -532,7 +532,7 @@ Public Class CreateVersionTests
             RpTransfer.rpData.SubfldOfSelectVers = "ver01-01-01"
             RpTransfer.rpFrmLdr.ViewComplXDSLoaded = False   ' a complete-XDS window of this application's version, as after a start
             ' frmMain.cmdAppSQL: userid and mail_profile of users, the latter joined to x_mail_profile's name; make the query; close (save? No)
-            Dim strSql As String = ""
+            Dim strSql As String = "", objFindError As Exception = Nothing
             WhenShown(Sub()
                           With Global.sellaVan.My.MyProject.Forms.frmSqlSelectMaker
                               PickPath(.cmdAdd, "users/login/userid")
@@ -540,6 +540,7 @@ Public Class CreateVersionTests
                               PickPath(.cmdJoinFrgn, "x_mail_profile/general/name")
                               Click(.cmdMakeQry)
                               strSql = .txtResultSelect.Text
+                              objFindError = Record.Exception(Sub() .txtFindName.Text = "users'")   ' a search with an apostrophe finds nothing
                               Click(.cmdClose)
                           End With
                       End Sub)
@@ -548,6 +549,7 @@ Public Class CreateVersionTests
                 WithAnswers(Sub() Click(frm.cmdAppSQL))
             End Using
             RpTransfer.rpFrmLdr.ViewComplXDSLoaded = False   ' disposed with the windows seen
+            Assert.Null(objFindError)
             Dim strKey As String = DevFile(strApp, "ver01-01-01", "dad.xml").selectSingleNode("//document[@name='users']/array[@foreign-main='True']/@join-key").text
             Assert.Matches("ON T\w+\.pdk = T\w+\." & strKey & "\s*$", strSql)
             ' the query runs on the server's tables made by the DAD update of the role's DAD
