@@ -24,7 +24,7 @@ Public Class XdsDesignerDataTests
         Dim strWf As String = NewAppInCopy()
         Directory.CreateDirectory(strWf & "/app/vers")
         File.WriteAllText(strWf & "/app/shop.xds", "<XDS><Group_Definitions/><Element_Templates><Element_Defs_Group><ElementDef><name>price</name></ElementDef></Element_Defs_Group></Element_Templates>" &
-                          "<Final_Definitions><Definition_Group><DocumentDef><name>orders</name><label>Orders</label><lang code='de' label='Bestellungen'/><content/></DocumentDef></Definition_Group></Final_Definitions></XDS>")
+                          "<Final_Definitions><Definition_Group><DocumentDef><name>orders</name><label>Orders</label><lang code='de' label='Bestellungen'/><content><element name='a'/><text name='t'/><element name='b'/></content></DocumentDef></Definition_Group></Final_Definitions></XDS>")
         FirstVersionToComplete(strWf & "\app", strWf & "\app\app.xcf", strWf & "\app\shop.xds")
         Using objWindows As New WindowsSeen, frm As New frmMain
             Click(frm.cmdAppXdsDesigner)
@@ -43,6 +43,15 @@ Public Class XdsDesignerDataTests
             Assert.Contains("<td>lang</td><td>code=de label=Auftraege</td>", strDef)
             Assert.DoesNotContain("price", strDef)
             Assert.Equal("<h4>Data (data)</h4><p>type length max-length min-length total-digits fraction-digits nullable currency min-inclusive max-inclusive min-exclusive max-exclusive pattern</p>", Html(objDsg.HlpGetPropHelpHtml("data")).Trim())
+            ' Shift+Alt+Down moves a segment below the next one, of another kind; Undo puts it back first
+            Dim objContent As MSXML2.IXMLDOMElement = objDsg.NvgGetElemByRef("//DocumentDef/content")
+            Dim Names As Func(Of String) = Function() objContent.selectSingleNode("*[1]/@name").text & objContent.selectSingleNode("*[2]/@name").text & objContent.selectSingleNode("*[3]/@name").text
+            Assert.True(objDsg.NvgOpenElem(objContent.firstChild))
+            GetType(frmXdsDesigner).GetMethod("RefreshElmView", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmDsg, {True, True, False})
+            GetType(frmXdsDesigner).GetMethod("KeyUpServer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmDsg, {CShort(Keys.Down), CShort(5), CShort(1)})
+            Assert.Equal("tab", Names())
+            frmDsg.tsbMainUndo.PerformClick()
+            Assert.Equal("atb", Names())
         End Using
     End Sub
 End Class
