@@ -9,9 +9,9 @@ Partial Friend Class frmAppSettsDetail
         ' While this flag is set, text changes are not written into the settings.
         If mblnStopWriteChange Then Exit Sub
         ' CShort raises an OverflowException for values outside -32768 to 32767.
-        If rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text) < Short.MinValue _
-        Or rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text) > Short.MaxValue Then Exit Sub
-        rpSettings.AppSettings.SyntaxNamesMinLength = CShort(rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text))
+        Dim lngMinLength As Long = rpU.ConvStrToLngLng(txtCmpNmsMinLength.Text)
+        If lngMinLength < Short.MinValue Or lngMinLength > Short.MaxValue Then Exit Sub
+        rpSettings.AppSettings.SyntaxNamesMinLength = CShort(lngMinLength)
         'nothing more needed, because no calculation needed
     End Sub
 

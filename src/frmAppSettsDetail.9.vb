@@ -148,7 +148,7 @@ Partial Friend Class frmAppSettsDetail
     Private Sub cmdFldAppTypesAdd_Click(sender As Object, e As EventArgs) Handles cmdFldAppTypesAdd.Click
         Dim strRelativeElemName As String
         strRelativeElemName = SelectElementTypeFromFile()
-        If strRelativeElemName = "" OrElse rpU.SubstrAfter(strRelativeElemName, ":") = "" Then Exit Sub
+        If rpU.SubstrAfter(strRelativeElemName, ":") = "" Then Exit Sub
 
         ' The text after ":" is the element type name. The prefix only chooses the mask flag.
         rpSettings.AppSettings.SetAppType(ApplicationName, rpU.SubstrAfter(strRelativeElemName, ":"), ApplicSchemaFile, False, rpU.StartsWith(strRelativeElemName, "fxs:"))

@@ -831,9 +831,9 @@ Partial Friend Class frmAppSettsDetail
 		
 		' Naming limits go through the 64-bit helper. Values outside Short range are not stored,
 		' since the Short setting would raise OverflowException for them.
-		If rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text) < Short.MinValue _
-		Or rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text) > Short.MaxValue Then Exit Sub
-		rpSettings.AppSettings.SyntaxNamesMaxLength = rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text)
+		Dim lngMaxLength As Long = rpU.ConvStrToLngLng(txtCmpNmsMaxLength.Text)
+		If lngMaxLength < Short.MinValue Or lngMaxLength > Short.MaxValue Then Exit Sub
+		rpSettings.AppSettings.SyntaxNamesMaxLength = lngMaxLength
 		
 	End Sub
 	
@@ -841,9 +841,9 @@ Partial Friend Class frmAppSettsDetail
 		
 		If mblnStopWriteChange Then Exit Sub
 		
-		If rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text) < Short.MinValue _
-		Or rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text) > Short.MaxValue Then Exit Sub
-		rpSettings.AppSettings.SyntaxNamesXsdRecsLevel = rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text)
+		Dim lngRecsLevel As Long = rpU.ConvStrToLngLng(txtCmpNmsXsdRecsLevel.Text)
+		If lngRecsLevel < Short.MinValue Or lngRecsLevel > Short.MaxValue Then Exit Sub
+		rpSettings.AppSettings.SyntaxNamesXsdRecsLevel = lngRecsLevel
 		
 	End Sub
 	

@@ -570,9 +570,6 @@ Partial Friend Class frmXdsDesigner
 		txtFndValue_KeyPress(txtFndValue, New System.Windows.Forms.KeyPressEventArgs(Chr(KeyAscii)))
 		If Not DsgDrivs Then
 		Else
-			' KeyPress fires before the character reaches the text box, so the cached replace text
-			' does not yet include this keystroke; KeyUp caches it again with the keystroke.
-			mobjDsg.FndCacheReplc = txtFndReplaceVal.Text
 			' Typing in the replace box turns FndCacheXpMode off, as typing in the value box does.
 			mobjDsg.FndCacheXpMode = False
 		End If
@@ -584,6 +581,7 @@ Partial Friend Class frmXdsDesigner
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
 		
+		' KeyUp, not KeyPress, caches the replace text: only now does it hold the keystroke.
 		If DsgDrivs Then mobjDsg.FndCacheReplc = txtFndReplaceVal.Text
 		KeyUpServer((KeyCode), Shift, 0)
 	End Sub
