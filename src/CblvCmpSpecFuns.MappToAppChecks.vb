@@ -36,7 +36,7 @@ Partial Friend Class CblvCmpSpecFuns
 
             If Not blnFinish Then
                 If lstrPurpose = "" Or lstrDocDefName = "" Or lstrAppName = "" Then
-                    lstrErrorMsg = RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 8)
+                    lstrErrorMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 12, 8)
                     GoTo Dispalywarning
                 End If
 
@@ -48,8 +48,8 @@ Partial Friend Class CblvCmpSpecFuns
                                     "preceding-sibling::mapp-to-app[@purpose='" _
                                      & lstrPurpose & "']").length
                     If lintDups <> 0 Then
-                        lstrErrorMsg = RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 9) _
-                        & lstrPurpose & RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 9, 2)
+                        lstrErrorMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 12, 9) _
+                        & lstrPurpose & RpTransfer.rpLang("CblvCmpSpecFuns", 12, 9, 2)
                         GoTo Dispalywarning
                     End If
                 End If
@@ -102,9 +102,9 @@ Partial Friend Class CblvCmpSpecFuns
                             If lblnCond Then
                                 lobjMapptoappElem.removeAttribute("custom-x-common")
                             Else
-                                lstrErrorMsg = RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 10) _
+                                lstrErrorMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 12, 10) _
                                    & lobjMapptoappElem.getAttribute("custom-x-common") _
-                                   + RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 10, 2)
+                                   + RpTransfer.rpLang("CblvCmpSpecFuns", 12, 10, 2)
                                 GoTo Dispalywarning
                             End If
                         End If
@@ -138,7 +138,7 @@ Partial Friend Class CblvCmpSpecFuns
                     ' and purpose.
                     If rpU.GetAttribute(lobjMapptoappElem, "label") = "" Then
                         lobjMapptoappElem.setAttribute("label", _
-                        RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 13, 1) & lstrDocDefName & RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 13, 1, 2) & lstrAppName & RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 13, 1, 3) & lstrPurpose & RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 13, 1, 4))
+                        RpTransfer.rpLang("CblvCmpSpecFuns", 13, 1) & lstrDocDefName & RpTransfer.rpLang("CblvCmpSpecFuns", 13, 1, 2) & lstrAppName & RpTransfer.rpLang("CblvCmpSpecFuns", 13, 1, 3) & lstrPurpose & RpTransfer.rpLang("CblvCmpSpecFuns", 13, 1, 4))
                     End If
 
                 End If
@@ -164,8 +164,8 @@ Partial Friend Class CblvCmpSpecFuns
                                 "content" & rXdU.ConvertReferenceToXDSPath(lstrRootArea, False, False)).nodeName <> "area" Then _
                         Err.Raise(0)
                     Catch ex As Exception
-                        lstrErrorMsg = RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 11) _
-                                      & lobjMapptoappElem.getAttribute("root-area") + RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 12, 11, 2)
+                        lstrErrorMsg = RpTransfer.rpLang("CblvCmpSpecFuns", 12, 11) _
+                                      & lobjMapptoappElem.getAttribute("root-area") + RpTransfer.rpLang("CblvCmpSpecFuns", 12, 11, 2)
                         GoTo Dispalywarning
                     End Try
                 End If
@@ -213,7 +213,7 @@ Partial Friend Class CblvCmpSpecFuns
 Dispalywarning:
         With mobjError
             .ClassName = "CblvCmpSpecFuns"
-            .Description = RpTransfer.rpLang(CStr("CblvCmpSpecFuns"), 13, 2) & rpU.GetChildNdText(objOwnerElem, "name") & ". " & lstrErrorMsg
+            .Description = RpTransfer.rpLang("CblvCmpSpecFuns", 13, 2) & rpU.GetChildNdText(objOwnerElem, "name") & ". " & lstrErrorMsg
             .Number = 162
             .ProcedureName = "CheckMappToApp"
         End With
