@@ -28,12 +28,12 @@ Partial Friend Class CblvCmpSpecFuns
 		Dim strIsVbleVlue, strObjXPath As String
 		Dim arrSubstrAfterCond() As String
 		Dim strUserGroup As String = ""
-		Dim strCurrKind, strForNextKind As String
+		Dim strFollowingKind, strPrevKind As String
 		Dim strBoundOfNextKind As String = ""
 		Dim strINParam As String = ""
 		Dim strExtAppName As String = ""
 		Dim strServDoc As String = ""
-		Dim strNextKind As String = ""
+		Dim strTokenKind As String = ""
 		Dim strMessage As String = ""
 		Dim arrSplitByKeyWord() As String
 		Dim strBoundInExpr As String = ""
@@ -103,19 +103,19 @@ Partial Friend Class CblvCmpSpecFuns
 
 		For i = 1 To UBound(arrSplitByKeyWord)
 
-			strForNextKind = strNextKind
+			strPrevKind = strTokenKind
 
-			strNextKind = VB.Left(arrSplitByKeyWord(i), 2)
+			strTokenKind = VB.Left(arrSplitByKeyWord(i), 2)
 
 			strKeyName = ""
 
 			strObjXPath = Mid(arrSplitByKeyWord(i), 3, Len(arrSplitByKeyWord(i)) - 2)
 
-			' Despite its name, this is the kind of the token after the current one. It is used to
-			' look ahead for "jd" and for the "a" that an in requires.
-			strCurrKind = VB.Left(rpU.GetArrItemText(arrSplitByKeyWord, i + 1), 2)
+			' The kind of the token after the current one, used to look ahead for "jd" and for the
+			' "a" that an in requires.
+			strFollowingKind = VB.Left(rpU.GetArrItemText(arrSplitByKeyWord, i + 1), 2)
 
-			If strNextKind = "in" Then
+			If strTokenKind = "in" Then
 
 				blnFlag = True
 				strINParam = ""
@@ -145,7 +145,7 @@ Partial Friend Class CblvCmpSpecFuns
 					End If
 
 					' An in must be followed by an absolute reference.
-					If VB.Left(strCurrKind, 1) <> "a" Then
+					If VB.Left(strFollowingKind, 1) <> "a" Then
 						strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 33, 3, 1, False, "", False)
 						GoTo NoExtAppDef
 					End If
@@ -178,8 +178,8 @@ Partial Friend Class CblvCmpSpecFuns
 				End If
 				blnIsBoundVbl = False
 
-			ElseIf Mid(strNextKind, 2, 1) <> "-" And blnReCheck = False And (VB.Left(strNextKind, 1) = "a" Or VB.Left(strNextKind, 1) = "r") Then
-				strBoundInExpr = strBoundInExpr & "~" & strNextKind & strObjXPath
+			ElseIf Mid(strTokenKind, 2, 1) <> "-" And blnReCheck = False And (VB.Left(strTokenKind, 1) = "a" Or VB.Left(strTokenKind, 1) = "r") Then
+				strBoundInExpr = strBoundInExpr & "~" & strTokenKind & strObjXPath
 				blnFlag = False
 				blnIsBoundVbl = False
 				strUserGroup = ""
@@ -187,21 +187,21 @@ Partial Friend Class CblvCmpSpecFuns
 			Else
 
 				' Inside a join chain only absolute references are accepted.
-				If VB.Left(strNextKind, 1) <> "a" And strServDoc <> "" Then
+				If VB.Left(strTokenKind, 1) <> "a" And strServDoc <> "" Then
 					strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 33, 5, 1, False, "", False)
 					GoTo NoExtAppDef
 				End If
 
 				' A "jd" must follow an absolute or relative reference.
-				If (strCurrKind = "jd") And VB.Left(strNextKind, 1) <> "a" And VB.Left(strNextKind, 1) <> "r" Then
+				If (strFollowingKind = "jd") And VB.Left(strTokenKind, 1) <> "a" And VB.Left(strTokenKind, 1) <> "r" Then
 					strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 33, 6, 1, False, "", False)
 					GoTo NoExtAppDef
 				End If
 
 				' A join chain collects references separated by "~jd" in strServDoc. Each link is
 				' resolved in the document reached through the previous one.
-				If (strServDoc <> "" Or (strCurrKind = "jd")) And _
-					(VB.Left(strNextKind, 1) = "a" Or VB.Left(strNextKind, 1) = "r") Then
+				If (strServDoc <> "" Or (strFollowingKind = "jd")) And _
+					(VB.Left(strTokenKind, 1) = "a" Or VB.Left(strTokenKind, 1) = "r") Then
 
 					If blnIntf = True Then
 						strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 33, 7, 1, False, "", False)
@@ -218,9 +218,9 @@ Partial Friend Class CblvCmpSpecFuns
 						blnUserFilterBrokenBySpace = IIf(strObjXPath = "/x_common/author" Or strObjXPath = "/x_common/initiator", True, False)
 					End If
 
-					strServDoc = strServDoc & "~" & strNextKind & strObjXPath
+					strServDoc = strServDoc & "~" & strTokenKind & strObjXPath
 					blnIsBoundVbl = False
-					If strCurrKind = "jd" Then
+					If strFollowingKind = "jd" Then
 						strServDoc = strServDoc & "~jd"
 						' The "jd" token is consumed here, so the loop skips it. The chain is
 						' resolved when a link without a following "jd" arrives.
@@ -308,7 +308,7 @@ Partial Friend Class CblvCmpSpecFuns
 						strUserGroup = ""
 						strServDoc = ""
 					End If
-				ElseIf VB.Left(strNextKind, 1) = "a" And strUserGroup <> "" Then
+				ElseIf VB.Left(strTokenKind, 1) = "a" And strUserGroup <> "" Then
 					strXPath = CheckOneAbsRef(strObjXPath, strBoundInExpr, objMatchSegm, strUserGroup, strAttribName, blnIntf, blnIsAreaCorect, blnAllCompl, strContext, strInfluenceAttrNm, True, blnMakeLblList, objInfluencedSegmElm)
 					If mobjError.Number <> 0 Then GoTo Safety
 					strUserGroup = ""
@@ -316,7 +316,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "r" And blnFlag = True And strExtAppName <> "" Then
+				ElseIf VB.Left(strTokenKind, 1) = "r" And blnFlag = True And strExtAppName <> "" Then
 					' With an external application and an active in, a relative reference is
 					' rewritten as an unresolved absolute one under the context. Stepping i back
 					' runs it again as an "a" token. With an empty context, "r-name" becomes
@@ -324,7 +324,7 @@ Partial Friend Class CblvCmpSpecFuns
 					arrSplitByKeyWord(i) = "a-" & strContext & "/" & strObjXPath
 					blnIsBoundVbl = False
 					i = i - 1
-				ElseIf VB.Left(strNextKind, 1) = "a" And blnFlag = True Then
+				ElseIf VB.Left(strTokenKind, 1) = "a" And blnFlag = True Then
 					If strExtAppName = "" Then
 						strXPath = CheckOneAbsRef(strObjXPath, strBoundInExpr, objMatchSegm, VB.IIf(strUserGroup = "", VB.IIf(strINParam = "", strSourceDocName, strINParam), strUserGroup), strAttribName, blnIntf, blnIsAreaCorect, blnAllCompl, strContext, strInfluenceAttrNm, True, blnMakeLblList, objInfluencedSegmElm)
 						If mobjError.Number <> 0 Then GoTo Safety
@@ -360,7 +360,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "a" And strInterfaceName <> "" Then
+				ElseIf VB.Left(strTokenKind, 1) = "a" And strInterfaceName <> "" Then
 					strSourceName = strOwnerDocName & "(services)" & strInterfaceName
 					' A key reference ends in "/@key". The key is stripped for the lookup and
 					' added back by GetResultRef.
@@ -400,10 +400,10 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "a" And strContext = "service" Then
+				ElseIf VB.Left(strTokenKind, 1) = "a" And strContext = "service" Then
 					strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 34, 1, 1, False, "", False) & strOwnerDocName & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 1, 2, False, "", False) & strAttribName & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 1, 3, False, "", False) & strObjXPath & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 1, 4, False, "", False) & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 1, 5, False, "", False) & vbNewLine & rXdU.GetSegmentWayInXDS(objMatchSegm)
 					GoTo NoExtAppDef
-				ElseIf VB.Left(strNextKind, 1) = "a" Then
+				ElseIf VB.Left(strTokenKind, 1) = "a" Then
 
 					If IsItKeyRef(strObjXPath, blnIsAreaCorect) Then strKeyName = rpU.SubstrAfterLast(strObjXPath, "/@")
 					If mobjError.Number <> 0 Then GoTo Safety
@@ -438,10 +438,10 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "r" And blnFlag = True Then
+				ElseIf VB.Left(strTokenKind, 1) = "r" And blnFlag = True Then
 					strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 1, False, "", False) & strOwnerDocName & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 2, False, "", False) & strAttribName & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 3, False, "", False) & strObjXPath & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 4, False, "", False) & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 5, False, "", False) & RpTransfer.rpLang("CblvCmpSpecFuns", 34, 2, 6, False, "", False) & vbNewLine & rXdU.GetSegmentWayInXDS(objMatchSegm)
 					GoTo NoExtAppDef
-				ElseIf VB.Left(strNextKind, 1) = "r" And strInterfaceName <> "" Then
+				ElseIf VB.Left(strTokenKind, 1) = "r" And strInterfaceName <> "" Then
 					strSourceName = strObjXPath
 					If IsItKeyRef(strObjXPath, blnIsAreaCorect) Then strKeyName = rpU.SubstrAfterLast(strObjXPath, "/@")
 					If mobjError.Number <> 0 Then GoTo Safety
@@ -483,7 +483,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "r" And strContext = "service" Then
+				ElseIf VB.Left(strTokenKind, 1) = "r" And strContext = "service" Then
 					strSourceName = strObjXPath
 					If IsItKeyRef(strObjXPath, blnIsAreaCorect) Then strKeyName = rpU.SubstrAfterLast(strObjXPath, "/@")
 
@@ -511,7 +511,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 1) = "r" Then
+				ElseIf VB.Left(strTokenKind, 1) = "r" Then
 					strSourceName = strObjXPath
 					If IsItKeyRef(strObjXPath, blnIsAreaCorect) Then strKeyName = rpU.SubstrAfterLast(strObjXPath, "/@")
 					If mobjError.Number <> 0 Then GoTo Safety
@@ -556,7 +556,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf VB.Left(strNextKind, 2) = "xl" Then
+				ElseIf VB.Left(strTokenKind, 2) = "xl" Then
 					If blnIntf = True Then
 						strMessage = RpTransfer.rpLang("CblvCmpSpecFuns", 34, 5, 1, False, "", False)
 						GoTo NoExtAppDef
@@ -596,9 +596,9 @@ Partial Friend Class CblvCmpSpecFuns
 					strServDoc = ""
 					strBoundOfNextKind = ""
 					blnIsBoundVbl = False
-				ElseIf VB.Left(strNextKind, 1) = "$" Then
+				ElseIf VB.Left(strTokenKind, 1) = "$" Then
 					strParamName = Mid(arrSplitByKeyWord(i), 3, Len(arrSplitByKeyWord(i)) - 1)
-					If strNextKind = "$-" Then
+					If strTokenKind = "$-" Then
 						If strValidParams <> "" Then
 							' The list is wrapped in ";" for the caller as well, because the
 							' parameter is ByRef. A list that already starts with ";" is left
@@ -631,7 +631,7 @@ Partial Friend Class CblvCmpSpecFuns
 					blnIsBoundVbl = False
 					strUserGroup = ""
 					strServDoc = ""
-				ElseIf (strNextKind = "kw" And strObjXPath = "bound") Then
+				ElseIf (strTokenKind = "kw" And strObjXPath = "bound") Then
 					blnIsBoundVbl = True
 				Else
 					' Any other token is copied unchanged, and the pending in, join and user-group
