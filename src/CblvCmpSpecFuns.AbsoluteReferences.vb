@@ -171,8 +171,8 @@ SourceNotCompleted:
         'Ya znau chto eto uzhasno, no hotel bistro
         CheckXPathInFnArguments = ""
         Dim arrExpr() As String = Split(strExpression, "~")
-        ' intLenKomas is 0 or 1, the count of open brackets inside the tracked call.
-        Dim intI As Short, intLenKomas As Short
+        ' intOpenBrackets is 0 or 1 inside the tracked call.
+        Dim intI As Short, intOpenBrackets As Short
         ' Index 0 is skipped. Each token is a two-letter kind followed by its value, and only one
         ' sum/count/existNode call with one bracket level is tracked at a time.
         For intI = 1 To UBound(arrExpr)
@@ -186,7 +186,7 @@ SourceNotCompleted:
                         Select Case strRef
                             Case "sum", "count", "existNode"
                                 strLastFn = strRef
-                                intLenKomas = 0
+                                intOpenBrackets = 0
                             Case Else
                         End Select
                     Else
@@ -197,8 +197,8 @@ SourceNotCompleted:
                     If strLastFn <> "" Then
                         ' A second opening bracket inside a tracked call is an error. Brackets
                         ' outside a tracked call are ignored.
-                        If intLenKomas <= 0 Then
-                            intLenKomas = 1
+                        If intOpenBrackets <= 0 Then
+                            intOpenBrackets = 1
                         Else
                             strErrMessage = rpLang("CblvCmpSpecFuns", 44, 2, 1, False, "", False) & strLastFn & rpLang("CblvCmpSpecFuns", 44, 2, 2, False, "", False)
                             GoTo SetError
@@ -208,11 +208,11 @@ SourceNotCompleted:
                     If strLastFn <> "" Then
                         ' A closing bracket must match the single open one, and at least one
                         ' reference must have been seen before it.
-                        If intLenKomas <> 1 Then
+                        If intOpenBrackets <> 1 Then
                             strErrMessage = rpLang("CblvCmpSpecFuns", 44, 3, 1, False, "", False) & strLastFn
                             GoTo SetError
                         Else
-                            intLenKomas = 0
+                            intOpenBrackets = 0
                             If strLastRef = "" Then
                                 strErrMessage = rpLang("CblvCmpSpecFuns", 44, 3, 2, False, "", False) & strLastFn
                                 GoTo SetError
