@@ -57,7 +57,7 @@ Partial Class CblvCmpSpecFuns
             Or strName = "not" _
             Or strName = "transformation" Then
                 ' Зарезервированные слова
-                GoTo L_mnuResources
+                GoTo ReservedName
             ElseIf strName = "x_common" And blnRootArea Then
                 ' A root area may be named x_common without the character checks, so it stays
                 ' valid even when underscores are turned off.
@@ -156,7 +156,7 @@ Partial Class CblvCmpSpecFuns
         Exit Function
 
 ' Reached only for reserved words.
-L_mnuResources: 
+ReservedName: 
         IsNameValid = False
         With mobjError
             .ClassName = "CblvCmpSpecFuns"

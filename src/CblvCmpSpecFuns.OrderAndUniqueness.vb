@@ -79,14 +79,14 @@ Partial Friend Class CblvCmpSpecFuns
                         ' aborts with error 57, or the attribute is dropped and the element is
                         ' sorted like an unordered one.
                         If RpTransfer.rpSettings.AppSettings.StopOnUnvalidOrder Then
-                            GoTo Error01hrRpCsF
+                            GoTo InvalidOrder
                         Else
                             objActSelectOld.removeAttribute("order")
                         End If
                     End If
                 Else
                     If RpTransfer.rpSettings.AppSettings.StopOnUnvalidOrder Then
-                        GoTo Error01hrRpCsF
+                        GoTo InvalidOrder
                     Else
                         objActSelectOld.removeAttribute("order")
                     End If
@@ -181,8 +181,8 @@ Partial Friend Class CblvCmpSpecFuns
 
         Exit Function
 
-        '--------------------------------- Error01hrRpCsF -------------------------
-Error01hrRpCsF:
+        '--------------------------------- InvalidOrder -------------------------
+InvalidOrder:
 
         With mobjError
             .ClassName = "CblvCmpSpecFuns"
