@@ -13,7 +13,7 @@ Partial Friend Class CblvCmpSpecFuns
 		Dim blnHasBracket As Boolean
 		Dim blnSkipHere As Boolean
 		Dim blnInString As Boolean
-		Dim strBracketLevel As Short
+		Dim intBracketLevel As Short
 		Dim lngBeforeOperandStackIndex As Short
 		Dim blnNullOperandCount As Boolean
 		Dim blnJustBeforeOperator As Boolean
@@ -26,7 +26,7 @@ Partial Friend Class CblvCmpSpecFuns
 		Dim strOperandStack() As String
 		Dim strOperandTypeStack() As String
 		Dim strOperandSubTypeStack() As String
-		Dim strBracketStack() As Short
+		Dim intBracketStack() As Short
 		Dim strBeforeOperandRes() As String
 		Dim strCheckExpressSyntaxRet As String
 		Dim strExpressParts As String = ""
@@ -64,8 +64,8 @@ Partial Friend Class CblvCmpSpecFuns
 		ReDim strOperandStack(0)
 		ReDim strOperandTypeStack(0)
 		ReDim strOperandSubTypeStack(0)
-		ReDim strBracketStack(0)
-		strBracketStack(0) = 0
+		ReDim intBracketStack(0)
+		intBracketStack(0) = 0
 		' Text before the first "~" is ignored. An expression without any "~" runs neither loop
 		' and comes back as type "string" with no text.
 		strArrExp = Split(strExpress, "~")
@@ -82,7 +82,7 @@ Partial Friend Class CblvCmpSpecFuns
 				'inside string code
 				If strBeforeOperandType = "bracket" Or strBeforeOperandType = "predicate" Then
 					'look for end of part
-					If strBracketLevel = 1 And strPartCodeType = "br" Then
+					If intBracketLevel = 1 And strPartCodeType = "br" Then
 						'end of part reached
 						
 						blnInString = False
@@ -173,8 +173,8 @@ Partial Friend Class CblvCmpSpecFuns
 						
 						' Results of brackets, predicates and functions are marked -1, so they
 						' never receive the filter suffix.
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack)) = -1
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strExpressParts = ""
 						
@@ -183,19 +183,19 @@ Partial Friend Class CblvCmpSpecFuns
 						' A predicate starts at level 0, so its own opening bracket is not
 						' collected. A plain bracket starts at 1 because its "bl" part was the
 						' trigger.
-						If strBracketLevel Then
+						If intBracketLevel Then
 							strExpressParts = strExpressParts & "~" & strPartTextOrig
 						End If
 						
 						If strPartCodeType = "bl" Then
-							strBracketLevel = strBracketLevel + 1
+							intBracketLevel = intBracketLevel + 1
 						ElseIf strPartCodeType = "br" Then
-							strBracketLevel = strBracketLevel - 1
+							intBracketLevel = intBracketLevel - 1
 						End If
 					End If
 				ElseIf strBeforeOperandType = "function" Then
 					'look for end of function code
-					If strBracketLevel = 1 And strPartCodeType = "br" Then
+					If intBracketLevel = 1 And strPartCodeType = "br" Then
 						'end of expression reached
 						
 						blnInString = False
@@ -218,16 +218,16 @@ Partial Friend Class CblvCmpSpecFuns
 							blnHasBracket = True
 						End If
 						
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack)) = -1
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strExpressParts = ""
 					Else
 						strExpressParts = strExpressParts & "~" & strPartTextOrig
 						If strPartCodeType = "bl" Then
-							strBracketLevel = strBracketLevel + 1
+							intBracketLevel = intBracketLevel + 1
 						ElseIf strPartCodeType = "br" Then
-							strBracketLevel = strBracketLevel - 1
+							intBracketLevel = intBracketLevel - 1
 						End If
 					End If
 				ElseIf strBeforeOperandType = "brace" Then
@@ -264,8 +264,8 @@ Partial Friend Class CblvCmpSpecFuns
 							ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 							strOperandTypeStack(UBound(strOperandTypeStack)) = "operand"
 							ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-							ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-							strBracketStack(UBound(strBracketStack)) = 0
+							ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+							intBracketStack(UBound(intBracketStack)) = 0
 							Select Case strPartType 
 								Case "s"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "string"
@@ -273,11 +273,11 @@ Partial Friend Class CblvCmpSpecFuns
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "number"
 								Case "b"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "boolean"
-									Select Case strBracketStack(UBound(strBracketStack) - 1)
+									Select Case intBracketStack(UBound(intBracketStack) - 1)
 										Case -1
-											strBracketStack(UBound(strBracketStack)) = -1
+											intBracketStack(UBound(intBracketStack)) = -1
 										Case 0
-											strBracketStack(UBound(strBracketStack)) = 1
+											intBracketStack(UBound(intBracketStack)) = 1
 									End Select
 									blnHasBracket = True
 							End Select
@@ -304,8 +304,8 @@ Partial Friend Class CblvCmpSpecFuns
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operand"
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
 						strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = strBeforeOperandRes(0)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack)) = 0
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack)) = 0
 						blnInString = False
 						strExpressParts = ""
 					End If
@@ -319,11 +319,11 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
 						' A math operator sets its own entry and the one before it to -1, so an
 						' operand used in arithmetic never gets the filter suffix.
-						strBracketStack(UBound(strBracketStack) - 1) = -1
-						strBracketStack(UBound(strBracketStack)) = -1
+						intBracketStack(UBound(intBracketStack) - 1) = -1
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strOperandStack(UBound(strOperandStack)) = "~" & strPartTextOrig
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operator"
@@ -333,9 +333,9 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack) - 1) = -1
-						strBracketStack(UBound(strBracketStack)) = -1
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack) - 1) = -1
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strOperandStack(UBound(strOperandStack)) = "~" & strPartTextOrig
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operator"
@@ -389,9 +389,9 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack) - 1) = -1
-						strBracketStack(UBound(strBracketStack)) = -1
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack) - 1) = -1
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strOperandStack(UBound(strOperandStack)) = "~eq"
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operator"
@@ -410,12 +410,12 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack)) = 0
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack)) = 0
 						
 						' A logical operator flags the preceding entry 1 if it is still 0; that
 						' flag is what marks a bare boolean operand for the filter suffix.
-						If strBracketStack(UBound(strBracketStack) - 1) = 0 Then strBracketStack(UBound(strBracketStack) - 1) = 1
+						If intBracketStack(UBound(intBracketStack) - 1) = 0 Then intBracketStack(UBound(intBracketStack) - 1) = 1
 						strOperandStack(UBound(strOperandStack)) = "~" & strPartTextOrig
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operator"
 						strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "boolean"
@@ -425,9 +425,9 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack) - 1) = -1
-						strBracketStack(UBound(strBracketStack)) = -1
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack) - 1) = -1
+						intBracketStack(UBound(intBracketStack)) = -1
 						
 						strOperandStack(UBound(strOperandStack)) = "~" & strPartTextOrig
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operator"
@@ -453,31 +453,31 @@ Partial Friend Class CblvCmpSpecFuns
 							ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 							ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 							ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-							ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-							strBracketStack(UBound(strBracketStack)) = 0
+							ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+							intBracketStack(UBound(intBracketStack)) = 0
 							strOperandStack(UBound(strOperandStack)) = strOperandString & "~" & strPartTextOrig
 							strOperandString = ""
 							strOperandTypeStack(UBound(strOperandTypeStack)) = "operand"
 							Select Case strPartType 
 								Case "s"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "string"
-									strBracketStack(UBound(strBracketStack)) = -1
+									intBracketStack(UBound(intBracketStack)) = -1
 								Case "n", "a", "d", "t"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "number"
-									strBracketStack(UBound(strBracketStack)) = -1
+									intBracketStack(UBound(intBracketStack)) = -1
 								Case "b"
 									strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "boolean"
 									' Net effect: this entry becomes 1 after a 0 entry and -1 after
 									' a -1 entry. A following compare, math, join or assign operator
 									' resets it to -1.
-									If strBracketStack(UBound(strBracketStack) - 1) = 0 Then
-										strBracketStack(UBound(strBracketStack)) = 1
+									If intBracketStack(UBound(intBracketStack) - 1) = 0 Then
+										intBracketStack(UBound(intBracketStack)) = 1
 									End If
-									Select Case strBracketStack(UBound(strBracketStack) - 1)
+									Select Case intBracketStack(UBound(intBracketStack) - 1)
 										Case -1
-											strBracketStack(UBound(strBracketStack)) = -1
+											intBracketStack(UBound(intBracketStack)) = -1
 										Case 0
-											strBracketStack(UBound(strBracketStack)) = 1
+											intBracketStack(UBound(intBracketStack)) = 1
 									End Select
 									blnHasBracket = True
 							End Select
@@ -487,25 +487,25 @@ Partial Friend Class CblvCmpSpecFuns
 						ReDim Preserve strOperandStack(UBound(strOperandStack) + 1)
 						ReDim Preserve strOperandTypeStack(UBound(strOperandTypeStack) + 1)
 						ReDim Preserve strOperandSubTypeStack(UBound(strOperandSubTypeStack) + 1)
-						ReDim Preserve strBracketStack(UBound(strBracketStack) + 1)
-						strBracketStack(UBound(strBracketStack)) = 0
+						ReDim Preserve intBracketStack(UBound(intBracketStack) + 1)
+						intBracketStack(UBound(intBracketStack)) = 0
 						
 						strOperandStack(UBound(strOperandStack)) = "~" & strPartTextOrig
 						strOperandTypeStack(UBound(strOperandTypeStack)) = "operand"
 						Select Case strPartType 
 							Case "s"
 								strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "string"
-								strBracketStack(UBound(strBracketStack)) = -1
+								intBracketStack(UBound(intBracketStack)) = -1
 							Case "n", "e"
 								strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "number"
-								strBracketStack(UBound(strBracketStack)) = -1
+								intBracketStack(UBound(intBracketStack)) = -1
 							Case "t", "f"
 								strOperandSubTypeStack(UBound(strOperandSubTypeStack)) = "boolean"
-								Select Case strBracketStack(UBound(strBracketStack) - 1)
+								Select Case intBracketStack(UBound(intBracketStack) - 1)
 									Case -1
-										strBracketStack(UBound(strBracketStack)) = -1
+										intBracketStack(UBound(intBracketStack)) = -1
 									Case 0
-										strBracketStack(UBound(strBracketStack)) = 1
+										intBracketStack(UBound(intBracketStack)) = 1
 								End Select
 								blnHasBracket = True
 							Case "l"
@@ -529,12 +529,12 @@ Partial Friend Class CblvCmpSpecFuns
 									strCheckExpressSyntaxRet = rpLang("CblvCmpSpecFuns", 37, 2, 1, False, "", False)
 									GoTo CheckExpressSyntaxError
 								End If
-								strBracketStack(UBound(strBracketStack)) = -1
+								intBracketStack(UBound(intBracketStack)) = -1
 						End Select
 						
 					Case "b"
 						blnInString = True
-						strBracketLevel = 1
+						intBracketLevel = 1
 						strBeforeOperandType = "bracket"
 					Case "i"
 						' The "i" part is held and prepended to the next "a", "r" or "$" operand.
@@ -548,12 +548,12 @@ Partial Friend Class CblvCmpSpecFuns
 						blnInString = True
 						strBeforeOperandType = "function"
 						strExpressParts = "~" & strPartTextOrig
-						strBracketLevel = 0
+						intBracketLevel = 0
 					Case "p"
 						blnInString = True
 						strBeforeOperandType = "predicate"
 						strPredicateName = "~" & strPartTextOrig
-						strBracketLevel = 0
+						intBracketLevel = 0
 					Case "n"
 						' A null operator part adds no stack entry; it only requires
 						' blnNullOperValid.
@@ -593,7 +593,7 @@ Partial Friend Class CblvCmpSpecFuns
 		End If
 		
 		strBeforeOperandType = "start"
-		strBracketLevel = 0
+		intBracketLevel = 0
 		For lngCountParts = 1 To UBound(strOperandStack)
 			
 			Select Case strBeforeOperandType
@@ -611,20 +611,20 @@ Partial Friend Class CblvCmpSpecFuns
 							' matching boolean operator closes back to.
 							If blnHasBracket And blnSkipHere And blnInsertBrackets Then
 								'math done after string functions (bracket level + 1)
-								lngBeforeOperandStackIndex = strBracketLevel
+								lngBeforeOperandStackIndex = intBracketLevel
 								
 								strOperandStack(lngCountParts) = "~bl" & strOperandStack(lngCountParts)
-								strBracketLevel = strBracketLevel + 1
+								intBracketLevel = intBracketLevel + 1
 								
 							End If
 							strBeforeOperandType = "string"
 						Case "number"
 							If blnHasBracket And blnSkipHere And blnInsertBrackets Then
 								'math done after string functions (bracket level + 1)
-								lngBeforeOperandStackIndex = strBracketLevel
+								lngBeforeOperandStackIndex = intBracketLevel
 								
 								strOperandStack(lngCountParts) = "~bl" & strOperandStack(lngCountParts)
-								strBracketLevel = strBracketLevel + 1
+								intBracketLevel = intBracketLevel + 1
 								
 							End If
 							strBeforeOperandType = "math"
@@ -636,11 +636,11 @@ Partial Friend Class CblvCmpSpecFuns
 							' In admin and source filters, an operand flagged 1 is a boolean
 							' standing alone between logical operators. It is turned into an
 							' explicit comparison with the boolean value vt.
-							If blnIsFilter And strBracketStack(lngCountParts) = 1 Then
+							If blnIsFilter And intBracketStack(lngCountParts) = 1 Then
 								'operand must be the start of a path 
 								
 								strOperandStack(lngCountParts) = strOperandStack(lngCountParts) & "~ce~vt"
-								strBracketStack(lngCountParts) = -1
+								intBracketStack(lngCountParts) = -1
 								
 							End If
 					End Select
@@ -671,13 +671,13 @@ Partial Friend Class CblvCmpSpecFuns
 								' Math precedence uses the same scheme: operator codes ending in
 								' "p" or "m" are low and all others are high. Example: a low b
 								' high c low d becomes a low (b high c) low d. A leading high run,
-								' as in a high b low c, becomes (a high b) low c. strBracketLevel
+								' as in a high b low c, becomes (a high b) low c. intBracketLevel
 								' does not change there because both brackets are added at once.
 								If Right(strOperandStack(lngCountParts), 1) = "p" Or Right(strOperandStack(lngCountParts), 1) = "m" Then
 									If strOperatorType = "high" Then
 										If blnNullOperandCount Then
 											strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-											strBracketLevel = strBracketLevel - 1
+											intBracketLevel = intBracketLevel - 1
 										Else
 											If blnInsertBrackets Then
 												strOperandStack(lngNullOperandOperatorPosition) = "~bl" & strOperandStack(lngNullOperandOperatorPosition)
@@ -691,7 +691,7 @@ Partial Friend Class CblvCmpSpecFuns
 									If strOperatorType = "low" And blnInsertBrackets Then
 										strOperandStack(lngCountParts - 1) = "~bl" & strOperandStack(lngCountParts - 1)
 										
-										strBracketLevel = strBracketLevel + 1
+										intBracketLevel = intBracketLevel + 1
 										blnNullOperandCount = True
 									End If
 									strOperatorType = "high"
@@ -709,7 +709,7 @@ Partial Friend Class CblvCmpSpecFuns
 										
 										strOperandStack(lngNullOperandOperatorPosition) = "~bl" & strOperandStack(lngNullOperandOperatorPosition)
 									End If
-									strBracketLevel = strBracketLevel + 1
+									intBracketLevel = intBracketLevel + 1
 									blnResultHasBoth = True
 								End If
 							Case "string"
@@ -739,12 +739,12 @@ Partial Friend Class CblvCmpSpecFuns
 								End If
 								If blnNullOperandCount Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 									blnNullOperandCount = False
 								End If
 								If blnResultHasBoth Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 									blnResultHasBoth = False
 								End If
 								blnHasCompare = True
@@ -770,18 +770,18 @@ Partial Friend Class CblvCmpSpecFuns
 								If blnNullOperandCount Then
 									
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 									blnNullOperandCount = False
 								End If
 								If blnInsertBrackets Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 								End If
 								' Closes every bracket opened since this term began, so the
 								' boolean operator sits at the recorded level.
-								While strBracketLevel > lngBeforeOperandStackIndex
+								While intBracketLevel > lngBeforeOperandStackIndex
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 								End While
 								blnOperandStart = True
 								blnHasCompare = False
@@ -821,7 +821,7 @@ Partial Friend Class CblvCmpSpecFuns
 										
 										strOperandStack(lngNullOperandOperatorPosition) = "~bl" & strOperandStack(lngNullOperandOperatorPosition)
 									End If
-									strBracketLevel = strBracketLevel + 1
+									intBracketLevel = intBracketLevel + 1
 									blnResultHasBoth = True
 								End If
 							Case "number"
@@ -849,7 +849,7 @@ Partial Friend Class CblvCmpSpecFuns
 								End If
 								If blnResultHasBoth Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 									blnResultHasBoth = False
 								End If
 								blnHasCompare = True
@@ -874,11 +874,11 @@ Partial Friend Class CblvCmpSpecFuns
 								End If
 								If blnInsertBrackets Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 								End If
-								While strBracketLevel > lngBeforeOperandStackIndex
+								While intBracketLevel > lngBeforeOperandStackIndex
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 								End While
 								blnOperandStart = True
 								blnHasCompare = False
@@ -899,19 +899,19 @@ Partial Friend Class CblvCmpSpecFuns
 					If strOperandTypeStack(lngCountParts) = "operand" Then
 						Select Case strOperandSubTypeStack(lngCountParts)
 							Case "boolean"
-								If blnIsFilter And strBracketStack(lngCountParts) = 1 Then
+								If blnIsFilter And intBracketStack(lngCountParts) = 1 Then
 									'operand must be the start of a path 
 									
 									strOperandStack(lngCountParts) = strOperandStack(lngCountParts) & "~ce~vt"
-									strBracketStack(lngCountParts) = -1
+									intBracketStack(lngCountParts) = -1
 								End If
 							Case "number"
 								'math term is only allowed if bracket follows, otherwise: math operator is missing
 								If strOperandStack(lngCountParts) <> "~ve" Then
 									If blnInsertBrackets Then
-										lngBeforeOperandStackIndex = strBracketLevel
+										lngBeforeOperandStackIndex = intBracketLevel
 										strOperandStack(lngCountParts) = "~bl" & strOperandStack(lngCountParts)
-										strBracketLevel = strBracketLevel + 1
+										intBracketLevel = intBracketLevel + 1
 									End If
 									strBeforeOperandType = "math"
 									lngNullOperandOperatorPosition = lngCountParts
@@ -922,9 +922,9 @@ Partial Friend Class CblvCmpSpecFuns
 								
 								'string term is only allowed if bracket follows, otherwise: string operator is missing
 								If blnInsertBrackets Then
-									lngBeforeOperandStackIndex = strBracketLevel
+									lngBeforeOperandStackIndex = intBracketLevel
 									strOperandStack(lngCountParts) = "~bl" & strOperandStack(lngCountParts)
-									strBracketLevel = strBracketLevel + 1
+									intBracketLevel = intBracketLevel + 1
 								End If
 								strBeforeOperandType = "string"
 								lngNullOperandOperatorPosition = lngCountParts
@@ -950,7 +950,7 @@ Partial Friend Class CblvCmpSpecFuns
 								End If
 								If blnResultHasBoth Then
 									strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-									strBracketLevel = strBracketLevel - 1
+									intBracketLevel = intBracketLevel - 1
 									blnResultHasBoth = False
 								End If
 								blnHasCompare = True
@@ -976,7 +976,7 @@ Partial Friend Class CblvCmpSpecFuns
 					If strLogicalOperatorType = "high" Then
 						If blnJustBeforeOperator Then
 							strOperandStack(lngCountParts - 1) = strOperandStack(lngCountParts - 1) & "~br"
-							strBracketLevel = strBracketLevel - 1
+							intBracketLevel = intBracketLevel - 1
 						Else
 							If blnInsertBrackets Then
 								strOperandStack(1) = "~bl" & strOperandStack(1)
@@ -989,7 +989,7 @@ Partial Friend Class CblvCmpSpecFuns
 				Else
 					If strLogicalOperatorType = "low" And blnInsertBrackets Then
 						strOperandStack(lngOperatorPositionBeforeJust) = "~bl" & strOperandStack(lngOperatorPositionBeforeJust)
-						strBracketLevel = strBracketLevel + 1
+						intBracketLevel = intBracketLevel + 1
 						blnJustBeforeOperator = True
 					End If
 					strLogicalOperatorType = "high"
@@ -1013,8 +1013,8 @@ Partial Friend Class CblvCmpSpecFuns
 		Next 
 		
 		strPartsCombined = ""
-		For lngCountParts = 1 To UBound(strBracketStack)
-			strPartsCombined += IIf(lngCountParts > 1, ", ", "") & CStr(strBracketStack(lngCountParts))
+		For lngCountParts = 1 To UBound(intBracketStack)
+			strPartsCombined += IIf(lngCountParts > 1, ", ", "") & CStr(intBracketStack(lngCountParts))
 		Next 
 		
 		' Any compare, boolean or logical part makes the result boolean. Otherwise the final state
@@ -1028,7 +1028,7 @@ Partial Friend Class CblvCmpSpecFuns
 		End If
 		
 		' Closes brackets still open at the end, such as one opened for a high-precedence run.
-		For lngCountParts = 1 To strBracketLevel
+		For lngCountParts = 1 To intBracketLevel
 			strBeforeOperandString(1) = strBeforeOperandString(1) & "~br"
 		Next 
 		' Element 0 holds the type and element 1 the rewritten expression text.

@@ -143,7 +143,7 @@ Partial Friend Class CblvCmpSpecFuns
 					strNewFuncExpression = "~fn" & strFuncName & "~bl"
 					arrArguments = Split(",", ",")
 					
-					Dim strBracketFound As Boolean
+					Dim blnBracketFound As Boolean
 					
 					' Index 0 is the text before the first tilde, 1 the function name and 2 the
 					' opening bracket already written as "~bl".
@@ -163,9 +163,9 @@ Partial Friend Class CblvCmpSpecFuns
 									strSyntaxError = rpLang("CblvCmpSpecFuns", 39, 15, 1, False, "", False)
 									GoTo CheckFuncSyntax_err
 								Else
-									strBracketFound = True
+									blnBracketFound = True
 									strNewFuncExpression = strNewFuncExpression & "~br"
-									' Ends the scan; strBracketFound then skips the trailing
+									' Ends the scan; blnBracketFound then skips the trailing
 									' required-argument check.
 									Exit For
 								End If
@@ -251,7 +251,7 @@ Partial Friend Class CblvCmpSpecFuns
 					' Required arguments after the last one supplied are missing. For example,
 					' with one argument and no separator, any required argument at position 2 or
 					' later fails. An empty call already checked all of them.
-					If (objFuncDef.selectNodes("./fns:argument[position() > " & intDcCount + 1 & "][translate(@required, 'TRUEFALS', 'truefals')='true']").length > 0) And Not strBracketFound Then
+					If (objFuncDef.selectNodes("./fns:argument[position() > " & intDcCount + 1 & "][translate(@required, 'TRUEFALS', 'truefals')='true']").length > 0) And Not blnBracketFound Then
 						strSyntaxError = rpLang("CblvCmpSpecFuns", 40, 5, 1, False, "", False)
 						GoTo CheckFuncSyntax_err
 					Else

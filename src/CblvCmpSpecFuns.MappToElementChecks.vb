@@ -23,7 +23,7 @@ Partial Class CblvCmpSpecFuns
         Dim strOutputOnAttrList As String
         Dim strAppSplit As String
         Dim strDocSplit As String
-        Dim blnInitSecrecyLev As String
+        Dim strInitSecrecyLev As String
         Dim strTagValue As String
         Dim strSegmentAttrValue As String
         Dim strSecrecyLevAttrList As String
@@ -42,12 +42,12 @@ Partial Class CblvCmpSpecFuns
         Dim strOutputParamsAttrList As String
         Dim strInputParamsAttrList As String
         Dim strSectionSecrecyValue As String
-        Dim blnInitDocSection As String
+        Dim strInitDocSection As String
         Dim strMappToAppSection As String
         Dim strMappSection As String
         Dim strReleaseSection As String
         Dim strMappReleaseLev As String
-        Dim blnInitDocSecrecy As String
+        Dim strInitDocSecrecy As String
         Dim strMappToAppOutputOn As String
         Dim strMappOutputOn As String
         Dim strMappToAppInputOn As String
@@ -154,7 +154,7 @@ Partial Class CblvCmpSpecFuns
             '-- We process the secrecy-lev attribute.
 
             ' This is the secrecy-lev of the segment node.
-            blnInitSecrecyLev = rpU.GetAttribute(objSegmentElem, "secrecy-lev")
+            strInitSecrecyLev = rpU.GetAttribute(objSegmentElem, "secrecy-lev")
 
             ' This is the secrecy-lev of the node mapp-to.
             strMappToAppSecrecy = rpU.GetAttribute(objMappToElem, "secrecy-lev")
@@ -164,7 +164,7 @@ Partial Class CblvCmpSpecFuns
 
             ' This function assigns a value to the attribute secrecy-lev
             ' of the node mapp-to.
-            strMappToAppSecrecyLev = CreateStrSecrecyLev(blnInitSecrecyLev, strMappToAppSecrecy, rpSettings.AppSettings.InitDocumentSecrecyLev, "", "", "")
+            strMappToAppSecrecyLev = CreateStrSecrecyLev(strInitSecrecyLev, strMappToAppSecrecy, rpSettings.AppSettings.InitDocumentSecrecyLev, "", "", "")
 
             ' The secrecy-lev is written back before the section is computed, because the section
             ' step reads the already resolved secrecy-lev of this mapp-to.
@@ -173,7 +173,7 @@ Partial Class CblvCmpSpecFuns
             '-- We process the section attribute.
 
             ' Read the initial section attribute from the segment.
-            blnInitDocSection = rpU.GetAttribute(objSegmentElem, "section")
+            strInitDocSection = rpU.GetAttribute(objSegmentElem, "section")
             ' Read the secrecy-lev attribute from the mapp-to.
             strSectionSecrecyValue = rpU.GetAttribute(objMappToElem, "secrecy-lev")
 
@@ -181,7 +181,7 @@ Partial Class CblvCmpSpecFuns
             strMappToAppSection = rpU.GetAttribute(objMappToElem, "section")
 
             ' This function assigns some values to the section attribute of the node mapp-to.
-            strMappSection = CreateStrSection(blnInitDocSection, strMappToAppSection, rpSettings.AppSettings.InitDocumentSection, strSectionSecrecyValue, "", "", "", False, "", "", "", "")
+            strMappSection = CreateStrSection(strInitDocSection, strMappToAppSection, rpSettings.AppSettings.InitDocumentSection, strSectionSecrecyValue, "", "", "", False, "", "", "", "")
 
             rpU.SetFullAttribute(objMappToElem, "section", strMappSection, False, False, 0)
 
@@ -299,7 +299,7 @@ ErrHandler:
         Dim strTemp() As String
         Dim sLast As String
         Dim sMiddle As String
-        Dim strAttrRefValue As String, strOwnerDefAppElem As IXMLDOMElement
+        Dim strAttrRefValue As String, objMappToParentElm As IXMLDOMElement
         Dim objAttNodelist As IXMLDOMNodeList, i As Short
         Dim blnProcessWithOutput As Boolean
 
@@ -311,7 +311,7 @@ ErrHandler:
             Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 13, 4, 1, False, "", False))
         End If
 
-        strOwnerDefAppElem = objMappToElm.parentNode
+        objMappToParentElm = objMappToElm.parentNode
 
         '-- If we enter here, we can split an element.
         strTemp = Split(strAttrRefValue, ":", 3)
@@ -367,7 +367,7 @@ ErrHandler:
             '-- copied from the original mapp-to element.
             For Each objSplittedAppElem In objNodeList
 
-                objSplittedMappTo = rpU.InsertElm(strOwnerDefAppElem, "mapp-to", False, Nothing, "", False)
+                objSplittedMappTo = rpU.InsertElm(objMappToParentElm, "mapp-to", False, Nothing, "", False)
                 ' Each new ref uses the purpose of the matched mapp-to-app. For example,
                 ' "app1::/seg" with two matches becomes ":P1:/seg" and ":P2:/seg".
                 objSplittedMappTo.setAttribute("ref", ":" & rpU.GetAttribute(objSplittedAppElem, "purpose") & ":" & sLast)
@@ -391,7 +391,7 @@ ErrHandler:
 
             ' The original is removed only after the loop, because its attributes are read for
             ' every copy.
-            strOwnerDefAppElem.removeChild(objMappToElm)
+            objMappToParentElm.removeChild(objMappToElm)
 
         End If
 
@@ -431,7 +431,7 @@ ErrHandler:
         Dim strTempRef() As String
         Dim sLast As String
         Dim sMiddle As String
-        Dim strAttrRefValue As String, strOwnerDefAppElem As IXMLDOMElement
+        Dim strAttrRefValue As String, objMappToParentElm As IXMLDOMElement
         Dim objAttNodelist As IXMLDOMNodeList, i As Short
         Dim blnRelativeRef As Boolean
         Dim blnExecuted As Boolean
@@ -444,7 +444,7 @@ ErrHandler:
             Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 13, 10, 1, False, "", False))
         End If
 
-        strOwnerDefAppElem = objMappToElm.parentNode
+        objMappToParentElm = objMappToElm.parentNode
 
         '-- If we enter here, we can split an element.
         strTemp = Split(strAttrRefValue, ":", 3)
@@ -475,7 +475,7 @@ ErrHandler:
             Case "."
                 ' A "." path is relative to the enclosing area, so the element holding this
                 ' mapp-to must sit directly under an area.
-                If Not strOwnerDefAppElem.parentNode.nodeName = "area" Then
+                If Not objMappToParentElm.parentNode.nodeName = "area" Then
 
                     Err.Raise(1, "", rpLang("CblvCmpSpecFuns", 13, 14, 1, False, "", False))
 
@@ -483,7 +483,7 @@ ErrHandler:
 
                 ' The candidates are the area's own mapp-to elements with the same purpose and an
                 ' absolute path. Each one gives a base path for the relative one.
-                objNodeList = strOwnerDefAppElem.parentNode.selectNodes("mapp-to[starts-with(@ref, ':" & sMiddle & ":/')]")
+                objNodeList = objMappToParentElm.parentNode.selectNodes("mapp-to[starts-with(@ref, ':" & sMiddle & ":/')]")
 
                 SplitMappToByRelRef = "split"
 
@@ -527,7 +527,7 @@ ErrHandler:
 
             ' The copy is inserted before it is resolved, because GetExternalResRef compares
             ' against the copy's parent and writes dad-info to it.
-            objSplittedMappTo = rpU.InsertElm(strOwnerDefAppElem, "mapp-to", False, Nothing, "", False)
+            objSplittedMappTo = rpU.InsertElm(objMappToParentElm, "mapp-to", False, Nothing, "", False)
             If GetExternalResRef(sMiddle, strTempRef(2) & "/" & sLast, objOwnerDefElem, objSplittedMappTo) Then
 
                 blnExecuted = True
@@ -547,7 +547,7 @@ ErrHandler:
             Else
 
                 ' A copy whose path does not resolve is dropped, so no half-built mapp-to remains.
-                strOwnerDefAppElem.removeChild(objSplittedMappTo)
+                objMappToParentElm.removeChild(objSplittedMappTo)
 
             End If
 
@@ -564,7 +564,7 @@ ErrHandler:
         End If
 
         ' The original is removed only when at least one copy took its place.
-        strOwnerDefAppElem.removeChild(objMappToElm)
+        objMappToParentElm.removeChild(objMappToElm)
 
         SplitMappToByRelRef = "split"
 
