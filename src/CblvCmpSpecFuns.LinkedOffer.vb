@@ -26,15 +26,15 @@ Partial Friend Class CblvCmpSpecFuns
         Dim strPrnKeyWord As String
         Dim blnFirstBreak As Boolean
         Dim objCurNode As MSXML2.IXMLDOMElement
-        Dim strDocumentType As String
+        Dim strLinkedOffer As String
 
         CreateStrLinkedOffer = ""
 
-        strDocumentType = Trim(RpTransfer.rpU.GetAttribute(objSegmElem, "linked-offer"))
+        strLinkedOffer = Trim(RpTransfer.rpU.GetAttribute(objSegmElem, "linked-offer"))
 
-        If strDocumentType = "" Then Exit Function
+        If strLinkedOffer = "" Then Exit Function
 
-        arrUnits = RpTransfer.rXdU.ApposSenseSplitingParts(strDocumentType, "", "")
+        arrUnits = RpTransfer.rXdU.ApposSenseSplitingParts(strLinkedOffer, "", "")
 
         objSegmRootDefElem = RpTransfer.rXdU.GetOwnerDefNode(objSegmElem, False)
 
@@ -226,7 +226,7 @@ Partial Friend Class CblvCmpSpecFuns
                         ' PrepareExpression reports failure through mobjError, not Err, so it is
                         ' checked here and the original setting is returned.
                         If mobjError.Number Then
-                            CreateStrLinkedOffer = strDocumentType
+                            CreateStrLinkedOffer = strLinkedOffer
                             Exit Function
                         End If
                     End If
@@ -260,7 +260,7 @@ ErrorHandler:
             .ProcedureName = "CreateStrLinkedOffer"
         End With
 
-        CreateStrLinkedOffer = strDocumentType
+        CreateStrLinkedOffer = strLinkedOffer
 
         On Error GoTo 0
 
