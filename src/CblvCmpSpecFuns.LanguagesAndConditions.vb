@@ -213,7 +213,7 @@ err_label:
     Public Function CreateStrAppearIf(ByVal strSegmentAttribute As String, ByRef objSegmentElm As MSXML2.IXMLDOMElement, ByRef strSegmentContext As String, Optional ByRef blnInViewDoc As Boolean = False, Optional ByRef blnReCheck As Boolean = False) As String
         '02.12.2013 - appear-infl of action
         '17.07.2013 - inserting appear-infl= of document-level
-        '12.10.2012 - iss373: just recheck the attribute (strSegmentAttribute), if it's an xpath 
+        '12.10.2012 - just recheck the attribute (strSegmentAttribute), if it's an xpath 
 
         Dim strTmp As String
 
@@ -258,7 +258,6 @@ err_label:
     ) As String
         '02.12.2013 - edit-infl of action
         '17.07.2013 - inserting edit-infl= of document-level
-        '16.04.2013 - changes on it-0465 in the file
         Dim strXPathSegmentAttribute As String
 
         If strSegmentAttribute = "" Or Left(strSegmentAttribute, 1) = "~" Then
@@ -315,7 +314,7 @@ err_label:
     ''' returned.
     ''' </summary>
     Public Function CreateStrConcept(ByRef objSegmentElm As MSXML2.IXMLDOMElement, Optional ByRef strSourceAttribute As String = "") As String
-        '20.07.2016 - iss918neu: if ns is set in concept, must be set in parent structure as well
+        '20.07.2016 - if ns is set in concept, must be set in parent structure as well
         '20.12.2013 - for pre-5 version fix maximum permitted concept
         Dim strConcept As String
         Dim strConceptParent As String
@@ -397,7 +396,7 @@ err_label:
                     Case "area"
                         CreateStrDescr = rpSettings.AppSettings.InitAreaDesc
                     Case "element"
-                        CreateStrDescr = rpSettings.AppSettings.InitElemDesc '140806a.bug
+                        CreateStrDescr = rpSettings.AppSettings.InitElemDesc
                     Case "text"
                         CreateStrDescr = rpSettings.AppSettings.InitTextDesc
                     Case "action"
