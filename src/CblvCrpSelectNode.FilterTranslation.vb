@@ -165,10 +165,10 @@ Partial Class CblvCrpSelectNode
 				Case "a", "r"   'ref or attrib
 					Dim objFromNd As MSXML2.IXMLDOMElement
 
-					strFieldNm = CStr(rpU.SubstrAfterLast(strItem, "/@"))
-					strNextItem = CStr(rpU.GetArrItemText(intItems, intItmNbr + 1))
+					strFieldNm = rpU.SubstrAfterLast(strItem, "/@")
+					strNextItem = rpU.GetArrItemText(intItems, intItmNbr + 1)
 					If strFieldNm <> "" Then
-						strItem = CStr(rpU.SubstrBeforeLast(strItem, "/@"))
+						strItem = rpU.SubstrBeforeLast(strItem, "/@")
 					End If
 					' References take this path after an "in" item, after an exists block, when
 					' the owner acts as foreign, while foreign refs are pending, or when followed
