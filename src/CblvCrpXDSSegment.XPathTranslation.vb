@@ -31,7 +31,6 @@ Partial Friend Class CblvCrpXDSSegment
         Dim strXPathOut As String
         Dim blnIsValue As Boolean
         Dim strRefRel As String
-        Dim InsertingVar As String
 
         strXPathOut = ""
         TranslateFilterToXPath = ""
@@ -47,8 +46,7 @@ Partial Friend Class CblvCrpXDSSegment
         ' becomes one script variable.
         If Not blnIsValue And InStr(1, strRcgExpress, "~in",
                 CompareMethod.Text) <= 0 Then
-            InsertingVar = rpU.TranslateExprToJS(strRcgExpress, "filter", "")
-            strVarExpress = InsertVarNd(InsertingVar)
+            strVarExpress = InsertVarNd(rpU.TranslateExprToJS(strRcgExpress, "filter", ""))
             TranslateFilterToXPath = strVarExpress
             Exit Function
         End If
@@ -118,9 +116,8 @@ Partial Friend Class CblvCrpXDSSegment
 
                         strXPathOut = strXPathOut + strRefRel
                     Else
-                        InsertingVar = rpU.TranslateExprToJS("~" +
-                                strCurSpcEl, "filter", "")
-                        strVarExpress = InsertVarNd(InsertingVar)
+                        strVarExpress = InsertVarNd(rpU.TranslateExprToJS("~" +
+                                strCurSpcEl, "filter", ""))
                         strXPathOut = strXPathOut + strVarExpress
                     End If
                 Case "v"
@@ -234,14 +231,12 @@ Partial Friend Class CblvCrpXDSSegment
         Dim strCurSpcEl As String, astrRcgArr() As String
         Dim strXPathOut As String
         Dim strVarExpress As String
-        Dim InsertingVar As String
 
         Dim aintCurItem As Short
 
         If InStr(1, strFnExpress, "~in",
                 CompareMethod.Text) <= 0 Then
-            InsertingVar = rpU.TranslateExprToJS(strFnExpress, "filter", "")
-            strVarExpress = InsertVarNd(InsertingVar)
+            strVarExpress = InsertVarNd(rpU.TranslateExprToJS(strFnExpress, "filter", ""))
             TranslateFunctnToXPath = strVarExpress
             Exit Function
         End If
