@@ -138,7 +138,7 @@ Partial Class CblvCrpXDSSegment
                             ' Duplicates are detected by a case-insensitive search for the whole
                             ' entry in the list built so far, so each outside reference is listed
                             ' once in mlt-infl.
-                            If InStr(1, ";" & strInflList & ";", ";" & arrstrOldInfl(intInflNum) & ";", 1) = 0 Then
+                            If InStr(1, ";" & strInflList & ";", ";" & arrstrOldInfl(intInflNum) & ";", CompareMethod.Text) = 0 Then
                                 strInflList = strInflList & _
                                     IIf(strInflList = "", "", ";") & _
                                     arrstrOldInfl(intInflNum)
