@@ -64,7 +64,7 @@ Partial Friend Class CblvCrpDocEnclosure
     Private Sub CreateDuplicityReds(ByRef strRoleFolder As String)
         '++++++++++++++++++++++++++++++++++++++++++++++++++++
 
-        Const RtYN As String = "__attachs"
+        Const AttachsQueryType As String = "__attachs"
 
         Dim objSelNodes As New CblvCrpSelectNode
         Dim ndlFinSel As MSXML2.IXMLDOMNodeList
@@ -113,7 +113,7 @@ Partial Friend Class CblvCrpDocEnclosure
         ' both dad-id and id.
         If Not objDadFin Is Nothing Then
             objSerFin = rpU.InsertElm(objSqlSelect, "select", False, Nothing, "", False)
-            objSerFin.setAttribute("type", RtYN)
+            objSerFin.setAttribute("type", AttachsQueryType)
             objSerFin.text = _
                 "SELECT tdk as 'key', psk as 'arraykey', " & _
                 " '" & objDadFin.getAttribute("dad-id") & "' as 'arrayid', '" & objDadFin.getAttribute("id") & "' as 'fieldid', " & _
