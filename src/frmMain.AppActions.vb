@@ -370,15 +370,15 @@ Partial Friend Class frmMain
     End Function
     
     Function OpenLastAppSettings(ByRef intIndex As Short) As Boolean
-        Dim strERm As String
+        Dim strSettFileWay As String
         ' An empty path means there is no stored entry for intIndex. The function also returns
         ' False when OpeningAppSettings fails.
-        strERm = rpData.InitGetLastAppSettFileWay(intIndex)
-        If strERm = "" Then
+        strSettFileWay = rpData.InitGetLastAppSettFileWay(intIndex)
+        If strSettFileWay = "" Then
             MsgBox(rpLang("frmMain", 3, 6, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
             OpenLastAppSettings = False
         Else
-            If OpeningAppSettings(strERm) Then
+            If OpeningAppSettings(strSettFileWay) Then
                 OpenLastAppSettings = True
             End If
         End If

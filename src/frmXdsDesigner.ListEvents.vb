@@ -153,13 +153,12 @@ Partial Friend Class frmXdsDesigner
 	Private Sub lstFndList_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles lstFndList.KeyUp
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		Const ctFndDeletion As String = "frmXdsDesigner"
 		
         ' Here Delete asks for confirmation before removing the element. This handler does not
         ' call SetNewEvent and has no DsgDrivs guard.
         If KeyCode = System.Windows.Forms.Keys.Delete Then
             ' The prompt text comes from rpLang, keyed by the form name.
-            If MsgBox(RpTransfer.rpLang(ctFndDeletion, 1, 5, 1, False, "", False), vbYesNo) = vbYes Then
+            If MsgBox(RpTransfer.rpLang(msClassName, 1, 5, 1, False, "", False), vbYesNo) = vbYes Then
                 If mobjDsg.EdtRemoveElem(GetItemElem(lstFndList, mobjFndNdLst, False)) Then
                     RefreshAllOf(True, True, False, False, False, False, False, False, False, False, True)
                 End If
@@ -273,10 +272,9 @@ Partial Friend Class frmXdsDesigner
 	Private Sub lstChgList_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles lstChgList.KeyUp
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		Const ctChgsDeletion As String = "frmXdsDesigner"
 
         If KeyCode = System.Windows.Forms.Keys.Delete Then
-            If MsgBox(RpTransfer.rpLang(ctChgsDeletion, 1, 6, 1, False, "", False), vbYesNo) = vbYes Then
+            If MsgBox(RpTransfer.rpLang(msClassName, 1, 6, 1, False, "", False), vbYesNo) = vbYes Then
                 If mobjDsg.EdtRemoveElem(GetItemElem(lstChgList, mobjChgNdLst, True)) Then
                     RefreshAllOf(True, True, False, False, False, False, False, False, False, False, True)
                 End If

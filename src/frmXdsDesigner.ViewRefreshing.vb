@@ -621,19 +621,19 @@ FndInnerEndFnd:
     End Sub
     Private Sub RefreshChgView(ByVal blnSetNdList As Boolean)
 
-        Dim blnXhm As Boolean
+        Dim blnSavedDrivs As Boolean
 
         If Not WinListsDisplayChanged Then Exit Sub 'for vbmCreatedBoost
 
         If blnSetNdList Then mobjChgNdLst = mobjDsg.ChgNdLst
         FullfilListBy(lstChgList, mobjChgNdLst)
 
-        blnXhm = DsgDrivs
+        blnSavedDrivs = DsgDrivs
         DsgDrivs = False
         ' Only the setting value "true", in any case, checks the box. DsgDrivs is cleared
         ' meanwhile.
         Me.chkChgDefsOnly.CheckState = IIf(GetSetting_Renamed("window/other/@only-def-chngs") = "true", 1, 0)
-        DsgDrivs = blnXhm
+        DsgDrivs = blnSavedDrivs
 
     End Sub
     Private Sub RefreshTools()
