@@ -80,20 +80,16 @@ Partial Friend Class frmXdsDesigner
     Private Sub EditClonedDefsList()
         Dim objDfs As New CdatXDS
         Dim strDsgHistID As String
-        Dim strRef As String
         strDsgHistID = mobjDsg.GetOwnerXdsDestination(Nothing)
         If Not rpSettings.AppSettings.VersionsCloned Then
-            strRef = "frmXdsDesigner"
-            MsgBox(rpLang(strRef, 6, 6, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
+            MsgBox(rpLang("frmXdsDesigner", 6, 6, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
             Exit Sub
         End If
         If strDsgHistID = "" Then
-            strRef = "frmXdsDesigner"
-            MsgBox(rpLang(strRef, 6, 8, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
+            MsgBox(rpLang("frmXdsDesigner", 6, 8, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
             Exit Sub
         End If
-        strRef = "frmXdsDesigner"
-        If MsgBox(rpLang(strRef, 6, 7, 1, False, "", False), MsgBoxStyle.YesNo, rpData.Caption) <> MsgBoxResult.Yes Then
+        If MsgBox(rpLang("frmXdsDesigner", 6, 7, 1, False, "", False), MsgBoxStyle.YesNo, rpData.Caption) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
         mblnWaitForXLoad = True
@@ -139,12 +135,10 @@ Partial Friend Class frmXdsDesigner
     ''' </summary>
     Private Sub StartPropertyInserting(Optional ByRef intShowAtIndex As Short = 0)
         Dim objNdLst As IXMLDOMNodeList
-        Dim strRef As String
         If intShowAtIndex < 0 Then Exit Sub
         If mintNewPropIdx >= 0 Then Exit Sub
         If intShowAtIndex > 17 Or mintNewPropIdx > 17 Then
-            strRef = "frmXdsDesigner"
-            MsgBox(rpLang(strRef, 1, 8, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
+            MsgBox(rpLang("frmXdsDesigner", 1, 8, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption)
             Exit Sub
         End If
         objNdLst = mobjDsg.GetNewPropertyNdLst(Nothing)
