@@ -128,9 +128,9 @@ Partial Friend Class frmAppSettsDetail
         ' a second time would list every entry twice. The server-type and icon lists filled
         ' further down work the same way, with three and ten entries. CStr on the literal gives
         ' the same string the other calls pass directly.
-        cmbInvElStandLen.Items.AddRange(New Object() {rpLang(CStr("frmAppSettsDetail"), 51, 59, 1, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 59, 2, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 59, 3, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 59, 4, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 59, 5, False, "", False)})
+        cmbInvElStandLen.Items.AddRange(New Object() {rpLang("frmAppSettsDetail", 51, 59, 1, False, "", False), rpLang("frmAppSettsDetail", 51, 59, 2, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 59, 3, False, "", False), rpLang("frmAppSettsDetail", 51, 59, 4, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 59, 5, False, "", False)})
         ToolTip1.SetToolTip(cmbInvElStandLen, rpLang("frmAppSettsDetail", 51, 60, 1, False, "", False))
 
         ' Customer's Customization
@@ -272,8 +272,8 @@ Partial Friend Class frmAppSettsDetail
         Label9.Text = rpLang("frmAppSettsDetail", 51, 151, 1, False, "", False)
 
         ' Create Database process
-        cmbFxnSrvType.Items.AddRange(New Object() {rpLang(CStr("frmAppSettsDetail"), 51, 152, 1, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 152, 2, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 152, 3, False, "", False)})
+        cmbFxnSrvType.Items.AddRange(New Object() {rpLang("frmAppSettsDetail", 51, 152, 1, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 152, 2, False, "", False), rpLang("frmAppSettsDetail", 51, 152, 3, False, "", False)})
         lblCmpNmsMaxLng.Text = rpLang("frmAppSettsDetail", 51, 153, 1, False, "", False)
         lblDadStartNumber.Text = rpLang("frmAppSettsDetail", 51, 154, 1, False, "", False)
         lblDadMaxCharLength.Text = rpLang("frmAppSettsDetail", 51, 155, 1, False, "", False)
@@ -324,12 +324,12 @@ Partial Friend Class frmAppSettsDetail
         lblCusDivision.Text = rpLang("frmAppSettsDetail", 51, 188, 1, False, "", False)
 
         ' Invoice export control
-        cmbInvElIcon.Items.AddRange(New Object() {rpLang(CStr("frmAppSettsDetail"), 51, 189, 1, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 189, 2, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 189, 3, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 189, 4, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 189, 5, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 189, 6, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 189, 7, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 189, 8, False, "", False), rpLang(CStr("frmAppSettsDetail"), 51, 189, 9, False, "", False),
-             rpLang(CStr("frmAppSettsDetail"), 51, 189, 10, False, "", False)})
+        cmbInvElIcon.Items.AddRange(New Object() {rpLang("frmAppSettsDetail", 51, 189, 1, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 189, 2, False, "", False), rpLang("frmAppSettsDetail", 51, 189, 3, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 189, 4, False, "", False), rpLang("frmAppSettsDetail", 51, 189, 5, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 189, 6, False, "", False), rpLang("frmAppSettsDetail", 51, 189, 7, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 189, 8, False, "", False), rpLang("frmAppSettsDetail", 51, 189, 9, False, "", False),
+             rpLang("frmAppSettsDetail", 51, 189, 10, False, "", False)})
         lblInvElRepBhv.Text = rpLang("frmAppSettsDetail", 51, 190, 1, False, "", False)
         lblInvHelpElement.Text = rpLang("frmAppSettsDetail", 51, 191, 1, False, "", False)
         lblInvElConcept.Text = rpLang("frmAppSettsDetail", 51, 192, 1, False, "", False)
