@@ -199,7 +199,7 @@ FindElemExit:
         intLeft = objPanel.Left
         On Error GoTo 0
 
-        If intTop < 56 Then intTop = 56
+        If intTop < mintToolBarHgh Then intTop = mintToolBarHgh
 
         Dim blnShowToRight As Boolean
         ' Panels starting right of W10x(67) get the box on their left side with the second icon.

@@ -23,15 +23,15 @@ Partial Friend Class frmXdsDesigner
         If WinListsDisplayBookmarks = False Then nPnlAuxHeight = nPnlAuxHeight + 0
         ' Only the found panel has 51 extra pixels below its list. When closed it still shows
         ' them, so they count as fixed space.
-        If WinListsDisplayFound = False Then nPnlAuxHeight = nPnlAuxHeight + 51
+        If WinListsDisplayFound = False Then nPnlAuxHeight = nPnlAuxHeight + mintFndToolHgh
         If WinListsDisplayChanged = False Then nPnlAuxHeight = nPnlAuxHeight + 0
         If WinListsDisplaySiblings = False Then nPnlAuxHeight = nPnlAuxHeight + 0
 
         ' --------------------------------------------
-        pctMainMenu.Height = 56
+        pctMainMenu.Height = mintToolBarHgh
         ' Fixed part: a header of W10x(16) for each closed list, the found extras, and the
         ' 56-pixel main menu.
-        nList2Height = ((4 - nShown) * W10x(16)) + nPnlAuxHeight + 56
+        nList2Height = ((4 - nShown) * W10x(16)) + nPnlAuxHeight + mintToolBarHgh
         ' Space left for the open lists is the window height less 40, three frame margins, the
         ' bottom padding and the fixed part above. With height 600, margin 4, padding 10 and all
         ' four open, the fixed part is 56, so 600 - 40 - 68 - 10 = 482.
@@ -41,7 +41,7 @@ Partial Friend Class frmXdsDesigner
         ' not 121. With no list open the value is never used, so the division is skipped.
         If nShown > 0 Then nList2Height = nList2Height / nShown
 
-        nTop = 56
+        nTop = mintToolBarHgh
 
         ' Siblings List
         pctSiblings.Top = nTop
@@ -71,11 +71,11 @@ Partial Friend Class frmXdsDesigner
             pctFound.Height = nList2Height
             ' The found list gives up 51 pixels of its share to the extra area under it, matching
             ' the closed height below.
-            lstFndList.Height = nList2Height - W10x(15) - 51
+            lstFndList.Height = nList2Height - W10x(15) - mintFndToolHgh
             nTop = nTop + nList2Height + WinSizesFrmsMargin
         Else
-            pctFound.Height = (W10x(16)) + 51
-            nTop = nTop + (W10x(16)) + WinSizesFrmsMargin + 51
+            pctFound.Height = (W10x(16)) + mintFndToolHgh
+            nTop = nTop + (W10x(16)) + WinSizesFrmsMargin + mintFndToolHgh
         End If
 
         ' Bookmarks List
@@ -101,13 +101,13 @@ Partial Friend Class frmXdsDesigner
         Dim nMinChd As Short
         Dim nDefChd As Short
         If WinListsDisplayChildren = False Then
-            nChdHeight = 76
+            nChdHeight = mintBtmInfoHgh
         Else
             nDefChd = GetIntSetting("window/sizes/@child-list-height")
             If mstrHlpMode = "bottom" Then
                 ' With help at the bottom, the list must be tall enough to hold the help panel, a
                 ' 76 header and two margins.
-                nMinChd = pctPropHelp.Height + 76 + (WinSizesFrmsMargin * 2)
+                nMinChd = pctPropHelp.Height + mintBtmInfoHgh + (WinSizesFrmsMargin * 2)
             End If
             If nMinChd > nDefChd Then nDefChd = nMinChd
             ' Caps the list so it fits under the 56 menu, two margins and 40.
@@ -119,16 +119,16 @@ Partial Friend Class frmXdsDesigner
 
         ' A height of 76 or less, including a negative one from a very short window, leaves only
         ' the header at the bottom info area.
-        If nChdHeight <= 76 Then
+        If nChdHeight <= mintBtmInfoHgh Then
             pctChildren.Top = pctBottomInfo.Top
-            pctChildren.Height = 76
+            pctChildren.Height = mintBtmInfoHgh
         Else
             ' The bottom edge is always pctBottomInfo.Top + 76 (top plus height), so a taller
             ' children panel grows upward.
-            pctChildren.Top = pctBottomInfo.Top + 76 - nChdHeight + WinSizesFrmsMargin
+            pctChildren.Top = pctBottomInfo.Top + mintBtmInfoHgh - nChdHeight + WinSizesFrmsMargin
             ' Keeps the panel from climbing over the main menu in a short window.
-            If pctChildren.Top < 56 Then
-                pctChildren.Top = 56 + WinSizesFrmsMargin
+            If pctChildren.Top < mintToolBarHgh Then
+                pctChildren.Top = mintToolBarHgh + WinSizesFrmsMargin
             End If
             pctChildren.Height = nChdHeight - WinSizesFrmsMargin
         End If

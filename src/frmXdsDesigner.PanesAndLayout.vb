@@ -307,7 +307,7 @@ Partial Friend Class frmXdsDesigner
 		End If
 		tstMainTools.Width = intPropsWidth
 		
-		pctProperts.Top = 56
+		pctProperts.Top = mintToolBarHgh
 		intPropsWidth = CShort(intPropsWidth - IIf(mblnTacked, pctDefinitions.Width, 0) - 11 + 2)
 		If intPropsWidth < W10x(250) Then
 			intPropsWidth = CShort(W10x(250))
@@ -326,7 +326,7 @@ Partial Friend Class frmXdsDesigner
 		End If
 		
 		' Help height is the form height minus 40, the 56 top offset and the 76 bottom info.
-		intHlpHeight = CShort(Me.Height - 40 - 56 - 76 - WinSizesFrmsMargin - WinSizesPaddBottom)
+		intHlpHeight = CShort(Me.Height - 40 - mintToolBarHgh - mintBtmInfoHgh - WinSizesFrmsMargin - WinSizesPaddBottom)
 		Select Case mstrHlpMode
 			Case "none"
 				pctPropHelp.Visible = False
@@ -358,7 +358,7 @@ Partial Friend Class frmXdsDesigner
 			TxtPropValue(intIndex).Width = CInt(pctProperts.Width - W10x(160))
 		Next 
 		pctBottomInfo.Left = pctProperts.Left
-		pctBottomInfo.Height = 76
+		pctBottomInfo.Height = mintBtmInfoHgh
 		' Bottom info sits below the full height whatever the help split.
 		pctBottomInfo.Top = pctProperts.Top + intHlpHeight + WinSizesFrmsMargin
 		txtSegmentDescr.Width = CInt(pctBottomInfo.Width - W10x(45))
@@ -397,9 +397,9 @@ Partial Friend Class frmXdsDesigner
 		End If
 		
 		' The menu and toolbar start at least 240 plus the margin in.
-		If intListsWidth + 11 < 240 Then
-			pctMainMenu.Width = 240 + WinSizesFrmsMargin
-			tstMainTools.Left = 240 + WinSizesFrmsMargin
+		If intListsWidth + 11 < mintMinMenuWdt Then
+			pctMainMenu.Width = mintMinMenuWdt + WinSizesFrmsMargin
+			tstMainTools.Left = mintMinMenuWdt + WinSizesFrmsMargin
 		Else
 			pctMainMenu.Width = intListsWidth + 11 + WinSizesFrmsMargin
 			tstMainTools.Left = intListsWidth + 11 + WinSizesFrmsMargin

@@ -50,7 +50,7 @@ Partial Friend Class frmXdsDesigner
         ' Every later step runs even if an earlier one raises an error.
         On Error Resume Next
         SetListsWidths()
-        tstMainTools.Width = 905
+        tstMainTools.Width = mintMinToolsWd
         SetPropsPosition()
         ResizeProps()
         ' The label sits right of the properties area, and also right of the definitions panel
@@ -308,9 +308,9 @@ Partial Friend Class frmXdsDesigner
         Get
             Dim intWdth As Integer
             intWdth = rpU.ConvertToLng(rpU.GetChildAttrText(mobjDsg.SettsElm, "window/sizes", "lists-width"))
-            If intWdth < 120 Then intWdth = 120
-            If intWdth + 600 + 12 > Me.Width Then intWdth = Me.Width - 600 - 12
-            If intWdth < 120 Then
+            If intWdth < mintMinListsWd Then intWdth = mintMinListsWd
+            If intWdth + mintMinPropsWd + 12 > Me.Width Then intWdth = Me.Width - mintMinPropsWd - 12
+            If intWdth < mintMinListsWd Then
                 intWdth = 0
             ElseIf intWdth + 12 > Me.Width / 3 Then
                 intWdth = Me.Width / 3 - 12
@@ -593,7 +593,7 @@ Partial Friend Class frmXdsDesigner
         Dim intNewWdth As Short
 
         intNewWdth = 0
-        intNewWdth = 370
+        intNewWdth = mintStdDefWdth
         If Me.Width * 0.8 < intNewWdth Then intNewWdth = Me.Width * 0.8
         If intNewWdth < W10x(100) Then intNewWdth = W10x(100)
         pctDefinitions.Width = intNewWdth
