@@ -46,7 +46,7 @@ Partial Friend Class frmXdsDesigner
 		
         ' Enter and Escape are handled by CheckAddKeyDown on KeyDown, so only other keys are
         ' passed on from KeyUp.
-        If (KeyCode <> 13) And (KeyCode <> 27) Then
+        If (KeyCode <> vbKeyReturn) And (KeyCode <> vbKeyEscape) Then
 			KeyUpServer(KeyCode, ShiftKey, 0)
 		End If
 		

@@ -84,7 +84,7 @@ EventExitSub:
     Select Case KeyCode
 
       ' start new value
-      Case 13
+      Case vbKeyReturn
 
         ' when name is entering, show value
         If mintNewPropIdx < 0 Then
@@ -291,7 +291,7 @@ EventExitSub:
     Select Case KeyCode
 
       ' enter key
-      Case 13
+      Case vbKeyReturn
 
         If lstQuickOffer.Visible And lstQuickOffer.SelectedIndex >= 0 Then
 
