@@ -664,7 +664,7 @@ Partial Friend Class frmTools
         fTools = New CblvTlsMaster
 
         ' Scale factor against a 756-pixel reference width, e.g. 1134 pixels give 1.5.
-        fTools.data.PanelIndexW10 = pctForm.Size.Width / 756
+        fTools.data.PanelIndexW10 = pctForm.Size.Width / W10WIDTH
         ' The height factor lies halfway between the width factor and 1, i.e. (W + 1) / 2. For
         ' example, 1.5 gives 1.25 and 0.8 gives 0.9.
         fTools.data.PanelIndexH10 = fTools.data.PanelIndexW10 - (fTools.data.PanelIndexW10 - 1) / 2
