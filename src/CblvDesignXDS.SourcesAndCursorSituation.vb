@@ -55,7 +55,7 @@ Partial Friend Class CblvDesignXDS
                 Dim strWord As String = GetSegmentName(objNod, False, False, False, False)
                 ' Names are wrapped in parentheses so that "(ab)" cannot match inside "(abc)"; the
                 ' comparison ignores case.
-                If InStr(1, strSegm, "(" & strWord & ")", 1) = 0 Then
+                If InStr(1, strSegm, "(" & strWord & ")", vbTextCompare) = 0 Then
                     objPsdSgm = objMatchSegm.appendChild(objNod.cloneNode(True))
                     objPsdSgm.setAttribute("pseudo", "")
                     rpU.AddElementToArray(mobjPsdSgmArr, objPsdSgm, False, False)
