@@ -13,9 +13,7 @@ Partial Friend Class CblvCrdMaster
   ''' memory.
   ''' </summary>
   Private Function MarkDADInXDS(ByRef objInputXdsDomForUpdate As DOMDocument60) As Boolean
-    ' objWizSumList refers to the same form as frmMain.
-    Dim objWizSumList = frmMain
-    objWizSumList.WizardAddDoneItem(RpLang("CblvCrdMaster", 2, 2, 1, False, "", False))
+    frmMain.WizardAddDoneItem(RpLang("CblvCrdMaster", 2, 2, 1, False, "", False))
     Dim objXds As New CdatXDS
     objXds.Load("complete", False)
     Dim objDad As New CdatDAD
