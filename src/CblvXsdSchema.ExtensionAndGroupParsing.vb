@@ -7,7 +7,7 @@ Imports MSXML2
 Partial Friend Class CblvXsdSchema
 
 
-#Region " Bug15615 - Parsing RestrictNodeArray method"
+#Region " Parsing RestrictNodeArray method"
     ''' <summary>
     ''' Works on objItems in place. Slots are set to Nothing rather than removed, so the array keeps
     ''' its length and every index stays valid. Always returns True; problems are raised as errors.
@@ -318,11 +318,10 @@ Partial Friend Class CblvXsdSchema
         End If
 
         ParseAppinfoNd = False
-        'Bug18145 check node namespace
+        'check node namespace
         strNsActJson = GetNameSpaceName(RpTransfer.rpData.NsActJson, objXsdAppinfo, False, False)
         strNsXds = GetNameSpaceName(RpTransfer.rpData.NsXds, objXsdAppinfo, False, False)
         strNsDad = GetNameSpaceName(RpTransfer.rpData.NsDad, objXsdAppinfo, False, False)
-        'end Bug18145
 
 
         For Each objDadInfoElm In objXsdAppinfo.selectNodes("*")
@@ -344,7 +343,6 @@ Partial Friend Class CblvXsdSchema
                     ' Blank or whitespace-only text is skipped, so an earlier orig-name value is
                     ' not overwritten with an empty one.
                     If strNodeValue <> "" Then
-                        'altered 20160713 to use RpTransfer.rpU.SetWordValue - Fixes bug 18647
                         RpTransfer.rpU.SetWordValue(pckSpecf.jsnInfo, "orig-name", strNodeValue, False)
                     End If
 
