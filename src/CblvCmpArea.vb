@@ -106,9 +106,9 @@ Friend Class CblvCmpArea
     End Sub
 
     ''' <summary>
-    ''' Children are made by node name and completed in the area's context. An error 1000 ("not
-    ''' ready") lets the others go on; any other error stops at once. Returns True only when every
-    ''' child is complete.
+    ''' Children are made by node name and completed in the area's context. An EmptyRequiredResult
+    ''' error ("not ready") lets the others go on; any other error stops at once. Returns True only
+    ''' when every child is complete.
     ''' </summary>
     Private Function CompleteChildren() As Boolean
         Dim objChildElm As IXMLDOMElement
@@ -126,7 +126,7 @@ Friend Class CblvCmpArea
             objChild.Complete(mstrSegmentContext, mstrViewSrcDocName)
             If objChild.RpError.Number <> 0 Then
                 mobjError.AdoptContent(objChild.RpError)
-                If mobjError.Number <> 1000 Then
+                If mobjError.Number <> eErrors.EmptyRequiredResult Then
                     If mobjError.Reference = "" Then mobjError.Reference = rXdU.GetSegmentWayInXDS(objChildElm)
                     Return False
                 End If
@@ -260,9 +260,9 @@ Friend Class CblvCmpArea
         Return True
 
 Error_handler:
-        ' Number 1000 means "not ready yet": the area gets a stop reason naming the attribute and
-        ' is tried again on the next pass.
-        If mobjSpecFuns.RpError.Number = 1000 Then
+        ' EmptyRequiredResult means "not ready yet": the area gets a stop reason naming the attribute
+        ' and is tried again on the next pass.
+        If mobjSpecFuns.RpError.Number = eErrors.EmptyRequiredResult Then
             mobjSpecFuns.RpError.Number = 0
             rXdU.SetStopReason(mobjAreaElm, rpLang("CblvCmpElement", 2, 10, 1) & strAttr & rpLang("CblvCmpElement", 2, 10, 2), True)
             Return False
