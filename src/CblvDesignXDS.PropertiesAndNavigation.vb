@@ -49,20 +49,6 @@ Partial Friend Class CblvDesignXDS
             InDocSegmRef = mstrInDocSegmRef
         End Get
     End Property
-    ''' <summary>
-    ''' The in-document reference of the displayed segment as last stored; "" when there is none.
-    ''' </summary>
-    Public ReadOnly Property UnitId() As String
-        Get
-            UnitId = mstrInDocSegmRef
-        End Get
-    End Property
-    ''' <summary>
-    ''' The in-document reference of the displayed segment, built anew.
-    ''' </summary>
-    Public Function GetString() As String
-        GetString = InDocSegmRef(True)
-    End Function
 
     ''' <summary>
     ''' Built once and cached in mstrConds, so schema changes after the first call are not picked

@@ -534,9 +534,9 @@ Partial Friend Class frmXdsDesigner
                 With RpTransfer.rpFrmLdr.ViewComplXDS
                     ' The comparison window always loads the version before the last one.
                     .VersionToXDSLoad = RpTransfer.rpSettings.AppSettings.VersionsLastButOneVersnPropValue("subfolder")
-                    ' The start reference is the owner definition name with the designer's current
-                    ' string appended.
-                    .RefToStartShow = strOwner & mobjDsg.GetString()
+                    ' The start reference is the owner definition name followed by the in-document
+                    ' reference of the displayed segment.
+                    .RefToStartShow = strOwner & mobjDsg.InDocSegmRef(True)
                 End With
 
                 lblAlert.Text = vbCrLf & RpTransfer.rpLang("frmXdsDesigner", 1, 4, 1)

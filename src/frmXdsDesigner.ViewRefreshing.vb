@@ -85,7 +85,7 @@ Partial Friend Class frmXdsDesigner
         txtSegmentRef.Text = mobjDsg.GetSegmentRefParent(mstrOwnerDefRef, Nothing)
         txtSegmentDescr.Text = mobjDsg.GetSegmentRefDescr(Nothing)
 
-        imgViewInCompl.Visible = (mobjDsg.UnitId <> "")
+        imgViewInCompl.Visible = (mobjDsg.InDocSegmRef <> "")
         ttxDefName.Text = RpTransfer.rXdU.GetOwnerDefName(mobjDsg.DisplElm, strRtrnNodeName)
         If ttxDefName.Text <> "" Then
             ' Prefixes the first letter of the returned node name, e.g. node "table" and name
