@@ -149,10 +149,9 @@ ErrPrc:
 		Err.Raise(223, , rpLang("CblvXsdSchema", 3, 1))
 		
 		objXsdNodes = SelectXsdChildNdLst(objXsdParent, "*", "")
-		ParseXsdChildren = True
 		' A node without schema children, such as an element of a built-in type, has nothing to
 		' parse and counts as parsed.
-		If objXsdNodes.length = 0 Then ParseXsdChildren = True
+		ParseXsdChildren = True
 		
 		For	Each objNd In objXsdNodes
 			On Error GoTo ErrPrc
