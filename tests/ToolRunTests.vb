@@ -73,7 +73,7 @@ Public Class ToolRunTests
 
         ''' <summary>Picks the tool by its label in the tools window.</summary>
         Friend Sub PickTool(ByVal strName As String)
-            Dim strLabel As String = CStr(CType(ftTransfer.fTools.data.Settings.ToolList.Cast(Of MSXML2.IXMLDOMElement)().Single(Function(t) CStr(t.getAttribute("name")) = strName), MSXML2.IXMLDOMElement).getAttribute("label"))
+            Dim strLabel As String = CStr(ftTransfer.fTools.data.Settings.ToolList.Cast(Of MSXML2.IXMLDOMElement)().Single(Function(t) CStr(t.getAttribute("name")) = strName).getAttribute("label"))
             For intNo As Short = 1 To 12
                 If Tools.SelectToolLbl(intNo).Text = strLabel Then
                     Click(Tools.SelectToolLbl(intNo))
