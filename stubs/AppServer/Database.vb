@@ -1017,7 +1017,7 @@ Public Module Database
         If mstrConnection = "" Then Throw New ApplicationException("The database is not set up (Database.Init).")
         Try
             objConn.Open()
-        Catch ex As MySqlConnector.MySqlException When ex.Number = 1049
+        Catch ex As MySqlConnector.MySqlException When ex.ErrorCode = MySqlConnector.MySqlErrorCode.UnknownDatabase
             objConn.Dispose()
             objBuilder = New MySqlConnector.MySqlConnectionStringBuilder(mstrConnection)
             objBuilder.Database = ""
