@@ -41,7 +41,7 @@ Module Program
             Catch ex As Exception
                 Console.Error.WriteLine(ex.ToString())
                 Try
-                    ctx.Response.StatusCode = 500
+                    ctx.Response.StatusCode = HttpStatusCode.InternalServerError
                 Catch
                 End Try
             End Try
@@ -60,7 +60,7 @@ Module Program
             Return
         End If
         If ctx.Request.HttpMethod <> "POST" Then
-            ctx.Response.StatusCode = 405
+            ctx.Response.StatusCode = HttpStatusCode.MethodNotAllowed
             Return
         End If
         Dim strBody As String
@@ -74,7 +74,7 @@ Module Program
         ElseIf strBody.Trim() = "" Then
             LoginPage(ctx)
         Else
-            ctx.Response.StatusCode = 404
+            ctx.Response.StatusCode = HttpStatusCode.NotFound
         End If
     End Sub
 
@@ -201,7 +201,7 @@ Module Program
     ''' Asks for basic credentials; a client that has a name and password sends the request again
     ''' with them.
     Private Sub Challenge(ByVal ctx As HttpListenerContext)
-        ctx.Response.StatusCode = 401
+        ctx.Response.StatusCode = HttpStatusCode.Unauthorized
         ctx.Response.AddHeader("WWW-Authenticate", "Basic realm=""application server""")
     End Sub
 
@@ -243,7 +243,7 @@ Module Program
         Try
             strFile = SitePath(strPath)
         Catch ex As ServerError
-            ctx.Response.StatusCode = 403
+            ctx.Response.StatusCode = HttpStatusCode.Forbidden
             Return
         End Try
         If Directory.Exists(strFile) Then
@@ -254,7 +254,7 @@ Module Program
         End If
         If Not File.Exists(strFile) Then strFile = AnyCaseFile(strFile)
         If Not File.Exists(strFile) Then
-            ctx.Response.StatusCode = 404
+            ctx.Response.StatusCode = HttpStatusCode.NotFound
             Return
         End If
         Dim arrBytes() As Byte = File.ReadAllBytes(strFile)
