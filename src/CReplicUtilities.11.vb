@@ -233,7 +233,7 @@ Partial Class CReplicUtilities
         If objNewE Is Nothing Then
             ' The new element is always appended first; insertBefore below then moves it. With
             ' blnAsFirstChild and no existing children it stays at the end.
-            objNewE = objPartElm.appendChild(objPartElm.ownerDocument.createNode(1, strName, strNsUri))     '1=element
+            objNewE = objPartElm.appendChild(objPartElm.ownerDocument.createNode(DOMNodeType.NODE_ELEMENT, strName, strNsUri))
         End If
 
         'place of the new element:

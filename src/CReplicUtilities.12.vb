@@ -583,7 +583,7 @@ L0:
         End Try
         ' Created with the NsRpl namespace before the prefixed setAttribute calls below, so they
         ' set this node's value rather than adding a separate attribute.
-        objDom.documentElement.setAttributeNode(objDom.createNode(2, "frp:" & "replicator-version", RpTransfer.rpData.NsRpl))
+        objDom.documentElement.setAttributeNode(objDom.createNode(DOMNodeType.NODE_ATTRIBUTE, "frp:" & "replicator-version", RpTransfer.rpData.NsRpl))
         objDom.documentElement.setAttribute("frp:application-version", RpTransfer.rpSettings.AppSettings.VersionsLastWholeCode)
         objDom.documentElement.setAttribute("frp:replicator-version", RpTransfer.rpData.Version)
     End Sub

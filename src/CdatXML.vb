@@ -916,7 +916,7 @@ ErrorHandler:
 
         If strNsUri <> "" Then
             ' Node type 1 is an element, so this creates the root in the given namespace.
-            InsertDocumentElement = DOM.appendChild(DOM.createNode(1, strElementName, strNsUri))
+            InsertDocumentElement = DOM.appendChild(DOM.createNode(DOMNodeType.NODE_ELEMENT, strElementName, strNsUri))
         Else
             InsertDocumentElement = DOM.appendChild(DOM.createElement(strElementName))
         End If
