@@ -691,16 +691,16 @@ err_MsgResult:
             If objRes.length > 0 Then
                 Select Case objResElm.getAttribute("type")
                     Case "info-count"
-                        MsgBox(objResElm.getAttribute("title") & " " & objRes.length, 0, rpLang("frmActionTest", 4, 7, 1, False, "", False) & rpData.Caption)
+                        MsgBox(objResElm.getAttribute("title") & " " & objRes.length, MsgBoxStyle.OkOnly, rpLang("frmActionTest", 4, 7, 1, False, "", False) & rpData.Caption)
                     ' Error checks return 0, which stops the step. Info checks only show a message
                     ' and go on to the next check.
                     Case "error-count"
-                        MsgBox(objResElm.getAttribute("title") & " " & objRes.length, 0, rpLang("frmActionTest", 4, 8, 1, False, "", False) & rpData.Caption)
+                        MsgBox(objResElm.getAttribute("title") & " " & objRes.length, MsgBoxStyle.OkOnly, rpLang("frmActionTest", 4, 8, 1, False, "", False) & rpData.Caption)
                         Exit Function
                     Case "info-text"
-                        MsgBox(objResElm.getAttribute("title") & " " & objRes.item(0).text, 0, rpLang("frmActionTest", 4, 9, 1, False, "", False) & rpData.Caption)
+                        MsgBox(objResElm.getAttribute("title") & " " & objRes.item(0).text, MsgBoxStyle.OkOnly, rpLang("frmActionTest", 4, 9, 1, False, "", False) & rpData.Caption)
                     Case "error-text"
-                        MsgBox(objResElm.getAttribute("title") & " " & objRes.item(0).text, 0, rpLang("frmActionTest", 4, 10, 1, False, "", False) & rpData.Caption)
+                        MsgBox(objResElm.getAttribute("title") & " " & objRes.item(0).text, MsgBoxStyle.OkOnly, rpLang("frmActionTest", 4, 10, 1, False, "", False) & rpData.Caption)
                         Exit Function
                     Case "skip-only"
                         Return 2
