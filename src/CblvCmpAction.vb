@@ -266,7 +266,7 @@ Fail:
 
         ' Error number 1000 is reset and not copied into mobjError. The function still returns
         ' False, so xcompleted stays unset.
-        If mobjSpecFuns.RpError.Number = 1000 Then
+        If mobjSpecFuns.RpError.Number = eErrors.EmptyRequiredResult Then
             mobjSpecFuns.RpError.Number = 0
         Else
             ' Other errors are adopted, and the element's way in the XDS is appended so the

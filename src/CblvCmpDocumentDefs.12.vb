@@ -374,7 +374,7 @@ HandleError:
 				strStopReason = rpU.GetAttribute(CType(objDocumentDef.selectSingleNode("./content/area"), IXMLDOMElement), "stop-reason")
 				strFilter = mobjSpecFuns.PrepareExpression(rpU.GetAttribute(CType(objFilter, IXMLDOMElement), "filter-express"), True, True, CType(objDocumentDef.selectSingleNode("./content/area"), IXMLDOMElement), "admin-filter", , , strDocDefName, "document", False, , False, "boolean", False, False, False, False, False, False)
 				If mobjSpecFuns.RpError.Number <> 0 Then
-					If mobjSpecFuns.RpError.Number <> 1000 Then
+					If mobjSpecFuns.RpError.Number <> eErrors.EmptyRequiredResult Then
 						mobjError.AdoptContent(mobjSpecFuns.RpError)
 						' The adopted error keeps its own reference, and the filter's path is used
 						' only when it has none.

@@ -353,7 +353,7 @@ EndOfTheCheckFormOutputProcess:
 			If mobjSpecFuns.RpError.Number Then
 				' Error 1000 is not copied into mobjError, but the function still returns False
 				' and writes no view.
-				If mobjSpecFuns.RpError.Number <> 1000 Then
+				If mobjSpecFuns.RpError.Number <> eErrors.EmptyRequiredResult Then
 					mobjError.AdoptContent(mobjSpecFuns.RpError)
 					mobjError.Description = mobjError.Description & vbNewLine & rpLang("CblvCmpDocumentDefs", 11, 11, 1, False, "", False) & rpLang("CblvCmpDocumentDefs", 11, 11, 2, False, "", False) & .selectSingleNode("./label").text & "'."
 					If mobjError.Reference = "" Then mobjError.Reference = rXdU.GetSegmentWayInXDS(objDocumentDef)

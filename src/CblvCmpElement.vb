@@ -1281,7 +1281,7 @@ Error_handler:
         ' Number 1000 from the spec functions means "not ready yet", not a failure. It is reset to
         ' 0 on that object so later checks of its RpError do not see it again. The element gets a
         ' stop reason naming the attribute in strSource, and mobjError stays untouched.
-        If mobjSpecFuns.RpError.Number = 1000 Then
+        If mobjSpecFuns.RpError.Number = eErrors.EmptyRequiredResult Then
             '--- completing error
             mobjSpecFuns.RpError.Number = 0
             rXdU.SetStopReason(mobjElementElm, _
