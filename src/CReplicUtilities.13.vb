@@ -379,7 +379,7 @@ Partial Friend Class CReplicUtilities
                 mobjAdmCl = New CDatClient
                 mobjAdmCl.FxnServerAddress = RpTransfer.rpSettings.System_Renamed.OthAdminAppRef
                 mobjAdmCl.FxnCombinatedAuth = (RpTransfer.rpSettings.System_Renamed.OthAdminAppAuth = "combine")
-                mobjAdmCl.FxnServerType = 2
+                mobjAdmCl.FxnServerType = glbFxnMarshaller
             End If
             QuavarelAdmClient = mobjAdmCl
         End Get

@@ -573,7 +573,7 @@ Partial Friend Class CdatAppSets
              "fxn-server-type"))
             ' A server type of 0 or below reads as 2.
             If shoResult <= 0 Then
-                shoResult = 2
+                shoResult = glbFxnMarshaller
             End If
             CreatingDADFxnSrvType = shoResult
         End Get

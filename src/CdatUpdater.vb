@@ -785,7 +785,7 @@ Friend Class CdatUpdater
     With mobjClient
       .FxnServerAddress = rpSettings.AppSettings.BasicServerFoldersSrvName
       .FxnCombinatedAuth = rpSettings.AppSettings.BasicServerFoldersSrvCombAuth
-      .FxnServerType = 2
+      .FxnServerType = glbFxnMarshaller
       If Not .LoginToServer(True) Then
         mstrError = "Login to alvaro server " & rpSettings.AppSettings.BasicServerFoldersSrvName & " has not been successful."
         Exit Function

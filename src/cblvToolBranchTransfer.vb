@@ -504,7 +504,7 @@ Friend Class CblvToolBranchTransfer
             End If
             If mobjSrcClient.FxnServerAddress = "" Or mobjSrcClient.OnLine = False Then
                 'We need to activate the client and login
-                mobjSrcClient.FxnServerType = 2
+                mobjSrcClient.FxnServerType = glbFxnMarshaller
                 mobjSrcClient.FxnServerAddress = strTmp
                 mobjSrcClient.FxnCombinatedAuth = rpU.ConvStrToBln(ftTransfer.fTools.data.GetTaskInpValue("combin-auth-src"))
                 ftTransfer.fTools.AddFormInfo(ftLang("CblvToolBranchTransfer", 2, 1, 1, False), False)

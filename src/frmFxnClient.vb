@@ -271,7 +271,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
 
 		  objSrcFxnCli.FxnServerAddress = sSrcAdd
 		  objSrcFxnCli.FxnCombinatedAuth =  (MsgBox(rpLang("frmFxnClient", 1, 10, 1, False, "", False), MsgBoxStyle.YesNo, rpData.Caption) = MsgBoxResult.Yes)
-		  objSrcFxnCli.FxnServerType = 2
+		  objSrcFxnCli.FxnServerType = glbFxnMarshaller
 
 		  if Not objSrcFxnCli.LoginToServer(False) Then _
 		  	 MsgBox(rpLang("frmFxnClient", 1,  3, 1, False, "", False), MsgBoxStyle.OkOnly, rpData.Caption) : exit function

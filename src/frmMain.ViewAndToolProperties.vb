@@ -569,7 +569,7 @@ Partial Friend Class frmMain
 
     Friend ReadOnly Property ToolsServerType As Short
         Get
-            ToolsServerType = 2
+            ToolsServerType = glbFxnMarshaller
         End Get
     End Property
 
