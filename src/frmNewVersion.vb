@@ -416,7 +416,7 @@ Friend Class frmNewVersion
 
         ' The multiline caption has already taken the Enter as a line break. That break is removed
         ' before saving.
-        If e.KeyValue = 13 And cmdSave.Visible Then
+        If e.KeyValue = Keys.Return And cmdSave.Visible Then
             txtCaption.Text = Replace(txtCaption.Text, vbCrLf, "")
             cmdSave_Click(cmdSave, e)
         End If

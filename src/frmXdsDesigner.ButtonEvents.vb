@@ -46,7 +46,7 @@ Partial Friend Class frmXdsDesigner
 		
         ' Enter and Escape are handled by CheckAddKeyDown on KeyDown, so only other keys are
         ' passed on from KeyUp.
-        If (KeyCode <> vbKeyReturn) And (KeyCode <> vbKeyEscape) Then
+        If (KeyCode <> Keys.Return) And (KeyCode <> Keys.Escape) Then
 			KeyUpServer(KeyCode, ShiftKey, 0)
 		End If
 		
