@@ -589,10 +589,10 @@ Friend Class frmRefMaker
         mblnKeyDown = True
         ' Shift holds the modifier bits: KeyData \ &H10000 gives 1 for Shift, 2 for Control and 4
         ' for Alt. These tests therefore catch Alt+Left and Alt+Right.
-        If KeyCode = System.Windows.Forms.Keys.Left And Shift = 4 Then
+        If KeyCode = System.Windows.Forms.Keys.Left And Shift = vbAltMask Then
             cmdTlBackward_Click(cmdTlBackward, New System.EventArgs())
         End If
-        If KeyCode = System.Windows.Forms.Keys.Right And Shift = 4 Then
+        If KeyCode = System.Windows.Forms.Keys.Right And Shift = vbAltMask Then
             cmdTlForward_Click(cmdTlForward, New System.EventArgs())
         End If
     End Sub

@@ -84,7 +84,7 @@ Partial Friend Class frmXdsDesigner
 					Case Else
 				End Select
 				
-			Case 2
+			Case vbCtrlMask
 				
 				Select Case KeyCode
 					
@@ -156,7 +156,7 @@ Partial Friend Class frmXdsDesigner
 						
 				End Select
 				
-			Case 4
+			Case vbAltMask
 				
 				' Runs for every Alt combination, before the key itself is checked.
 				ServeInputMissing(0)

@@ -298,7 +298,7 @@ EventExitSub:
           SelectQkoItem(0, "", 0, False)
           Exit Sub
 
-        ElseIf Shift <> 1 And Shift <> 2 Then
+        ElseIf Shift <> 1 And Shift <> vbCtrlMask Then
 
           ' Shift is 1 for Shift and 2 for Ctrl. Plain Enter, or any other modifier combination,
           ' inserts a new property after this row.
@@ -308,7 +308,7 @@ EventExitSub:
         ElseIf Shift = 1 Then
           ShowItemAddingBox(rpU.GetParentElement(mobjDsg.DisplElm), pctSiblings, lstSblList)
 
-        ElseIf Shift = 2 Then
+        ElseIf Shift = vbCtrlMask Then
           ShowItemAddingBox(mobjDsg.DisplElm, pctChildren, lstChdList)
 
         End If
