@@ -417,7 +417,7 @@ Partial Friend Class frmXdsDesigner
                 If WinListsDisplayPanel <> 0 Then
                     ShowDefinitions(WinListsDisplayPanel > 0, True, True)
                 End If
-            Case 8
+            Case EnumTimerAction.dsdDestroyDefPage
         End Select
 
     End Sub
