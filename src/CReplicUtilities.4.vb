@@ -238,9 +238,9 @@ err_done:
 		Dim arrItems() As String
 		Dim strTemp As String
 		RemoveLastStep = ""
-		If InStr(1, strRef, strDelimiter, 1) = 0 Then Exit Function
+		If InStr(1, strRef, strDelimiter, CompareMethod.Text) = 0 Then Exit Function
 		' UPGRADE_WARNING: Couldn't resolve default property of object arrItems. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		arrItems = VB.Split(strRef, strDelimiter, , 1)
+		arrItems = VB.Split(strRef, strDelimiter, , CompareMethod.Text)
 		'UPGRADE_WARNING: Couldn't resolve default property of object arrItems. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		arrItems(UBound(arrItems)) = ""
 		strTemp = Microsoft.VisualBasic.Join(arrItems, strDelimiter)
@@ -255,9 +255,9 @@ err_done:
 
 		RemoveLastPart = ""
 		' Example: "ab_cd_ef" gives "ab_cd"; text without "_" gives "".
-		If InStr(1, strRef, "_", 1) = 0 Then Exit Function
+		If InStr(1, strRef, "_", CompareMethod.Text) = 0 Then Exit Function
 		' UPGRADE_WARNING: Couldn't resolve default property of object arrItems. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		arrItems = VB.Split(strRef, "_", , 1)
+		arrItems = VB.Split(strRef, "_", , CompareMethod.Text)
 		'UPGRADE_WARNING: Couldn't resolve default property of object arrItems. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		arrItems(UBound(arrItems)) = ""
 		strTemp = Microsoft.VisualBasic.Join(arrItems, "_")
@@ -270,9 +270,9 @@ err_done:
 		Dim arrParts() As String
 		
 		GetLastPart = ""
-		If InStr(1, strText, strSepar, 1) <= 0 Then Exit Function
+		If InStr(1, strText, strSepar, CompareMethod.Text) <= 0 Then Exit Function
 		' UPGRADE_WARNING: Couldn't resolve default property of object arrParts. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		arrParts = VB.Split(strText, strSepar, , 1)
+		arrParts = VB.Split(strText, strSepar, , CompareMethod.Text)
 		'UPGRADE_WARNING: Couldn't resolve default property of object arrParts. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		GetLastPart = arrParts(UBound(arrParts))
 		' Example: "a/b/" with blnNoneEmptyPart gives "b" instead of "".

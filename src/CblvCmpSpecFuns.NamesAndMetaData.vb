@@ -358,25 +358,25 @@ ReservedName:
 		End If
 		' Both quote kinds become ´, while ~, / and | become -, $ becomes S and ; becomes a comma.
 		' For example, A/B;$1 becomes A-B,S1.
-		If InStr(1, CreateStrLabel, """", 1) > 0 Then
+		If InStr(1, CreateStrLabel, """", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, """", "´")
 		End If
-		If InStr(1, CreateStrLabel, "'", 1) > 0 Then
+		If InStr(1, CreateStrLabel, "'", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, "'", "´")
 		End If
-		If InStr(1, CreateStrLabel, "~", 1) > 0 Then
+		If InStr(1, CreateStrLabel, "~", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, "~", "-")
 		End If
-		If InStr(1, CreateStrLabel, "$", 1) > 0 Then
+		If InStr(1, CreateStrLabel, "$", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, "$", "S")
 		End If
-		If InStr(1, CreateStrLabel, "/", 1) > 0 Then
+		If InStr(1, CreateStrLabel, "/", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, "/", "-")
 		End If
-		If InStr(1, CreateStrLabel, "|", 1) > 0 Then
+		If InStr(1, CreateStrLabel, "|", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, "|", "-")
 		End If
-		If InStr(1, CreateStrLabel, ";", 1) > 0 Then
+		If InStr(1, CreateStrLabel, ";", CompareMethod.Text) > 0 Then
 			CreateStrLabel = Replace(CreateStrLabel, ";", ",")
 		End If
     End Function
