@@ -434,13 +434,13 @@ Friend Class CblvCrpDocForm
             If rpU.GetAttribute(nodeSpecifRepeat, "repeat") = "depend" Then
                 strSelSegmNum = rpU.GetAttribute(nodeSpecifRepeat, "select-num")
                 srnSourceSpSegNameDep = CType(nodeSpecifRepeat.getAttribute("id"), String)
-                strTargetSpecifNum = CType("x", String)
+                strTargetSpecifNum = "x"
                 blnDpTy = True
             Else
                 strTargetSpecifNum = CType(nodeSpecifRepeat.getAttribute("specific-num"), String)
                 blnDpTy = False
-                strSelSegmNum = CType("x", String)
-                srnSourceSpSegNameDep = CType("x", String)
+                strSelSegmNum = "x"
+                srnSourceSpSegNameDep = "x"
             End If
             ' Získání target specificke reference
             nodeTargetElement = rXdU.GetSourceRepeatSegm(nodeSpecifRepeat, False)
