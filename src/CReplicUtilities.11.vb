@@ -27,7 +27,7 @@ Partial Class CReplicUtilities
             strChar = Mid$(strString, intPos, 1)
             ' With Option Compare Text, a letter used as delimiter matches both its upper and
             ' lower case.
-            Select Case CStr(strChar)
+            Select Case strChar
                 Case strDelim
                     If blnInAposition Then
                         TranslateNonAposDelimter = TranslateNonAposDelimter & strChar
@@ -479,7 +479,7 @@ retry:
         If IsItHttpPath(fromPath) Then Exit Function
         ' A False argument is replaced by the application setting, so passing False cannot switch
         ' combined authentication off when the setting is on.
-        If CBool(blnCombinAuth) = False Then
+        If blnCombinAuth = False Then
             blnCombinAuth = RpTransfer.rpSettings.AppSettings.BasicServerFoldersSrvCombAuth
         End If
 

@@ -124,7 +124,7 @@ Friend Class CStepsCreateVersion
 
 
         ' The resumed step always opens at its first substep face.
-        DirectCast(objStep, _CStepCLASS).PrepareStepFace(1)
+        objStep.PrepareStepFace(1)
     End Sub
 
     ''' <summary>

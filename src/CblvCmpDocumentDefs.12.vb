@@ -26,7 +26,7 @@ Partial Friend Class CblvCmpDocumentDefs
 
 		' Empty text is accepted and leaves the element unchanged. Matching ignores case and
 		' surrounding spaces.
-		strUsersRegister = LCase(Trim(CStr(rpU.GetChildNdText(objDocumentDef, "users-register"))))
+		strUsersRegister = LCase(Trim(rpU.GetChildNdText(objDocumentDef, "users-register")))
 		If strUsersRegister = vbNullString Then
 			CheckUsersRegister = True
 			Exit Function
@@ -159,7 +159,7 @@ Partial Friend Class CblvCmpDocumentDefs
 		Dim bolViewOf As Boolean
 		Dim strType As String
 
-		strPseudo = Trim(CStr(rpU.GetChildNdText(objDocumentDef, "pseudo")))
+		strPseudo = Trim(rpU.GetChildNdText(objDocumentDef, "pseudo"))
 		If strPseudo <> vbNullString Then
 			arrAttributes = Split(strPseudo, ";")
 			For intPsarNum = 0 To UBound(arrAttributes)
@@ -326,7 +326,7 @@ HandleError:
 				
 		' Split of an empty string yields one empty item, so a missing group still makes one
 		' CheckOrAddGroupDef call with "".
-		strGroups = Split(CStr(rpU.GetChildNdText(objDocumentDef, "group")), ",")
+		strGroups = Split(rpU.GetChildNdText(objDocumentDef, "group"), ",")
 		For intGroup = 0 To UBound(strGroups)
 			' Each name is trimmed and lowercased for the check. The first group that fails adopts
 			' the SpecFuns error and returns False.
@@ -369,10 +369,10 @@ HandleError:
 
 			' Filters whose expression starts with "~" are left untouched and are not prepared or
 			' given release attributes.
-			If Left(rpU.GetAttribute(CType(objFilter, IXMLDOMElement), "filter-express"), 1) <> "~" Then
+			If Left(rpU.GetAttribute(objFilter, "filter-express"), 1) <> "~" Then
 				'UPGRADE_WARNING: Couldn't resolve default property of object GetAttribute(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				strStopReason = rpU.GetAttribute(CType(objDocumentDef.selectSingleNode("./content/area"), IXMLDOMElement), "stop-reason")
-				strFilter = mobjSpecFuns.PrepareExpression(rpU.GetAttribute(CType(objFilter, IXMLDOMElement), "filter-express"), True, True, CType(objDocumentDef.selectSingleNode("./content/area"), IXMLDOMElement), "admin-filter", , , strDocDefName, "document", False, , False, "boolean", False, False, False, False, False, False)
+				strFilter = mobjSpecFuns.PrepareExpression(rpU.GetAttribute(objFilter, "filter-express"), True, True, CType(objDocumentDef.selectSingleNode("./content/area"), IXMLDOMElement), "admin-filter", , , strDocDefName, "document", False, , False, "boolean", False, False, False, False, False, False)
 				If mobjSpecFuns.RpError.Number <> 0 Then
 					If mobjSpecFuns.RpError.Number <> eErrors.EmptyRequiredResult Then
 						mobjError.AdoptContent(mobjSpecFuns.RpError)

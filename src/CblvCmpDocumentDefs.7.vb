@@ -243,7 +243,7 @@ Partial Friend Class CblvCmpDocumentDefs
                 End If
 
                 ' 2) For the case of factors and original data in the conditions (attribute "tests")
-                testString = CStr(CStr(objcba.getAttribute("test")))
+                testString = CStr(objcba.getAttribute("test"))
 
                 ' A test that already starts with "~" is taken as recognized and is not parsed
                 ' again.

@@ -255,13 +255,13 @@ Partial Friend Class CblvCmpDocumentDefs
                     bolCntEl = objNewAdFillList.length <> objOldAdFillList.length
                     If Not bolCntEl Then
                         For Each objNewAdFillElem In objNewAdFillList
-                            If CStr(rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "filter-express")) <> CStr(rpU.GetAttribute(objNewAdFillElem, "filter-express")) Then
+                            If rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "filter-express") <> rpU.GetAttribute(objNewAdFillElem, "filter-express") Then
                                 bolCntEl = True
                             End If
-                            If CStr(rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "release-section")) <> CStr(rpU.GetAttribute(objNewAdFillElem, "release-section")) Then
+                            If rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "release-section") <> rpU.GetAttribute(objNewAdFillElem, "release-section") Then
                                 bolCntEl = True
                             End If
-                            If CStr(rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "release-level")) <> CStr(rpU.GetAttribute(objNewAdFillElem, "release-level")) Then
+                            If rpU.GetAttribute(objOldAdFillList(lngIdxFrag), "release-level") <> rpU.GetAttribute(objNewAdFillElem, "release-level") Then
                                 bolCntEl = True
                             End If
                             If bolCntEl Then

@@ -272,7 +272,7 @@ Friend Class CblvCmpElmTempDefs
             Exit Sub
         End If
         ' An existing select name is kept. Only a missing or empty one is set to the element name.
-        If RpTransfer.rpU.GetAttribute(CType(objSelect, MSXML2.IXMLDOMElement), "name") = "" Then
+        If RpTransfer.rpU.GetAttribute(objSelect, "name") = "" Then
             objSelect.setAttribute("name", strName)
         End If
         ' The XPath literal is in double quotes so that it can contain the apostrophe. Only

@@ -198,7 +198,7 @@ Friend Class CblvCrpDocForm
           & "not(ancestor-or-self::*[@repeat='depend'])]")
         ' When the select node is itself an element, it reads its own value before its
         ' descendants.
-        If CType(objSelectNdElement.nodeName, String) = "element" Then
+        If objSelectNdElement.nodeName = "element" Then
             strCreateSelectScript = strCreateSelectScript & CreateSelReadElemScrRow(objSelectNdElement, objSelectNdElement, strSelectRef)
         End If
         For Each nodeSelectElement In nodeSelectElementSet
@@ -294,7 +294,7 @@ Friend Class CblvCrpDocForm
             strInitOrForeign = "svcObj.frgnElem"
         End If
         ' Pokud je select-node area, odkazuje se relativne na segment
-        If CType(objSelectNdElement.nodeName, String) = "area" Then
+        If objSelectNdElement.nodeName = "area" Then
             strCreateSelReadElemScrRow = "   " & strInitOrForeign & "(oSelNode.selectSingleNode('./"
             ' The +2 skips the select reference and the slash after it. Example: select "/a" and
             ' segment "/a/b/c" give "b/c".
@@ -468,7 +468,7 @@ Friend Class CblvCrpDocForm
                 ' to a different depend node are excluded. Inside such an area, all matching
                 ' elements are taken.
                 If nodeSpecifRepeat.selectNodes("ancestor::area[@repeat='depend' and @select-num='" & strSelSegmNum & "']").length = 0 Then
-                    selectElementSet = nodeSpecifRepeat.selectNodes("descendant-or-self::element[@select-num='" & strSelSegmNum & "' and not(ancestor-or-self::*[@repeat='depend' and @id!='" & CType(srnSourceSpSegNameDep, String) & "'])]")
+                    selectElementSet = nodeSpecifRepeat.selectNodes("descendant-or-self::element[@select-num='" & strSelSegmNum & "' and not(ancestor-or-self::*[@repeat='depend' and @id!='" & srnSourceSpSegNameDep & "'])]")
                 Else
                     selectElementSet = nodeSpecifRepeat.selectNodes("descendant-or-self::element[@select-num='" & strSelSegmNum & "']")
                 End If
@@ -476,7 +476,7 @@ Friend Class CblvCrpDocForm
                 CreateSpecificScripts = CreateSpecificScripts & "   var oSpecNode = sSpRef; if (typeof(oSpecNode) == 'string') oSpecNode = oSelNode.selectSingleNode(sSpRef)"
                 CreateSpecificScripts = CreateSpecificScripts & vbCrLf & "   if (oSpecNode == null) return" & vbCrLf
 
-                CreateSpecificScripts = CreateSpecificScripts & "   var oSrcNode = snds.c.s_" & CType(strTargetSpecifNum, String) & ".specifyFor(oSpecNode, oSrcRefNode, sRef)" & vbCrLf
+                CreateSpecificScripts = CreateSpecificScripts & "   var oSrcNode = snds.c.s_" & strTargetSpecifNum & ".specifyFor(oSpecNode, oSrcRefNode, sRef)" & vbCrLf
                 ' The search starts at the parent, so elements with this specific-num anywhere
                 ' under the parent are filled, not only those under this node.
                 selectElementSet = nodeSpecifRepeat.selectNodes("..//element[@specific-num='" & strTargetSpecifNum & "']")
@@ -490,7 +490,7 @@ Friend Class CblvCrpDocForm
                 Else
                     nodeTargetElemDsAction = "svcObj.frgnElem"
                 End If
-                If CType(nodeSpecifRepeat.nodeName, String) = "area" Then
+                If nodeSpecifRepeat.nodeName = "area" Then
                     CreateSpecificScripts = CreateSpecificScripts & "   " & nodeTargetElemDsAction & "(oSpecNode.selectSingleNode('./"
                     CreateSpecificScripts = CreateSpecificScripts & Mid(strTargetSpecSegmPart, Len(strTargetSpecSegm) + 2)
                     CreateSpecificScripts = CreateSpecificScripts & "'), oSrcNode, " & IIf(blnDpTy, "sRef2 + ", "") & "'"

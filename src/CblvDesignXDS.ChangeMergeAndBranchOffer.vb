@@ -432,7 +432,7 @@ Partial Friend Class CblvDesignXDS
                     objChldDestin = rXdU.GetOwnerDefNode(objSegmElm, False)
                     strDocName = rpU.GetAttribute(GetSegmentBySingleRef(
                     strAbsBase, "content",
-                 CStr(rpU.GetChildNdText(objChldDestin, "name")), rpU.GetChildElem(objChldDestin, "content"), "", False, ""), "source")
+                 rpU.GetChildNdText(objChldDestin, "name"), rpU.GetChildElem(objChldDestin, "content"), "", False, ""), "source")
                     strDocName = Trim(rpU.SubstrBetween(strDocName, ":"))
 
 
