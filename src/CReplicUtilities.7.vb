@@ -218,13 +218,11 @@ Partial Friend Class CReplicUtilities
     End Function
 
     Public Function GetIElem(ByRef objNode As MSXML2.IXMLDOMNode) As MSXML2.IXMLDOMElement
-        Dim objelem As MSXML2.IXMLDOMElement = Nothing
         ' Returns Nothing both for a missing node and for any node that is not an element.
         If objNode Is Nothing Then
             Exit Function
         ElseIf objNode.nodeType = MSXML2.DOMNodeType.NODE_ELEMENT Then
-            objelem = CType(objNode, MSXML2.IXMLDOMElement)
-            Return objelem
+            Return CType(objNode, MSXML2.IXMLDOMElement)
         End If
     End Function
 

@@ -505,9 +505,8 @@ Friend Class CblvCompositeProperty
     Private Function GetPartElem(ByRef strPartName As String, Optional ByVal blnOnlyNoneEmptyRestr As Boolean = False, Optional ByVal blnOnlyEmptyRestr As Boolean = False) As MSXML2.IXMLDOMElement
 
         Dim strAddFilt As String = ""
-        Dim objPrtElm As MSXML2.IXMLDOMElement = Nothing
 
-        GetPartElem = objPrtElm
+        GetPartElem = Nothing
         If Not mblnContent Then Exit Function
         ' Asking for both absent and present parts always gives Nothing.
         If blnOnlyEmptyRestr And blnOnlyNoneEmptyRestr Then Exit Function
