@@ -346,7 +346,7 @@ Friend Class CfrmFindFile
                 'Put the contents in.
                 cmbSelect.Items.Clear()
                 For X = 0 To UBound(Value)
-                    cmbSelect.Items.Add(CObj(Value(X)))
+                    cmbSelect.Items.Add(Value(X))
                 Next X
             End If
         End Set
