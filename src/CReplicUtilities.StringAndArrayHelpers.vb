@@ -20,7 +20,7 @@ Partial Friend Class CReplicUtilities
 		' element or an error before the first match gives an empty array.
 		Try
 			
-			ObjChildrens = CType(objFromElem.selectNodes(strByXpath), IXMLDOMNodeList)
+			ObjChildrens = objFromElem.selectNodes(strByXpath)
 			For	Each objAdded In ObjChildrens
 				AddElementToArray(arrElementArrayAdded, objAdded)
 			Next objAdded

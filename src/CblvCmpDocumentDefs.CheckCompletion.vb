@@ -167,7 +167,7 @@ Partial Friend Class CblvCmpDocumentDefs
                 With mobjError
                     .ClassName = "CblvCmpDocumentDefs"
                     .Description = rpLang("CblvCmpDocumentDefs", 6, 11, 1, False, "", False) _
-                    & CStr(rXdU.GetOwnerDefName(objcba, "")) & "'."
+                    & rXdU.GetOwnerDefName(objcba, "") & "'."
                     .Number = 107
                     .ProcedureName = "CompleteChecks"
                     .Reference = rXdU.GetSegmentWayInXDS(objcba)
@@ -190,7 +190,7 @@ Partial Friend Class CblvCmpDocumentDefs
                 With mobjError
                     .ClassName = "CblvCmpDocumentDefs"
                     .Description = rpLang("CblvCmpDocumentDefs", 7, 1, 1, False, "", False) _
-                                   & CStr(rXdU.GetOwnerDefName(objcba, "")) & "'."
+                                   & rXdU.GetOwnerDefName(objcba, "") & "'."
                     .Number = 106
                     .ProcedureName = "CompleteChecks"
                     .Reference = rXdU.GetSegmentWayInXDS(objcba)
@@ -265,10 +265,10 @@ Partial Friend Class CblvCmpDocumentDefs
                 For test_I = 1 To UBound(test_ExprElementsArray)
                     test_LetterForFactors = Left(test_ExprElementsArray(test_I), 1)
                     If test_LetterForFactors = "a" Then
-                        test_ElementType = CStr(Mid(test_ExprElementsArray(test_I), 3))
+                        test_ElementType = Mid(test_ExprElementsArray(test_I), 3)
                         test_RelativeRef = False
                     ElseIf test_LetterForFactors = "r" Then
-                        test_ElementType = rpU.JoinRelRefToAbs(parentabsref, CStr(Mid(test_ExprElementsArray(test_I), 3)))
+                        test_ElementType = rpU.JoinRelRefToAbs(parentabsref, Mid(test_ExprElementsArray(test_I), 3))
                         test_RelativeRef = True
                     Else
                         test_ElementType = ""
@@ -312,7 +312,7 @@ Partial Friend Class CblvCmpDocumentDefs
                     With mobjError
                         .ClassName = "CblvCmpDocumentDefs"
                         .Description = rpLang("CblvCmpDocumentDefs", 7, 2, 1, False, "", False) _
-                        & CStr(rXdU.GetOwnerDefName(objcba, "")) & "'."
+                        & rXdU.GetOwnerDefName(objcba, "") & "'."
                         .Number = 108
                         .ProcedureName = "CompleteChecks"
                         .Reference = rXdU.GetSegmentWayInXDS(objcba)

@@ -212,7 +212,7 @@ Partial Friend Class CblvCmpDocumentDefs
         Dim objNewAdFillElem As MSXML2.IXMLDOMElement
         Dim objContElem As MSXML2.IXMLDOMElement
         Dim objNextElem As MSXML2.IXMLDOMElement
-        objOldSegmentElem = rpTransfer.rXdU.GetDocElemByName(CStr(rpTransfer.rpU.GetChildNdText(objDocDefElem, "name")), objHistXDSDOM.documentElement)
+        objOldSegmentElem = rpTransfer.rXdU.GetDocElemByName(rpTransfer.rpU.GetChildNdText(objDocDefElem, "name"), objHistXDSDOM.documentElement)
         If objOldSegmentElem Is Nothing Then
             objOldSegmentElem = rpTransfer.rXdU.InsertNewDocByIdx(objHistXDSDOM, objDocDefElem, True)
             PrepareForHistoryXDS(objOldSegmentElem)

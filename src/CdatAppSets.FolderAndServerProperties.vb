@@ -201,8 +201,8 @@ Partial Friend Class CdatAppSets
         End Get
         Set(Value As Long)
             ' The string literal is passed ByRef, so VB passes a temporary and nothing is written
-            ' back. CStr(Value) is converted back to Long for the parameter.
-            SetUpdateAreaVersion("intranet", CStr(Value))
+            ' back.
+            SetUpdateAreaVersion("intranet", Value)
         End Set
     End Property
 
@@ -211,7 +211,7 @@ Partial Friend Class CdatAppSets
             Return (GetUpdateAreaVersion("brimeria"))
         End Get
         Set(Value As Long)
-            SetUpdateAreaVersion("brimeria", CStr(Value))
+            SetUpdateAreaVersion("brimeria", Value)
         End Set
     End Property
 
