@@ -347,11 +347,10 @@ Partial Friend Class CReplicUtilities
 
     Private ReadOnly Property ProtocolSpec() As CDatTxtProtocol
         Get
-            Dim objProt As CDatTxtProtocol = mobjSpecProt
             ' Destination is filled on read only while it is empty; a value already set is kept.
-            If objProt.Destination = "" Then objProt.Destination = _
+            If mobjSpecProt.Destination = "" Then mobjSpecProt.Destination = _
             RpTransfer.rpSettings.AppSettings.BasicReplicFoldersSystem & "\spec-prot.txt"
-            ProtocolSpec = objProt
+            ProtocolSpec = mobjSpecProt
         End Get
     End Property
 
