@@ -363,7 +363,7 @@ Partial Friend Class CReplicUtilities
 							' literal is dropped.
 							If bFuncHasArgs Then
 								If Len(strPart) > 2 Then
-									strJSTranslExpress = strJSTranslExpress & "[" & Replace(Mid(strPart, 3, Len(strPart) - 2), Chr(34), "'") & "]"
+									strJSTranslExpress = strJSTranslExpress & "[" & Replace(Mid(strPart, 3, Len(strPart) - 2), ControlChars.Quote, "'") & "]"
 								End If
 							Else
 								strJSTranslExpress = strJSTranslExpress & "'" & Mid(strPart, 3, Len(strPart) - 2) & "'"
