@@ -404,20 +404,20 @@ L0:
 
     Public Function GetWayAttrib(ByRef objStrElm As IXMLDOMElement) As String
 
-        Dim i As IXMLDOMElement
+        Dim objCurElm As IXMLDOMElement
 
         GetWayAttrib = ""
         If objStrElm Is Nothing Then
             GoTo L0
         End If
-        i = objStrElm
-        GetWayAttrib = "/" & i.nodeName
+        objCurElm = objStrElm
+        GetWayAttrib = "/" & objCurElm.nodeName
 
         ' Climbs while the parent has type "a": for c whose parent b has type "a" and whose
         ' grandparent has not, the result is "/b/c".
-        Do While RpTransfer.rpU.GetAttribute(i.parentNode, "type") = "a"
-            i = i.parentNode
-            GetWayAttrib = "/" & i.nodeName & GetWayAttrib
+        Do While RpTransfer.rpU.GetAttribute(objCurElm.parentNode, "type") = "a"
+            objCurElm = objCurElm.parentNode
+            GetWayAttrib = "/" & objCurElm.nodeName & GetWayAttrib
         Loop
 L0:
     End Function

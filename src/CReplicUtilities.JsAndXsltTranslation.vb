@@ -235,7 +235,7 @@ Partial Friend Class CReplicUtilities
 		Dim bNodeWrapped As Boolean
 		Dim strTemp As String
 		Dim strPart As String
-		Dim strJSTranslExpress As String = ""
+		Dim strXsltTranslExpress As String = ""
 		Dim i As Short
 		Dim iStart As Short
 
@@ -267,54 +267,54 @@ Partial Friend Class CReplicUtilities
 					If iBoolFuncFound > 0 And (Not bNodeWrapped) Then
 						bNodeWrapped = True
 						If Left(strSegmentCode(i - 1), 2) = "ab" Or Left(strSegmentCode(i - 1), 2) = "rb" Then
-							strJSTranslExpress = strJSTranslExpress & "[(. = 'true')"
+							strXsltTranslExpress = strXsltTranslExpress & "[(. = 'true')"
 						Else
-							strJSTranslExpress = strJSTranslExpress & "[."
+							strXsltTranslExpress = strXsltTranslExpress & "[."
 						End If
 					End If
 
 					Select Case Left(strPart, 2)
 						Case "ca"
-							strJSTranslExpress = strJSTranslExpress & " > "
+							strXsltTranslExpress = strXsltTranslExpress & " > "
 						Case "cb"
-							strJSTranslExpress = strJSTranslExpress & " < "
+							strXsltTranslExpress = strXsltTranslExpress & " < "
 						Case "cc"
-							strJSTranslExpress = strJSTranslExpress & " >= "
+							strXsltTranslExpress = strXsltTranslExpress & " >= "
 						Case "cd"
-							strJSTranslExpress = strJSTranslExpress & " <= "
+							strXsltTranslExpress = strXsltTranslExpress & " <= "
 						Case "ce"
-							strJSTranslExpress = strJSTranslExpress & " = "
+							strXsltTranslExpress = strXsltTranslExpress & " = "
 						Case "cf"
-							strJSTranslExpress = strJSTranslExpress & " != "
+							strXsltTranslExpress = strXsltTranslExpress & " != "
 					End Select
 
 				Case "l"
 					If iBoolFuncFound > 0 And (Not bNodeWrapped) Then
 						bNodeWrapped = True
-						strJSTranslExpress = strJSTranslExpress & "[."
+						strXsltTranslExpress = strXsltTranslExpress & "[."
 					End If
 
 					Select Case Left(strPart, 2)
 						Case "la"
-							strJSTranslExpress = strJSTranslExpress & " and "
+							strXsltTranslExpress = strXsltTranslExpress & " and "
 						Case "lo"
-							strJSTranslExpress = strJSTranslExpress & " or "
+							strXsltTranslExpress = strXsltTranslExpress & " or "
 					End Select
 
 				Case "m"
 					If iBoolFuncFound > 0 And (Not bNodeWrapped) Then
 						bNodeWrapped = True
-						strJSTranslExpress = strJSTranslExpress & "[."
+						strXsltTranslExpress = strXsltTranslExpress & "[."
 					End If
 					Select Case Mid(strPart, 2, 1)
 						Case "p"
-							strJSTranslExpress = strJSTranslExpress & " + "
+							strXsltTranslExpress = strXsltTranslExpress & " + "
 						Case "m"
-							strJSTranslExpress = strJSTranslExpress & " - "
+							strXsltTranslExpress = strXsltTranslExpress & " - "
 						Case "c"
-							strJSTranslExpress = strJSTranslExpress & " * "
+							strXsltTranslExpress = strXsltTranslExpress & " * "
 						Case "d"
-							strJSTranslExpress = strJSTranslExpress & " div "
+							strXsltTranslExpress = strXsltTranslExpress & " div "
 					End Select
 
 				Case "r"
@@ -332,9 +332,9 @@ Partial Friend Class CReplicUtilities
 					' Only a boolean reference that stands outside a predicate and outside
 					' function arguments goes through SolveBooleanEmpty.
 					If Left(strPart, 2) = "rb" And iBoolFuncFound = 0 And Not bFuncHasArgs Then
-						strJSTranslExpress = strJSTranslExpress & SolveBooleanEmpty(i, strSegmentCode, strTemp)
+						strXsltTranslExpress = strXsltTranslExpress & SolveBooleanEmpty(i, strSegmentCode, strTemp)
 					Else
-						strJSTranslExpress = strJSTranslExpress & strTemp
+						strXsltTranslExpress = strXsltTranslExpress & strTemp
 					End If
 
 				Case "a"
@@ -350,9 +350,9 @@ Partial Friend Class CReplicUtilities
 						strSegmentCode(i) = "r" & Mid(strPart, 2, 1) & GetRelRefBetweenGnrl(strContextToConvertAbsRefs, strTemp)
 						i = i - 1
 					ElseIf Left(strPart, 2) = "ab" And iBoolFuncFound = 0 And Not bFuncHasArgs Then
-						strJSTranslExpress = strJSTranslExpress & SolveBooleanEmpty(i, strSegmentCode, strTempArrRef & strTemp)
+						strXsltTranslExpress = strXsltTranslExpress & SolveBooleanEmpty(i, strSegmentCode, strTempArrRef & strTemp)
 					Else
-						strJSTranslExpress = strJSTranslExpress & strTempArrRef & strTemp
+						strXsltTranslExpress = strXsltTranslExpress & strTempArrRef & strTemp
 					End If
 
 				Case "v"
@@ -363,31 +363,31 @@ Partial Friend Class CReplicUtilities
 							' literal is dropped.
 							If bFuncHasArgs Then
 								If Len(strPart) > 2 Then
-									strJSTranslExpress = strJSTranslExpress & "[" & Replace(Mid(strPart, 3, Len(strPart) - 2), ControlChars.Quote, "'") & "]"
+									strXsltTranslExpress = strXsltTranslExpress & "[" & Replace(Mid(strPart, 3, Len(strPart) - 2), ControlChars.Quote, "'") & "]"
 								End If
 							Else
-								strJSTranslExpress = strJSTranslExpress & "'" & Mid(strPart, 3, Len(strPart) - 2) & "'"
+								strXsltTranslExpress = strXsltTranslExpress & "'" & Mid(strPart, 3, Len(strPart) - 2) & "'"
 							End If
 						Case "vn"
-							strJSTranslExpress = strJSTranslExpress & Mid(strPart, 3, Len(strPart) - 2)
+							strXsltTranslExpress = strXsltTranslExpress & Mid(strPart, 3, Len(strPart) - 2)
 						Case "vt"
-							strJSTranslExpress = strJSTranslExpress & "true()"
+							strXsltTranslExpress = strXsltTranslExpress & "true()"
 						Case "vf"
-							strJSTranslExpress = strJSTranslExpress & "false()"
+							strXsltTranslExpress = strXsltTranslExpress & "false()"
 						Case "ve"
-							strJSTranslExpress = strJSTranslExpress & "''"
+							strXsltTranslExpress = strXsltTranslExpress & "''"
 					End Select
 
 				Case "$"
-					strJSTranslExpress = strJSTranslExpress & strPart
+					strXsltTranslExpress = strXsltTranslExpress & strPart
 				Case "@"
 					Select Case strPart
 						Case "@fdkey" _
 							, "@fskey"
 							' Cuts "@fdkey" to "@fdk" and "@fskey" to "@fsk".
-							strJSTranslExpress = strJSTranslExpress & Left(strPart, 4)
+							strXsltTranslExpress = strXsltTranslExpress & Left(strPart, 4)
 						Case Else
-							strJSTranslExpress = strJSTranslExpress & strPart
+							strXsltTranslExpress = strXsltTranslExpress & strPart
 					End Select
 
 				Case "b"
@@ -398,7 +398,7 @@ Partial Friend Class CReplicUtilities
 							If Left(strSegmentCode(i - 1), 1) = "p" Then
 								iBoolFuncFound = 1
 							Else
-								strJSTranslExpress = strJSTranslExpress & "("
+								strXsltTranslExpress = strXsltTranslExpress & "("
 								If iBoolFuncFound > 0 Then
 									iBoolFuncFound = iBoolFuncFound + 1
 								End If
@@ -407,23 +407,23 @@ Partial Friend Class CReplicUtilities
 							If iBoolFuncFound = 1 Then
 								iBoolFuncFound = 0
 								If bNodeWrapped Then
-									strJSTranslExpress = strJSTranslExpress & "]"
+									strXsltTranslExpress = strXsltTranslExpress & "]"
 									bNodeWrapped = False
 								End If
 								If sNodeCond <> "" Then
-									strJSTranslExpress = strJSTranslExpress & sNodeCond
+									strXsltTranslExpress = strXsltTranslExpress & sNodeCond
 								End If
 							Else
 								' existNode emitted no name or "(", so its closing bracket
 								' adds nothing. The bare path then acts as the existence test.
 								If bFuncHasArgs Then
 									If Not bExistFuncFound Then
-										strJSTranslExpress = strJSTranslExpress & ")"
+										strXsltTranslExpress = strXsltTranslExpress & ")"
 									End If
 									bFuncHasArgs = False
 									bExistFuncFound = False
 								Else
-									strJSTranslExpress = strJSTranslExpress & ")"
+									strXsltTranslExpress = strXsltTranslExpress & ")"
 									If iBoolFuncFound > 0 Then
 										iBoolFuncFound = iBoolFuncFound - 1
 									End If
@@ -446,15 +446,15 @@ Partial Friend Class CReplicUtilities
 				Case "f"
 					Select Case strPart
 						Case "fnuserId"
-							strJSTranslExpress = strJSTranslExpress & "$userId"
+							strXsltTranslExpress = strXsltTranslExpress & "$userId"
 							' The loop's own increment together with i + 2 skips the next two
 							' tokens without emitting them.
 							i = i + 2
 						Case "fnroleId"
-							strJSTranslExpress = strJSTranslExpress & "$roleId"
+							strXsltTranslExpress = strXsltTranslExpress & "$roleId"
 							i = i + 2
 						Case "fndKey"
-							strJSTranslExpress = strJSTranslExpress & "$dKeyNo"
+							strXsltTranslExpress = strXsltTranslExpress & "$dKeyNo"
 							i = i + 2
 						Case "fnexistNode"
 							bFuncHasArgs = True
@@ -465,17 +465,17 @@ Partial Friend Class CReplicUtilities
 						Case "fnsum", "fncount"
 							bFuncHasArgs = True
 							bExistFuncFound = False
-							strJSTranslExpress = strJSTranslExpress & Mid(strPart, 3) & "("
+							strXsltTranslExpress = strXsltTranslExpress & Mid(strPart, 3) & "("
 							i = i + 1
 						Case "fnhasFunction"
 							bFuncHasArgs = False
 							bExistFuncFound = False
 							' bFuncHasArgs stays False, so the arguments keep their ", "
 							' separators and the closing bracket emits ")".
-							strJSTranslExpress = strJSTranslExpress & "contains($userFns,"
+							strXsltTranslExpress = strXsltTranslExpress & "contains($userFns,"
 							i = i + 1
 						Case Else
-							strJSTranslExpress = strJSTranslExpress & Mid(strPart, 3, Len(strPart) - 2)
+							strXsltTranslExpress = strXsltTranslExpress & Mid(strPart, 3, Len(strPart) - 2)
 					End Select
 
 				Case Else
@@ -484,18 +484,18 @@ Partial Friend Class CReplicUtilities
 							' Separators are dropped inside sum, count and existNode
 							' arguments.
 							If Not bFuncHasArgs Then
-								strJSTranslExpress = strJSTranslExpress & ", "
+								strXsltTranslExpress = strXsltTranslExpress & ", "
 							End If
 						Case "kw"
 							If Mid(strPart, 3) = "none" Then
-								strJSTranslExpress = strJSTranslExpress & "false()"
+								strXsltTranslExpress = strXsltTranslExpress & "false()"
 							End If
 					End Select
 
 			End Select
 		Next i
 
-		TranslateExpressForXSLT = strJSTranslExpress
+		TranslateExpressForXSLT = strXsltTranslExpress
 	End Function
 
 End Class

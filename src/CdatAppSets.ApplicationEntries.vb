@@ -444,19 +444,18 @@ Partial Friend Class CdatAppSets
         Next
     End Sub
     Public Sub RemoveAppProtocol(strAppName As String,
-                               strSchemaFile As String)
+                               strProtocolName As String)
         Dim objNdLst As MSXML2.IXMLDOMNodeList
         Dim objChElm As MSXML2.IXMLDOMElement
 
         If Not mblnLoaded Then
             Exit Sub
         End If
-        ' Protocols are matched here on their name attribute, using the value passed as
-        ' strSchemaFile.
+        ' Protocols are matched here on their name attribute.
         objNdLst = AppTypeElem.selectNodes(
                 "protocol[" &
                 "@application='" & strAppName & "' and " &
-                "@name='" & strSchemaFile & "'" &
+                "@name='" & strProtocolName & "'" &
                 "]")
         For Each objChElm In objNdLst
             AppTypeElem.removeChild(objChElm)
