@@ -48,14 +48,12 @@ Public Class CblvJsonParser
         tpePoint.contextElem = rpU.InsertElm(mobjResDom.documentElement, "jsn:root", False, Nothing, rpData.NsActJson, False)
         If strRootName = "" Then strRootName = InputBox(rpLang("CblvJsonParser", 1, 3, 1, False, "", False), rpData.Caption)
         If strRootName <> "" Then tpePoint.contextElem.setAttribute("type-name", strRootName) Else mobjResDom = Nothing : Exit Function
-        ' For a top-level array, the root gets a single jsn:element child and the bracket is
-        ' skipped. The content that follows is then read as an object into that child.
+        ' For a top-level array, the root gets the type array and each value a jsn:element child,
+        ' as for an array inside the document.
         If strContent.Substring(tpePoint.indexLng, 1) = "[" Then
             tpePoint.contextElem.setAttribute("type", "array")
-            tpePoint.contextElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
-            SelectNextChar(strContent, tpePoint)
         End If
-        If ParseObjectContent(strContent, tpePoint) = False Then
+        If If(strContent.Substring(tpePoint.indexLng, 1) = "[", ParseArrayContent(strContent, tpePoint), ParseObjectContent(strContent, tpePoint)) = False Then
             mstrErr &= rpLang("CblvJsonParser", 1, 2, 1, False, "", False) & vbCrLf & vbCrLf
             ' Keeps roughly 100 characters on each side of the failure, with ►►► marking the
             ' position. For a failure at index 250, the text after the marker is Mid(strContent,
