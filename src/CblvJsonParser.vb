@@ -69,7 +69,7 @@ Public Class CblvJsonParser
             Else
                 mstrErr &= Mid(strContent, tpePoint.indexLng, 100)
             End If
-            mobjResDom = Nothing
+            ParseContent = Nothing
         End If
 
     End Function
