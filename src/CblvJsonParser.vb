@@ -47,7 +47,7 @@ Public Class CblvJsonParser
         End If
         tpePoint.contextElem = rpU.InsertElm(mobjResDom.documentElement, "jsn:root", False, Nothing, rpData.NsActJson, False)
         If strRootName = "" Then strRootName = InputBox(rpLang("CblvJsonParser", 1, 3, 1, False, "", False), rpData.Caption)
-        If strRootName <> "" Then tpePoint.contextElem.setAttribute("type-name", strRootName) Else mobjResDom = Nothing : Exit Function
+        If strRootName <> "" Then tpePoint.contextElem.setAttribute("type-name", strRootName) Else ParseContent = Nothing : Exit Function
         ' For a top-level array, the root gets the type array and each value a jsn:element child,
         ' as for an array inside the document.
         If strContent.Substring(tpePoint.indexLng, 1) = "[" Then
