@@ -65,7 +65,7 @@ Public Class CblvJsonParser
             End If
             mstrErr &= "►►►"
             If tpePoint.indexLng + 100 >= tpePoint.lengthLng Then
-                mstrErr &= Mid(strContent, tpePoint.indexLng, tpePoint.lengthLng - tpePoint.indexLng - 1)
+                mstrErr &= Mid(strContent, tpePoint.indexLng, tpePoint.lengthLng - tpePoint.indexLng + 1)
             Else
                 mstrErr &= Mid(strContent, tpePoint.indexLng, 100)
             End If
@@ -78,12 +78,12 @@ Public Class CblvJsonParser
         If strContent.Substring(tpePoint.indexLng, 1) <> "{" Then Exit Function
         If tpePoint.contextElem Is Nothing Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "}" Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "}" Then
             ParseObjectContent = True
         Else
             ' On success the index is left on the closing brace, and the caller advances past it.
             If ReadObjectProperties(strContent, tpePoint) = False Then Exit Function
-            If strContent.Substring(tpePoint.indexLng, 1) <> "}" Then Exit Function
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "}" Then Exit Function
             ParseObjectContent = True
         End If
     End Function
@@ -100,11 +100,11 @@ Public Class CblvJsonParser
         ' orig-name.
         If strPropertyName <> strQname Then tpePoint.itemElem.setAttribute("orig-name", strPropertyName)
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) <> ":" Then Exit Function
+        If Mid(strContent, tpePoint.indexLng + 1, 1) <> ":" Then Exit Function
         SelectNextChar(strContent, tpePoint)
         If ParseContent(strContent, tpePoint) = False Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "," Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
             SelectNextChar(strContent, tpePoint)
             ' Each further property adds a recursion level, so depth grows with the number of
             ' properties.
@@ -117,11 +117,11 @@ Public Class CblvJsonParser
         If strContent.Substring(tpePoint.indexLng, 1) <> "[" Then Exit Function
         If tpePoint.contextElem Is Nothing Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "]" Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "]" Then
             ParseArrayContent = True
         Else
             If ReadArrayValues(strContent, tpePoint) = False Then Exit Function
-            If strContent.Substring(tpePoint.indexLng, 1) <> "]" Then Exit Function
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "]" Then Exit Function
             ParseArrayContent = True
         End If
     End Function
@@ -130,7 +130,7 @@ Public Class CblvJsonParser
         tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
         If ParseContent(strContent, tpePoint) = False Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "," Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
             SelectNextChar(strContent, tpePoint)
             If ReadArrayValues(strContent, tpePoint) = False Then Exit Function
         End If
@@ -146,7 +146,7 @@ Public Class CblvJsonParser
         tpePoint.itemElem = Nothing
         ' Because of LCase, literals such as "True" or "NULL" are accepted. Each case leaves the
         ' index on the last character of its value.
-        Select Case LCase(strContent.Substring(tpePoint.indexLng, 1))
+        Select Case LCase(Mid(strContent, tpePoint.indexLng + 1, 1))
             Case "{"
                 tpePoint.contextElem.setAttribute("type", "object")
                 If ParseObjectContent(strContent, tpePoint) = False Then Exit Function
@@ -197,7 +197,7 @@ Public Class CblvJsonParser
         Dim lngIndexStart As Long = tpePoint.indexLng
         Dim hasEscape As Boolean = False
         ReadStringContent = ""
-        If strContent.Substring(tpePoint.indexLng, 1) <> """" Then Exit Function
+        If Mid(strContent, tpePoint.indexLng + 1, 1) <> """" Then Exit Function
         ' Backslash toggles hasEscape, so a quote after an odd number of backslashes stays in the
         ' string. Escapes are not decoded: "a\"b" returns a\"b. The index ends on the closing
         ' quote.
