@@ -203,7 +203,7 @@ Public Class CblvJsonParser
         ' quote.
         Do While tpePoint.lengthLng > tpePoint.indexLng
             tpePoint.indexLng += 1
-            Dim chrSelected As String = strContent.Substring(tpePoint.indexLng, 1)
+            Dim chrSelected As String = Mid(strContent, tpePoint.indexLng + 1, 1)
             If chrSelected = """" Then
                 If hasEscape = True Then
                     hasEscape = False
