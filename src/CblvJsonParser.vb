@@ -157,17 +157,17 @@ Public Class CblvJsonParser
                 tpePoint.contextElem.setAttribute("type", "string")
                 tpePoint.contextElem.text = ReadStringContent(strContent, tpePoint)
             Case "t"
-                If LCase(strContent.Substring(tpePoint.indexLng, 4)) <> "true" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 4)) <> "true" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "boolean")
                 tpePoint.contextElem.text = "true"
                 tpePoint.indexLng += 3
             Case "f"
-                If LCase(strContent.Substring(tpePoint.indexLng, 5)) <> "false" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 5)) <> "false" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "boolean")
                 tpePoint.contextElem.text = "false"
                 tpePoint.indexLng += 4
             Case "n"
-                If LCase(strContent.Substring(tpePoint.indexLng, 4)) <> "null" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 4)) <> "null" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "null")
                 tpePoint.contextElem.text = "null"
                 tpePoint.indexLng += 3
