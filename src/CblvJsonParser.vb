@@ -226,12 +226,13 @@ Public Class CblvJsonParser
         ReadNumbersContent = ""
         Do While tpePoint.lengthLng > tpePoint.indexLng
             Dim chrSelected As String = strContent.Substring(tpePoint.indexLng, 1)
-            ' A sign is accepted only as the first character and a decimal point only once. Any
-            ' other character ends the number.
-            If chrSelected = "0" Or chrSelected = "1" Or chrSelected = "2" Or chrSelected = "3" Or chrSelected = "4" Or chrSelected = "5" Or chrSelected = "6" Or chrSelected = "7" Or chrSelected = "8" Or chrSelected = "9" Then
+            ' A sign is accepted only as the first character or after an exponent's e, and a
+            ' decimal point only once. Any other character ends the number. A misplaced e fails
+            ' the conversion below.
+            If chrSelected = "0" Or chrSelected = "1" Or chrSelected = "2" Or chrSelected = "3" Or chrSelected = "4" Or chrSelected = "5" Or chrSelected = "6" Or chrSelected = "7" Or chrSelected = "8" Or chrSelected = "9" Or chrSelected = "e" Then
 
             ElseIf chrSelected = "-" Or chrSelected = "+" Then
-                If lngIndexStart < tpePoint.indexLng Then
+                If lngIndexStart < tpePoint.indexLng AndAlso strContent.Substring(tpePoint.indexLng - 1, 1) <> "e" Then
                     Exit Do
                 End If
             ElseIf chrSelected = "." Then
