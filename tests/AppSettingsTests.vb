@@ -265,6 +265,56 @@ Public Class AppSettingsTests
     End Sub
 
     <Fact>
+    Public Sub JsonListsAndNumbersWithAnExponentBecomeSchemas()
+        Dim strApp As String = OpenNewApp()
+        Dim lstSaid As List(Of String) = InSettings(
+            {Page(Function(f) f.lblCaptionB3), SelectApp(APP), Sub(f) f.cmdFldAppSchemasAdd.PerformClick(),
+             Sub(f) f.cmdFldAppSchemasAdd.PerformClick(), Sub(f) f.cmdFldAppSchemasAdd.PerformClick()},
+            Chosen("JSON"), FileNamed(InputFile("tally.json", "[ 3, 7 ]")), Typed("tally"), Typed("tally"),
+            Chosen("JSON"), FileNamed(InputFile("items.json", "[ { ""code"": ""A1"" }, { ""code"": ""B7"", ""count"": 2 } ]")), Typed("item"), Typed("items"),
+            Chosen("JSON"), FileNamed(InputFile("load.json", "{ ""weight"": 2.5e3, ""volume"": 1E-2 }")), Typed("load"), Typed("load"),
+            Pressed("Yes"))
+        Assert.Equal({SaveAsked}, lstSaid)
+        ' a list at the top holds each of its values, numbers as well as objects
+        Dim objJson As New CdatXML
+        Assert.True(objJson.LoadDom(strApp & "/app-types/parcel/tally.json.xml"))
+        objJson.DOM.setProperty("SelectionNamespaces", "xmlns:jsn='" & RpTransfer.rpData.NsActJson & "'")
+        Assert.Equal({"3", "7"}, objJson.SelectNodes("/jsn:wrapper/jsn:root[@type='array']/jsn:element[@type='number']").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(x) x.text))
+        Assert.True(objJson.LoadDom(strApp & "/app-types/parcel/items.json.xml"))
+        objJson.DOM.setProperty("SelectionNamespaces", "xmlns:jsn='" & RpTransfer.rpData.NsActJson & "'")
+        Assert.Equal({"A1", "B7"}, objJson.SelectNodes("/jsn:wrapper/jsn:root[@type='array']/jsn:element[@type='object']/code").Cast(Of MSXML2.IXMLDOMNode)().Select(Function(x) x.text))
+        Dim objXsd As New CdatXML
+        Assert.True(objXsd.LoadDom(strApp & "/app-types/parcel/tally.xsd"))
+        RpTransfer.SetXsdDomProperties(objXsd.DOM)
+        Assert.NotNull(objXsd.SelectSingleNode("//xsd:element[@name='element' and @maxOccurs='unbounded' and @type='xsd:decimal']"))
+        Assert.True(objXsd.LoadDom(strApp & "/app-types/parcel/load.xsd"))
+        RpTransfer.SetXsdDomProperties(objXsd.DOM)
+        Assert.Equal(2, objXsd.SelectNodes("//xsd:element[(@name='weight' or @name='volume') and @type='xsd:decimal']").length)
+    End Sub
+
+    <Fact>
+    Public Sub JsonParserGivesNothingForBrokenTextOrACancelledRootName()
+        OpenNewApp()
+        Dim objParser As New CblvJsonParser
+        Dim lstGot As New List(Of String)
+        ' a wrong value, an object missing its closing brace, a string missing its closing quote, a cut-off true
+        Dim astrBroken() As String = {"{ ""code"": x }", "{ ""code"": ""A1""", "{ ""code"": ""A1", "{ ""express"": tr"}
+        For Each strJson As String In astrBroken
+            lstGot.Add(strJson & If(objParser.ParseContent(strJson, "parcel") Is Nothing, " gives nothing", " gives a document") &
+                       If(objParser.sError.StartsWith(RpTransfer.rpLang("CblvJsonParser", 1, 2, 1) & vbCrLf), " and the parse error", " and no parse error"))
+        Next
+        Assert.Equal(astrBroken.Select(Function(s) s & " gives nothing and the parse error"), lstGot)
+        ' no root name given, and the one asked for cancelled: nothing, and no error
+        Dim objDom As MSXML2.DOMDocument60 = Nothing
+        Dim lstSaid As List(Of String) = InSettings(
+            {Sub(f) objDom = objParser.ParseContent("{ ""code"": ""A1"" }")},
+            Function(frm) frm.GetType() Is GetType(Form) AndAlso Click(frm, "Cancel"))
+        Assert.Empty(lstSaid)
+        Assert.Null(objDom)
+        Assert.Equal("", objParser.sError)
+    End Sub
+
+    <Fact>
     Public Sub XsdAndFxsSchemasGiveProtocols()
         Dim strApp As String = OpenNewApp()
         Dim lstSaid As List(Of String) = InSettings(
