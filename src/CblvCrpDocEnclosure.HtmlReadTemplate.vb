@@ -188,7 +188,7 @@ Partial Friend Class CblvCrpDocEnclosure
 		
 		objXslElement = objSpanElement.appendChild(objWhenElement.ownerDocument.createElement("xsl:call-template"))
 		' The list starts with a comma and gains each template name once.
-		If InStr(1, strUsedTemps, "," & strTemplateName, CompareMethod.Text) = 0 Then
+		If InStr(1, strUsedTemps & ",", "," & strTemplateName & ",", CompareMethod.Text) = 0 Then
 			strUsedTemps = strUsedTemps & "," & strTemplateName
 		End If
 		objXslElement.setAttribute("name", strTemplateName)
