@@ -14,6 +14,7 @@ Partial Friend Class CblvCrpDocEnclosure
 		Dim objLangsList() As String
 		Dim objCxdCheckingElm As MSXML2.IXMLDOMElement
 		Dim objCxdActionsElm As MSXML2.IXMLDOMElement
+		Dim objCxdActionElm As MSXML2.IXMLDOMElement
 		Dim objCheckListNL As MSXML2.IXMLDOMNodeList
 		Dim objActionsListNL As MSXML2.IXMLDOMNodeList
 		Dim objCxdParamElm As MSXML2.IXMLDOMElement
@@ -75,10 +76,10 @@ Partial Friend Class CblvCrpDocEnclosure
 			objCxdActionsElm = rpU.GetIElem(objXml(i).SelectSingleNode("//*[local-name()='form']/*[local-name()='actions']"))
 			
 			For Each objActionElem In objActionsListNL
-				rXdU.InsertCxdLangBySegment(objActionElem, objCxdActionsElm, "name", objLangsList(i), True)
+				objCxdActionElm = rXdU.InsertCxdLangBySegment(objActionElem, objCxdActionsElm, "name", objLangsList(i), True)
 				objParamsListNL = objActionElem.selectNodes("param[@name[.!='']]")
 				For Each objParamElm In objParamsListNL
-					objCxdParamElm = rpU.InsertElm(objActionElem, "cxd:lang")
+					objCxdParamElm = rpU.InsertElm(objCxdActionElm, "cxd:lang")
 					objCxdParamElm.setAttribute("name", objParamElm.getAttribute("name"))
 					
 					objCxdParamElm.setAttribute("label", rpU.GetAttribute(objParamElm, "label"))
