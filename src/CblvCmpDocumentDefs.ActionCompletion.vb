@@ -320,9 +320,9 @@ CompleteActionExit:
 			objActionDocElm.setAttribute("match", "")
 			objActionDocElm.setAttribute("public", VB.IIf(mstrCbaName = "_independent", "true", "false"))
 			objActionDocElm.setAttribute("cba-owner", "true")
-		Else
-			' A link inside content keeps its own node. The definition records the link's parent
-			' as match and is marked not owned, so a reload removes it.
+		ElseIf RpTransfer.rpU.GetAttribute(objActionDocElm, "cba-owner") <> "true" Then
+			' A link inside content keeps its own node. A definition the cba does not own records
+			' the link's parent as match and is marked not owned, so a reload removes it.
 			objActionDocElm.setAttribute("match", RpTransfer.rXdU.GetSegmentReferenceInDocument(objActionElm.parentNode))
 			objActionDocElm.setAttribute("public", VB.IIf(RpTransfer.rpU.ConvertToBoolean(RpTransfer.rpU.GetAttribute(objActionElm, "public")), "true", "false"))
 			objActionDocElm.setAttribute("cba-owner", "false")
