@@ -581,4 +581,47 @@ Public Class CreateVersionTests
         Assert.Equal("4", RpTransfer.rpSettings.AppSettings.VersionsLastVersionPropertyValue("status"))
     End Sub
 
+    ''' <summary>
+    ''' Orders with repeating lines; pick_order's select list shows a column of the lines before one of the order's general
+    ''' area, both shown by the text template (_varc_tops, then _varc).
+    ''' </summary>
+    Private Const SELECT_DOCS As String =
+        "<DocumentDef><name>orders</name><label>Orders</label><group>shop</group><content>" &
+        "<area name='general' label='General'><element name='code' label='Code' data='type:varchar'/></area>" &
+        "<area name='lines' label='Lines' repetition='type:user'><element name='item' label='Item' data='type:varchar'/></area></content>" &
+        "<services><area name='general' label='General'><element name='code' label='Code'/></area><area name='lines' label='Lines'><element name='item' label='Item'/></area></services></DocumentDef>" &
+        "<DocumentDef><name>pick_order</name><label>Pick order</label><group>shop</group><content><area name='general' label='General'>" &
+        "<element name='order' label='Order' data='type:key' source='foreign:orders:/general/code' source-behaviour='show-repeats-on-select:true;next-col-list:::/lines/item,::/general/code'/></area></content></DocumentDef>"
+
+    <Fact>
+    Public Sub PagesStepGivesEachTemplateASelectListCallsAndTheActionParamsLabelsToTheLanguageDefinition()
+        Dim strApp As String = NewShopApp()
+        ' the product has an action with a param in its cba
+        File.WriteAllText(strApp & "/shop.xds", SHOP_XDS.Replace("{users}", USERS_DOC & SELECT_DOCS) _
+                          .Replace("data='type:number'/></area></content>", "data='type:number'/></area></content><cba><action name='recalc' label='Recalc'><param name='rate' label='Rate' type='number'/></action></cba>"))
+        StartVersion(strApp)
+        AddRoleInRolesWindow()
+        BuildUpToPages()
+        Dim strRole As String = strApp & "/versions/ver01-01-01/roles/R0000001/"
+        ' every template the select list calls is in its stylesheet
+        Dim objDsn As New MSXML2.DOMDocument60
+        Assert.True(objDsn.load(strRole & "pick_order/dsn-temp.xml"))
+        Dim lstCalled As New List(Of String)
+        For Each objCall As MSXML2.IXMLDOMElement In objDsn.selectNodes("//*[local-name()='call-template']")
+            lstCalled.Add(CStr(objCall.getAttribute("name")))
+        Next
+        Assert.Contains("_varc_tops", lstCalled)
+        Assert.Contains("_varc", lstCalled)
+        For Each strName As String In lstCalled
+            Assert.NotNull(objDsn.selectSingleNode("/*/*[local-name()='template' and @name='" & strName & "']"))
+        Next
+        ' the param's label is in the action's entry of the language definition, and the role's XDS keeps the action as it was
+        Dim objLang As New MSXML2.DOMDocument60
+        Assert.True(objLang.load(strRole & "product/brimeria-lang.xml"))
+        Assert.NotNull(objLang.selectSingleNode("//*[local-name()='actions']/*[local-name()='lang' and @name='recalc']/*[local-name()='lang' and @name='rate' and @label='Rate']"))
+        Dim objRoleXds As New MSXML2.DOMDocument60
+        Assert.True(objRoleXds.load(strRole & "role.xds"))
+        Assert.Equal(1, objRoleXds.selectNodes("//DocumentDef[name='product']/cba/action[@name='recalc']/*").length)
+    End Sub
+
 End Class
