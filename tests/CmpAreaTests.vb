@@ -165,6 +165,27 @@ Public Class CmpAreaTests
     End Sub
 
     <Fact>
+    Public Sub ActionTheCbaLinksStaysItsOwnWhenContentLinksItTooAndTheActionsAreReloaded()
+        Dim strApp As String = OpenTestApp()
+        Directory.CreateDirectory(strApp & "/shared/other")
+        File.WriteAllText(strApp & "/shared/other/calc.actions", "<action label='Calc'><end/></action>")
+        ' the head area and the cba both link the action file calc; the cba's link gives it its own icon
+        Dim objXds As New CdatXDS
+        Assert.True(objXds.DOM.loadXML("<XDS><Final_Definitions><Definition_Group><DocumentDef><name>order</name><content><area name='head'><action file-name='calc'/></area></content>" &
+                                       "<cba><action file-name='calc' icon='calc.png'/></cba></DocumentDef></Definition_Group></Final_Definitions></XDS>"))
+        ' the first completion, then two reloads of the action files, as the separate actions compile does
+        Dim objMaster As New CblvCmpMaster   ' the completion whose helpers the document definitions take
+        For Each blnReload As Boolean In {False, True, True}
+            Dim objDefs As New CblvCmpDocumentDefs
+            Assert.True(objDefs.CompleteActions(objXds, blnReload), objDefs.RpError.Description)
+            Dim objDef As MSXML2.IXMLDOMElement = objXds.DOM.selectSingleNode("//cba/action[@name='calc']")
+            Assert.Equal("true", CStr(objDef.getAttribute("cba-owner")))
+            Assert.Equal("", CStr(objDef.getAttribute("match")))
+            Assert.Equal("calc.png", CStr(objDef.getAttribute("icon")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub WizardCompletionStepCompletesTheAreasAndTheAnalysisCountsThem()
         Dim strWf As String = CopyOfWorkFolder(OpenTestApp() & "-wf")
         Directory.CreateDirectory(strWf & "/app/vers")
