@@ -246,10 +246,12 @@ Partial Friend Class CblvDesignXDS
 		' then falls back to the document element unless a neighbour was chosen above.
 		If objRemvElm.nodeName = "XDS" Then
 			EdtRemoveElem = XdsRemoveFromSet(objRemvElm)
-			If EdtRemoveElem Then mobjDisplElm = mobjDat.DocumentElement
+			If Not EdtRemoveElem Then Exit Function
+			mobjDisplElm = mobjDat.DocumentElement
 		ElseIf objRemvElm.nodeName = "action" And objRemvElm.parentNode.nodeName = "designer-set" Then 
 			EdtRemoveElem = XdsRemoveFromSet(objRemvElm)
-			If EdtRemoveElem Then mobjDisplElm = mobjDat.DocumentElement
+			If Not EdtRemoveElem Then Exit Function
+			mobjDisplElm = mobjDat.DocumentElement
 		Else
 			Call Me.EdtSetDefVersChg(objRemvElm, False)
 			Call mobjDat.SetOwnerXdsAttribute(objRemvElm, "changed", "true")
