@@ -203,6 +203,19 @@ Public Class XdsDesignerSaveTests
     End Sub
 
     <Fact>
+    Public Sub RemovedActionIsReportedAndUndoableOnlyWhenItLeftTheSet()
+        Dim objDsg As CblvDesignXDS = StartDesigner()
+        ' File > New > Action, shown in the lists, then Delete on it
+        Assert.True(objDsg.XdsAppendNewSingleAction("", False), objDsg.RpError)
+        Dim objAction As MSXML2.IXMLDOMElement = objDsg.DisplElm
+        Assert.Contains("name()='action'", objDsg.ListConditions)
+        Dim objChanges As MSXML2.IXMLDOMNode = objAction.ownerDocument.selectSingleNode("/designer-set/changes")
+        Dim blnRemoved As Boolean = objDsg.EdtRemoveElem(objAction)
+        Assert.Equal(objAction.parentNode Is Nothing, blnRemoved)
+        Assert.Equal(If(blnRemoved, 1, 0), objChanges.selectNodes("change[@type='remove']").length)
+    End Sub
+
+    <Fact>
     Public Sub OutsideChangeIsMergedThroughTheCompareDialog()
         Dim objDsg As CblvDesignXDS = StartDesigner()
         Dim strXds As String = AppXds("<Element_Defs_Group><ElementDef><name>price</name><data>type:number</data></ElementDef></Element_Defs_Group>")
