@@ -711,8 +711,9 @@ Partial Friend Class frmAppSettsDetail
 	End Sub
 	
 	''' <summary>
-	''' One text box edits several length settings, chosen by cmbInvElStandLen. Only indexes 0, 1, 3
-	''' and 4 store a value. Index 2 and any other index store nothing here.
+	''' One text box edits several length settings, chosen by cmbInvElStandLen, in the order
+	''' cmbInvElStandLen_SelectedIndexChanged shows them. Only indexes 0, 1, 3 and 4 store a value.
+	''' Index 2 (the page number length) and any other index store nothing here.
 	''' </summary>
 	Private Sub txtInvElStandLen_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtInvElStandLen.TextChanged
 		
@@ -730,9 +731,7 @@ Partial Friend Class frmAppSettsDetail
 				Case 1
 					.InitElemStdNumbLen = rpU.ConvStrToInt(rpU.SelectOnlyDigits(txtInvElStandLen.Text))
 				Case 3
-					' Index 3 writes PagesNumberLength, the same setting edited by
-					' txtCrpNumberLength.
-					.PagesNumberLength = rpU.ConvStrToInt(rpU.SelectOnlyDigits(txtInvElStandLen.Text))
+					.InitElemStdTextLen = rpU.ConvStrToInt(rpU.SelectOnlyDigits(txtInvElStandLen.Text))
 				Case 4
 					.InitElemStdCharLen = rpU.ConvStrToInt(rpU.SelectOnlyDigits(txtInvElStandLen.Text))
 			End Select
