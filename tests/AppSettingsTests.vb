@@ -510,6 +510,21 @@ Public Class AppSettingsTests
     End Sub
 
     <Fact>
+    Public Sub StandardTextLengthIsStoredAsItselfNotAsTheNumberLength()
+        Dim strApp As String = OpenNewApp()
+        Dim strShown As String = Nothing
+        Dim lstSaid As List(Of String) = InSettings(
+            {Page(Function(f) f.lblCaptionC2), Sub(f) f.cmbInvElStandLen.SelectedIndex = 3,
+             Sub(f) f.txtInvElStandLen.Text = "300", Sub(f) strShown = f.txtInvElStandLen.Text},
+            Pressed("Yes"))
+        Assert.Equal({SaveAsked}, lstSaid)
+        Assert.Equal("300", strShown)
+        Dim strXcf As String = File.ReadAllText(strApp & "/parcelapp.xcf")
+        Assert.Contains("<stand-text-len>300</stand-text-len>", strXcf)
+        Assert.Contains("<number-length>10</number-length>", strXcf)
+    End Sub
+
+    <Fact>
     Public Sub NamingNumbersBeyondTheirTypeAreNotStored()
         OpenNewApp()
         Dim lstSaid As List(Of String) = InSettings(
