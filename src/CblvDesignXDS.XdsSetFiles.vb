@@ -319,9 +319,9 @@ Partial Friend Class CblvDesignXDS
 
     Private Function XdsRemoveFromSet(Optional ByRef objXdsElm As IXMLDOMElement = Nothing) As Boolean
         If objXdsElm Is Nothing Then objXdsElm = mobjDat.GetOwnerXdsElm(mobjDisplElm)
-        ' Only files marked "chagned" ask for confirmation. Yes removes the file without saving,
+        ' Only files marked "changed" ask for confirmation. Yes removes the file without saving,
         ' while No and Cancel keep it and return False.
-        If rpU.GetAttribute(objXdsElm, "chagned") = "true" Then
+        If rpU.GetAttribute(objXdsElm, "changed") = "true" Then
             Select Case MsgBox(rpLang("CblvDesignXDS", 4, 5, 1, False, "", False), MsgBoxStyle.YesNoCancel)
                 Case MsgBoxResult.Cancel, MsgBoxResult.No
                     Exit Function
