@@ -74,7 +74,7 @@ Friend Class CblvInsMaster
                 lngVers = rpU.ConvStrToLngLng(objCustUpd.CustUpdaterGetProperty(lngV, "version"))
                 lngV_Intra = objUpdater.GetAvailableAreaVersionNo(strArea, True, strV_Brimeria)
                 If lngV_Intra > lngVers Then
-                    rpUpdater.GetUpdatesComments(objXml, strArea, lngVers + 1, strV_Brimeria)
+                    objUpdater.GetUpdatesComments(objXml, strArea, lngVers + 1, strV_Brimeria)
                     blnUp = True
                 End If
             Next
