@@ -506,7 +506,7 @@ Friend Class CblvInsMaster
                     strOffLineReqsFolder = ""
                 Else
                     strToFolder = .BasicReplicFoldersUpdate & "\" & rpSettings.System_Renamed.SfWeb
-                    strOffLineReqsFolder = .BasicReplicFoldersUpdate & "equests"
+                    strOffLineReqsFolder = .BasicReplicFoldersUpdate & "\" & rpSettings.System_Renamed.SfRequests
                 End If
             End If
 
