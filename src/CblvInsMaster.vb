@@ -901,6 +901,7 @@ Friend Class CblvInsMaster
         If Not rpU.CheckAdminServerLogin() Then Exit Function
 
         arrFiles = GetIconPackFileList(strPackGroupName)
+        If arrFiles Is Nothing Then Exit Function
         strTargetIcons = rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & _
                         rpSettings.System_Renamed.SfUpdater
         strTargetIcons = strTargetIcons & "\" & rpSettings.System_Renamed.SfIcons & "\" & strPackGroupName
