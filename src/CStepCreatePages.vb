@@ -31,16 +31,16 @@ Friend Class CStepCreatePages
 		rpFrmLdr.Wizard.lblMainCaption.Text = rpLang("CStepCreatePages", 1, 1, 1, False, "", False)
 		rpFrmLdr.Wizard.Text = rpLang("CStepCreatePages", 1, 2, 1, False, "", False) & rpFrmLdr.Wizard.lblMainCaption.Text
 		
-		
+		' Set before the sub-step face is built, so a step that auto-finish completes while
+		' building it stays "done".
+		mstrStatus = "wait"
 		Select Case pNoOfStep
 			Case 1
 				_CStepCLASS_PrepareStepFace = FaceSubStep01()
 			Case 2
 				_CStepCLASS_PrepareStepFace = FaceSubStep02()
 		End Select
-		' Set after the sub-step face is built, so any status change made while building it ends
-		' as "wait". A wizard a later step closed is not shown again.
-		mstrStatus = "wait"
+		' A wizard a later step closed is not shown again.
 		If Not rpFrmLdr.Wizard.Visible AndAlso Not rpFrmLdr.Wizard.Modal Then
 			rpFrmLdr.Wizard.ShowDialog()
 		Else
