@@ -14,8 +14,12 @@ Public Class DownloadServer
     Private ReadOnly mprcServer As Process
 
     Public Sub New()
+        Me.New(Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download"))
+    End Sub
+
+    ''' <summary>Serves the tree strTree instead.</summary>
+    Friend Sub New(ByVal strTree As String)
         Dim intPort As Integer = DownloadTests.FreePort()
-        Dim strTree As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
         mprcServer = Process.Start(New ProcessStartInfo("python3", "-m http.server " & intPort & " --bind 127.0.0.1 --directory """ & strTree & """") With {
                                    .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
         ' its request log is read and dropped, so a full pipe never stops it
@@ -339,6 +343,40 @@ Public Class DownloadTests
     End Sub
 
     ''' <summary>
+    ''' A custom updater on a server of its own (a copy of the stand-in's shop-extras whose update 2 has notes and a
+    ''' request for the server): the install wizard's details show that server's notes, not the download address's,
+    ''' and the offline install keeps the request in the replicate update folder's requests folder.
+    ''' </summary>
+    <Fact>
+    Public Sub CustomUpdaterShowsTheNotesOfItsOwnServerAndKeepsItsRequestOffline()
+        Dim strFrom As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
+        Dim strTree As String = Path.Combine(Path.GetTempPath(), "sv-dl-" & Guid.NewGuid().ToString("N"))
+        For Each strFile As String In Directory.GetFiles(strFrom & "/shop-extras", "*", SearchOption.AllDirectories).Append(strFrom & "/!!map/updates.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(strTree & strFile.Substring(strFrom.Length)))
+            File.Copy(strFile, strTree & strFile.Substring(strFrom.Length))
+        Next
+        File.WriteAllText(strTree & "/shop-extras/!!map/U0000002.xml", Served("shop-extras", "!!map/U0000002.xml").Replace("</fu:file-map>",
+                          "<fu:file name='take-up.xml' update-type='request'/><fu:update-comments><fu:update number='2'><fu:note><fu:text>Extras 2 notes</fu:text></fu:note></fu:update></fu:update-comments></fu:file-map>"))
+        File.WriteAllText(strTree & "/shop-extras/updates/U0000002/take-up.xml", "<request/>")
+        Using objCustom As New DownloadServer(strTree)
+            Dim strApp As String = OpenUpdatingApp(objCustom.Url, blnBasicOff:=True)
+            ' the details button of the wizard's first page; the notes window is closed as soon as it shows
+            Dim tmrPage As New Timer With {.Interval = 150}
+            AddHandler tmrPage.Tick, Sub(s, e) Application.OpenForms.OfType(Of frmHelp)().FirstOrDefault(Function(f) f.Visible)?.Close()
+            tmrPage.Start()
+            Dim objUpdate As _CMainCLASS = New CblvInsMaster With {.Parameters = "update"}
+            objUpdate.ShowDetails()
+            tmrPage.Stop()
+            Dim strNotes As String = RpTransfer.rpData.WorkFolder & "/" & RpTransfer.rpSettings.System_Renamed.SfViewer & "/update-comments.xml"
+            Assert.Contains("Extras 2 notes", File.ReadAllText(strNotes))
+            RunUpdateWizard()
+            Assert.Empty(mlstMessages)
+            Dim strRequest As String = strApp & "/update/" & RpTransfer.rpSettings.System_Renamed.SfRequests & "/extras-take-up.xml"
+            Assert.True(File.Exists(strRequest), strRequest)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Install an icon pack: frmMain's icon download logs in to the admin server that system.xcf's
     ''' admin-app-ref names (the application-server stand-in on stubs/admin-app) and opens its pack
     ''' selector there. The page is blank under Mono; here it hands back the pack "basic" as its
@@ -381,6 +419,33 @@ Public Class DownloadTests
             Dim objReg As New MSXML2.DOMDocument60
             Assert.True(objReg.load(strWeb & "/icons/g-01/icons-custom-register.xml"))
             Assert.Equal(2, objReg.selectNodes("/icons-register/group[@name='basic']/icon").length)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An icon pack whose register the admin server can't give: the icon wizard's install stops and shows the
+    ''' register's load error, and fetches nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub IconPackWithoutTheAdminServersRegisterShowsItsLoadError()
+        Using objAdmin As New AppServerStandIn(FreePort(), Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "admin-app"))
+            File.Delete(objAdmin.DataFolder & "/site/icons/icons-reg/icons-register.xml")
+            OpenUpdatingApp(mobjSrv.Url, strAdminRef:=objAdmin.Address)
+            Dim frmMainWnd As frmMain = sellaVan.My.MyProject.Forms.frmMain
+            Dim tmrPage As New Timer With {.Interval = 150}
+            AddHandler tmrPage.Tick, Sub(s, e)
+                                         Dim frmPage As frmHelp = Application.OpenForms.OfType(Of frmHelp)().FirstOrDefault(Function(f) f.Visible)
+                                         If frmPage Is Nothing Then Exit Sub
+                                         tmrPage.Stop()
+                                         frmMainWnd.HelpRestVal = "icons|basic-g-88"
+                                         frmPage.Close()
+                                     End Sub
+            tmrPage.Start()
+            Assert.Equal("doing", RunWizard(Sub() Click(frmMainWnd.cmdAppIconDownload)).Last())
+            tmrPage.Stop()
+            Assert.Single(mlstMessages)
+            Assert.Contains("icons-register.xml", mlstMessages(0))
+            Assert.False(Directory.Exists(RpTransfer.rpData.WorkFolder & "/updater/icons/basic"))
         End Using
     End Sub
 
