@@ -561,6 +561,23 @@ Public Class CreateVersionTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With "finish on its own" the DAD and pages steps each run their job while their page is built, as the step
+    ''' before moves on; after the wizard's run both steps read done.
+    ''' </summary>
+    <Fact>
+    Public Sub StepsThatFinishOnTheirOwnWhileTheirPageIsBuiltReadDone()
+        Dim strApp As String = NewShopApp(blnConfirmClose:=True)
+        RpTransfer.rpSettings.AppSettings.Changed = False
+        Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
+        AddRoleInRolesWindow()
+        Dim objWizard As New CStepsCreateVersion
+        RunCreateVersionWizard(objWizard)
+        Assert.True(File.Exists(strApp & "/versions/ver01-01-01/roles/R0000001/menus.xml"))
+        Dim aobjSteps() As _CStepCLASS = DirectCast(GetType(CStepsCreateVersion).GetField("mobjMainSteps", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objWizard), _CStepCLASS())
+        Assert.Equal({"done", "done"}, {aobjSteps(1).Status, aobjSteps(2).Status})
+    End Sub
+
     <Fact>
     Public Sub InstallThatFailsAtTheEndOfTheWizardsRunShowsItsErrorAndLeavesTheVersionOpen()
         Dim strApp As String = NewShopApp(blnConfirmClose:=True)
