@@ -813,7 +813,7 @@ Friend Class CblvInsMaster
                         If Not blnOk Then
                             ' ELSE FAILED
                             frmMain.WizardAddDoneItem(rpLang("CblvInsMaster", 3, 9, 1) & " [" & strName & "]")
-                            mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & rpUpdater.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
+                            mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & objUpd.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
                             Exit Function
                         Else
                             ' The target property is appended with no separator, so it must carry
@@ -844,7 +844,7 @@ Friend Class CblvInsMaster
                             If Not objUpd.UpdateAreaBranchTransfer(strArea, IIf(lngReplVers = 0, 0, lngReplVers + 1), IIf(.CustUpdatersBetaV, "all", "no")) Then
 
                                 frmMain.WizardAddDoneItem(rpLang("CblvInsMaster", 3, 9, 1) & " [" & strName & "]")
-                                mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & rpUpdater.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
+                                mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & objUpd.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
                                 Exit Function
                             End If
 
