@@ -349,12 +349,7 @@ Public Class DownloadTests
     ''' </summary>
     <Fact>
     Public Sub CustomUpdaterShowsTheNotesOfItsOwnServerAndKeepsItsRequestOffline()
-        Dim strFrom As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
-        Dim strTree As String = Path.Combine(Path.GetTempPath(), "sv-dl-" & Guid.NewGuid().ToString("N"))
-        For Each strFile As String In Directory.GetFiles(strFrom & "/shop-extras", "*", SearchOption.AllDirectories).Append(strFrom & "/!!map/updates.xml")
-            Directory.CreateDirectory(Path.GetDirectoryName(strTree & strFile.Substring(strFrom.Length)))
-            File.Copy(strFile, strTree & strFile.Substring(strFrom.Length))
-        Next
+        Dim strTree As String = ShopExtrasTree()
         File.WriteAllText(strTree & "/shop-extras/!!map/U0000002.xml", Served("shop-extras", "!!map/U0000002.xml").Replace("</fu:file-map>",
                           "<fu:file name='take-up.xml' update-type='request'/><fu:update-comments><fu:update number='2'><fu:note><fu:text>Extras 2 notes</fu:text></fu:note></fu:update></fu:update-comments></fu:file-map>"))
         File.WriteAllText(strTree & "/shop-extras/updates/U0000002/take-up.xml", "<request/>")
@@ -421,6 +416,29 @@ Public Class DownloadTests
             Assert.Equal(2, objReg.selectNodes("/icons-register/group[@name='basic']/icon").length)
         End Using
     End Sub
+
+    ''' <summary>A custom updater whose own server lacks the map of its update: the install shows that server's error.</summary>
+    <Fact>
+    Public Sub CustomUpdaterWhoseServerLacksItsUpdateMapShowsThatServersError()
+        Dim strTree As String = ShopExtrasTree()
+        File.Delete(strTree & "/shop-extras/!!map/U0000002.xml")
+        Using objCustom As New DownloadServer(strTree)
+            OpenUpdatingApp(objCustom.Url, blnBasicOff:=True)
+            RunUpdateWizard()
+            Assert.Single(mlstMessages)
+            Assert.Contains(objCustom.Url & "/shop-extras/!!map/U0000002.xml", mlstMessages(0))
+        End Using
+    End Sub
+
+    ''' <summary>A copy of the stand-in's update list and its area shop-extras, in a new folder.</summary>
+    Private Shared Function ShopExtrasTree() As String
+        Dim strFrom As String = Path.Combine(Path.GetDirectoryName(ShippedWorkFolder()), "stubs", "download")
+        ShopExtrasTree = Path.Combine(Path.GetTempPath(), "sv-dl-" & Guid.NewGuid().ToString("N"))
+        For Each strFile As String In Directory.GetFiles(strFrom & "/shop-extras", "*", SearchOption.AllDirectories).Append(strFrom & "/!!map/updates.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(ShopExtrasTree & strFile.Substring(strFrom.Length)))
+            File.Copy(strFile, ShopExtrasTree & strFile.Substring(strFrom.Length))
+        Next
+    End Function
 
     ''' <summary>
     ''' An icon pack whose register the admin server can't give: the icon wizard's install stops and shows the
