@@ -583,8 +583,8 @@ retry:
 
         objResDom.setProperty("SelectionLanguage", "XPath")
         objResDom.async = False
-        ' A passed objResDom must have no root element yet. Being ByRef, it hands the built
-        ' request back to the caller.
+        ' A passed objResDom must have no root element yet. Being ByRef, it hands the server's
+        ' answer back to the caller.
         objReqElm = objResDom.appendChild(objResDom.createElement("request"))
         objElm = objReqElm.appendChild(objResDom.createElement("save-file"))
         objElm.setAttribute("name", strFileName)
@@ -593,13 +593,14 @@ retry:
         If blnAsAttach Then objElm.setAttribute("attach", "true")
         objElm.text = strContent
 
-
+        objElm = QuavarelClient.GetXMLFromServer(objElm, , blnTreatException, , , objResDom, blnSetXmlPrefix)
         If blnTreatException Then On Error GoTo Exception1
 
 
 
         If Not IsDBNull(objElm.getAttribute("type")) Then
             If LCase(objElm.getAttribute("type")) = "error" Then
+                Err.Raise(55, , RpTransfer.rpLang("CDatClient", 3, 4, 1, False, "", False) & strFileName & RpTransfer.rpLang("CDatClient", 3, 4, 2, False, "", False) & vbCrLf & objElm.xml)
             End If
         End If
 
