@@ -108,8 +108,7 @@ Partial Friend Class CReplicUtilities
         blnOnLine = (Not blnByVersion And RpTransfer.rpSettings.AppSettings.BasicServerFoldersIsOnLine) Or (blnByVersion And RpTransfer.rpSettings.ConfigVer.FoldersServerOnLine)
         ' The FTP and HTTP login checks are skipped when an update request is to be sent.
         If Not blnSendUpdateReq And blnOnLine Then
-            CheckServerLogin = CheckFtpServerLogin()
-            CheckServerLogin = CheckHttpServerLogin()
+            CheckServerLogin = CheckFtpServerLogin() AndAlso CheckHttpServerLogin()
             If Not CheckServerLogin Then Exit Function
         End If
 
