@@ -460,12 +460,13 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         ' The same stylesheet runs twice: first on the production documents, then on the local
         ' server's answer tagged ph-4-request. The second result is what gets saved.
         objTrDoc = rpU.ApplyTemplate(objRes.documentElement, rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & rpSettings.System_Renamed.SfTemps & "\obvetro-inputs.xsl", "", False, "", "", 0, "", False, Nothing)
-        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", False, False, False, Nothing, False, "")
+        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", True, True, False, Nothing, False, "")
+        If objAddRes Is Nothing Then Exit Function
         objAddRes = objRes.documentElement.appendChild(objAddRes)
         objAddRes.setAttribute("type", "ph-4-request")
 
         objTrDoc = rpU.ApplyTemplate(objAddRes, rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & rpSettings.System_Renamed.SfTemps & "\obvetro-inputs.xsl", "", False, "", "", 0, "", False, Nothing)
-        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", False, False, False, Nothing, False, "")
+        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", True, True, False, Nothing, False, "")
 
         If objAddRes Is Nothing Then
             MsgBox("General save error.")
