@@ -760,7 +760,12 @@ L0:
         flEl.setAttribute("changed", "true")
         flEl.text = lNewKey
 
-        mobjClient.GetXMLFromServer(objReq.documentElement, "", False, False, False, Nothing, False, "")
+        reqEl = mobjClient.GetXMLFromServer(objReq.documentElement, "", False, False, False, Nothing, False, "")
+
+        If reqEl.selectNodes("/response/save-result[@type='error']").length > 0 Then
+            MsgBox("Save error:  " & reqEl.selectSingleNode("/response/save-result[@type='error']").xml)
+            Exit Function
+        End If
 
         ObvetroWriteFinR = True
 
