@@ -569,7 +569,7 @@ retry:
                                         Optional ByRef objResDom As DOMDocument60 = Nothing, _
                                         Optional ByVal blnSetXmlPrefix As Boolean = False) As String
         If objResDom Is Nothing Then
-            objResDom = CreateInstance(Type.GetTypeFromCLSID(New Guid("88D96A05-F192-11D4-A65F-0040963251E5")))
+            objResDom = New DOMDocument60
         End If
         Dim objReqElm, objElm As IXMLDOMElement
         mstrError = ""
