@@ -366,6 +366,37 @@ Public Class AppServerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FileSavedThroughTheApplicationsServerLandsAsAnAttachmentOrAtItsPath()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            Dim strContent As String = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("%PDF-1.4 scan"))
+            ' an attachment goes into a folder of its own, whose path comes back
+            Dim strPath As String = RpTransfer.rpU.SaveSingleFile(strContent, "base64", "scan.pdf", , True, True)
+            Assert.Matches("^files/[0-9a-f]{32}/scan\.pdf$", strPath)
+            Assert.Equal("%PDF-1.4 scan", File.ReadAllText(srv.DataFolder & "/site/" & strPath))
+            Assert.Equal("ok", RpTransfer.rpU.SaveSingleFile(strContent, "base64", "scan.pdf", "shared/other", False, True))
+            Assert.Equal("%PDF-1.4 scan", File.ReadAllText(srv.DataFolder & "/site/shared/other/scan.pdf"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ServerLoginFailsWhenTheVersionsFtpWebRootIsNotLoggedInto()
+        Using srv As New AppServerStandIn(PORT)
+            OpenApp(srv)
+            With RpTransfer.rpSettings.ConfigVer
+                .SetAsNew()
+                .FoldersServerOnLine = True
+                .FoldersServerWebRoot = "ftp://127.0.0.1/site"
+                .FoldersServerDatabase = srv.DataFolder & "/database"
+            End With
+            ' the FTP login it asks for is cancelled
+            WhenShown(Sub() Application.OpenForms.OfType(Of dlgLogin)().Single().Cancel_Button.PerformClick())
+            Assert.False(RpTransfer.rpU.CheckServerLogin(False, "", "", "", True))
+            Assert.True(RpTransfer.rpU.ClientFtpFailed)
+        End Using
+    End Sub
+
     ' ---- the client rules the jobs rest on
 
     <Fact>
