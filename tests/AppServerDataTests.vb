@@ -418,6 +418,34 @@ Public Class AppServerDataTests
         End Using
     End Sub
 
+    ''' <summary>A local server that fails while the copy runs stops the copy with the request's error.</summary>
+    <Fact>
+    Public Sub ExtrasCopyShowsTheFailedLocalRequestsErrorAndStops()
+        Using objData As AppServerStandIn = DataServer(), objProd As AppServerStandIn = DataServer(, PORT + 1)
+            Save(Client(objProd), "<kontakt dkey='#k'><jmeno_a_typ><name>Alfa s.r.o.</name><typ>subjekt</typ></jmeno_a_typ></kontakt>")
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    ' the local server stops once the production documents of the first type are counted
+                    Dim tmr As New Timer With {.Interval = 1}
+                    AddHandler tmr.Tick, Sub()
+                                             If Not frm.lblObvetroLog.Text.EndsWith(": 1") Then Exit Sub
+                                             tmr.Stop()
+                                             objData.Stop()
+                                         End Sub
+                    tmr.Start()
+                    Using objAnswers As New Answerer
+                        Click(frm.cmdOBVETRO)
+                        tmr.Stop()
+                        Assert.Equal(3, objAnswers.Texts.Count)
+                        Assert.NotEqual("", frm.Client.sError)
+                        Assert.Equal(frm.Client.sError, objAnswers.Texts(2))
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"OBVETRO log:", "• kontakt: 1"}), frm.lblObvetroLog.Text)
+                    objData.Start()
+                End Sub)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The other extra function, logged in to production as its back office: the local invoices paid
     ''' within the month give their state to the production invoices of the same number; then each
@@ -464,6 +492,42 @@ Public Class AppServerDataTests
                     Assert.Matches("^files/[0-9a-f]{32}/invoice\.pdf$", strFile)
                     Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(objProd.DataFolder & "/site/" & strFile))
                     Assert.Equal("http://example.test/", objProdRec.selectSingleNode("x_common/addition[type='link']/reference").text)
+                End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A production key that the local record can't keep as its source key stops the sending with the
+    ''' local save's error, so the record is not sent again.
+    ''' </summary>
+    <Fact>
+    Public Sub ExtrasSendingShowsTheLocalServersSaveErrorAndStops()
+        Dim objDataDad As System.Xml.Linq.XElement = Dad()
+        objDataDad...<array>.First(Function(a) a.@table = "fnnzzn").Elements("field").First(Function(f) f.@name = "xc_srckey").@<d-type> = "numb(1,0)"
+        Using objData As AppServerStandIn = DataServer(objDataDad), objProd As AppServerStandIn = DataServer(, PORT + 1)
+            Dim objProdClient As CDatClient = Client(objProd)
+            For intI As Integer = 1 To 9
+                Save(objProdClient, "<financni_zaznam dkey='#r'/>")
+            Next
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><x_common><to_process_nd>52003</to_process_nd></x_common></financni_zaznam>")
+                    ' a record taken for sent waits for the next round: it is marked processed, so that round ends
+                    Dim tmr As New Timer With {.Interval = 200}
+                    AddHandler tmr.Tick, Sub()
+                                             If Not frm.lblObvetroLog.Text.Contains(" ok") Then Exit Sub
+                                             tmr.Stop()
+                                             Save(frm.Client, "<financni_zaznam dkey='" & intRec & "'><x_common><to_process_nd changed='true'>0</to_process_nd></x_common></financni_zaznam>")
+                                         End Sub
+                    tmr.Start()
+                    Using objAnswers As New Answerer
+                        Click(frm.cmdOBVETROSet)
+                        tmr.Stop()
+                        Assert.Equal(3, objAnswers.Texts.Count)
+                        Assert.StartsWith("Save error:", objAnswers.Texts(2))
+                        Assert.Contains("xc_srckey", objAnswers.Texts(2))
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"HWXbo log:", "FZ " & intRec & " = 10", "Exit!"}), frm.lblObvetroLog.Text)
                 End Sub)
         End Using
     End Sub
