@@ -427,6 +427,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         sqlSel = sqlSel & " ORDER BY pdk ASC"
         objReqNL = mobjClientHPr.GetFxnSqlQryResultNdLst(sqlSel, sFdtName, True, True)
 
+        If objReqNL Is Nothing Then Exit Function
         If objReqNL.length = 0 Then
             ObvetroLog(": 0", True)
             ObvetroLoadAType = True
@@ -665,6 +666,7 @@ L0:
 
         fzLst = mobjClient.GetFxnSqlQryResultNdLst(sqlSel, "statistics", True, True)
 
+        If fzLst Is Nothing Then Exit Function
         If fzLst.length > 0 Then
 
             objRes.documentElement.appendChild(fzLst(0).parentNode.cloneNode(true))
