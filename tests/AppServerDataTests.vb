@@ -418,6 +418,26 @@ Public Class AppServerDataTests
         End Using
     End Sub
 
+    ''' <summary>A production server whose select of a type fails shows the select's error and stops the copy.</summary>
+    <Fact>
+    Public Sub ExtrasCopyShowsTheFailedProductionSelectAndStops()
+        Dim objProdDad As System.Xml.Linq.XElement = Dad()
+        objProdDad...<array>.First(Function(a) a.@table = "kntk").Elements("field").First(Function(f) f.@name = "xc_srckey").Remove()
+        Using objData As AppServerStandIn = DataServer(), objProd As AppServerStandIn = DataServer(objProdDad, PORT + 1)
+            Client(objProd)
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    Using objAnswers As New Answerer
+                        Click(frm.cmdOBVETRO)
+                        Assert.Equal(3, objAnswers.Texts.Count)
+                        Assert.StartsWith("Select data error: ", objAnswers.Texts(2))
+                        Assert.Contains("Unknown column 'xc_srckey'", objAnswers.Texts(2))
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"OBVETRO log:", "• kontakt"}), frm.lblObvetroLog.Text)
+                End Sub)
+        End Using
+    End Sub
+
     ''' <summary>A local server that fails while the copy runs stops the copy with the request's error.</summary>
     <Fact>
     Public Sub ExtrasCopyShowsTheFailedLocalRequestsErrorAndStops()
@@ -492,6 +512,27 @@ Public Class AppServerDataTests
                     Assert.Matches("^files/[0-9a-f]{32}/invoice\.pdf$", strFile)
                     Assert.Equal("%PDF-1.4 record 1", File.ReadAllText(objProd.DataFolder & "/site/" & strFile))
                     Assert.Equal("http://example.test/", objProdRec.selectSingleNode("x_common/addition[type='link']/reference").text)
+                End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>A local server whose select of the record's files fails shows the select's error and stops the sending.</summary>
+    <Fact>
+    Public Sub ExtrasSendingShowsTheFailedLocalSelectAndStops()
+        Dim objDataDad As System.Xml.Linq.XElement = Dad()
+        objDataDad...<array>.First(Function(a) a.@table = "fnnzzn_xc_add").Remove()
+        Using objData As AppServerStandIn = DataServer(objDataDad), objProd As AppServerStandIn = DataServer(, PORT + 1)
+            Client(objProd)
+            InExtrasWindow(objData, objProd,
+                Sub(frm)
+                    Dim intRec As Integer = Save(frm.Client, "<financni_zaznam dkey='#r'><x_common><to_process_nd>52003</to_process_nd></x_common></financni_zaznam>")
+                    Using objAnswers As New Answerer
+                        Click(frm.cmdOBVETROSet)
+                        Assert.Equal(3, objAnswers.Texts.Count)
+                        Assert.StartsWith("Select data error: ", objAnswers.Texts(2))
+                        Assert.Contains(".fnnzzn_xc_add' doesn't exist", objAnswers.Texts(2))
+                    End Using
+                    Assert.Equal(String.Join(vbNewLine, {"HWXbo log:", "FZ " & intRec, "Exit!"}), frm.lblObvetroLog.Text)
                 End Sub)
         End Using
     End Sub
