@@ -74,7 +74,7 @@ Friend Class CblvInsMaster
                 lngVers = rpU.ConvStrToLngLng(objCustUpd.CustUpdaterGetProperty(lngV, "version"))
                 lngV_Intra = objUpdater.GetAvailableAreaVersionNo(strArea, True, strV_Brimeria)
                 If lngV_Intra > lngVers Then
-                    rpUpdater.GetUpdatesComments(objXml, strArea, lngVers + 1, strV_Brimeria)
+                    objUpdater.GetUpdatesComments(objXml, strArea, lngVers + 1, strV_Brimeria)
                     blnUp = True
                 End If
             Next
@@ -506,7 +506,7 @@ Friend Class CblvInsMaster
                     strOffLineReqsFolder = ""
                 Else
                     strToFolder = .BasicReplicFoldersUpdate & "\" & rpSettings.System_Renamed.SfWeb
-                    strOffLineReqsFolder = .BasicReplicFoldersUpdate & "equests"
+                    strOffLineReqsFolder = .BasicReplicFoldersUpdate & "\" & rpSettings.System_Renamed.SfRequests
                 End If
             End If
 
@@ -813,7 +813,7 @@ Friend Class CblvInsMaster
                         If Not blnOk Then
                             ' ELSE FAILED
                             frmMain.WizardAddDoneItem(rpLang("CblvInsMaster", 3, 9, 1) & " [" & strName & "]")
-                            mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & rpUpdater.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
+                            mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & objUpd.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
                             Exit Function
                         Else
                             ' The target property is appended with no separator, so it must carry
@@ -844,7 +844,7 @@ Friend Class CblvInsMaster
                             If Not objUpd.UpdateAreaBranchTransfer(strArea, IIf(lngReplVers = 0, 0, lngReplVers + 1), IIf(.CustUpdatersBetaV, "all", "no")) Then
 
                                 frmMain.WizardAddDoneItem(rpLang("CblvInsMaster", 3, 9, 1) & " [" & strName & "]")
-                                mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & rpUpdater.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
+                                mobjError.AdoptContent(bdGenerateError(508, rpLang("CblvInsMaster", 3, 5) & " [" & strName & "]. " & objUpd.sError, "CblvInsMaster", "CheckReplicUpdaterFolders", ""))
                                 Exit Function
                             End If
 
@@ -901,6 +901,7 @@ Friend Class CblvInsMaster
         If Not rpU.CheckAdminServerLogin() Then Exit Function
 
         arrFiles = GetIconPackFileList(strPackGroupName)
+        If arrFiles Is Nothing Then Exit Function
         strTargetIcons = rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & _
                         rpSettings.System_Renamed.SfUpdater
         strTargetIcons = strTargetIcons & "\" & rpSettings.System_Renamed.SfIcons & "\" & strPackGroupName

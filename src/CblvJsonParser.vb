@@ -47,15 +47,13 @@ Public Class CblvJsonParser
         End If
         tpePoint.contextElem = rpU.InsertElm(mobjResDom.documentElement, "jsn:root", False, Nothing, rpData.NsActJson, False)
         If strRootName = "" Then strRootName = InputBox(rpLang("CblvJsonParser", 1, 3, 1, False, "", False), rpData.Caption)
-        If strRootName <> "" Then tpePoint.contextElem.setAttribute("type-name", strRootName) Else mobjResDom = Nothing : Exit Function
-        ' For a top-level array, the root gets a single jsn:element child and the bracket is
-        ' skipped. The content that follows is then read as an object into that child.
+        If strRootName <> "" Then tpePoint.contextElem.setAttribute("type-name", strRootName) Else ParseContent = Nothing : Exit Function
+        ' For a top-level array, the root gets the type array and each value a jsn:element child,
+        ' as for an array inside the document.
         If strContent.Substring(tpePoint.indexLng, 1) = "[" Then
             tpePoint.contextElem.setAttribute("type", "array")
-            tpePoint.contextElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
-            SelectNextChar(strContent, tpePoint)
         End If
-        If ParseObjectContent(strContent, tpePoint) = False Then
+        If If(strContent.Substring(tpePoint.indexLng, 1) = "[", ParseArrayContent(strContent, tpePoint), ParseObjectContent(strContent, tpePoint)) = False Then
             mstrErr &= rpLang("CblvJsonParser", 1, 2, 1, False, "", False) & vbCrLf & vbCrLf
             ' Keeps roughly 100 characters on each side of the failure, with ►►► marking the
             ' position. For a failure at index 250, the text after the marker is Mid(strContent,
@@ -67,11 +65,11 @@ Public Class CblvJsonParser
             End If
             mstrErr &= "►►►"
             If tpePoint.indexLng + 100 >= tpePoint.lengthLng Then
-                mstrErr &= Mid(strContent, tpePoint.indexLng, tpePoint.lengthLng - tpePoint.indexLng - 1)
+                mstrErr &= Mid(strContent, tpePoint.indexLng, tpePoint.lengthLng - tpePoint.indexLng + 1)
             Else
                 mstrErr &= Mid(strContent, tpePoint.indexLng, 100)
             End If
-            mobjResDom = Nothing
+            ParseContent = Nothing
         End If
 
     End Function
@@ -80,12 +78,12 @@ Public Class CblvJsonParser
         If strContent.Substring(tpePoint.indexLng, 1) <> "{" Then Exit Function
         If tpePoint.contextElem Is Nothing Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "}" Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "}" Then
             ParseObjectContent = True
         Else
             ' On success the index is left on the closing brace, and the caller advances past it.
             If ReadObjectProperties(strContent, tpePoint) = False Then Exit Function
-            If strContent.Substring(tpePoint.indexLng, 1) <> "}" Then Exit Function
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "}" Then Exit Function
             ParseObjectContent = True
         End If
     End Function
@@ -102,11 +100,11 @@ Public Class CblvJsonParser
         ' orig-name.
         If strPropertyName <> strQname Then tpePoint.itemElem.setAttribute("orig-name", strPropertyName)
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) <> ":" Then Exit Function
+        If Mid(strContent, tpePoint.indexLng + 1, 1) <> ":" Then Exit Function
         SelectNextChar(strContent, tpePoint)
         If ParseContent(strContent, tpePoint) = False Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "," Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
             SelectNextChar(strContent, tpePoint)
             ' Each further property adds a recursion level, so depth grows with the number of
             ' properties.
@@ -119,11 +117,11 @@ Public Class CblvJsonParser
         If strContent.Substring(tpePoint.indexLng, 1) <> "[" Then Exit Function
         If tpePoint.contextElem Is Nothing Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "]" Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "]" Then
             ParseArrayContent = True
         Else
             If ReadArrayValues(strContent, tpePoint) = False Then Exit Function
-            If strContent.Substring(tpePoint.indexLng, 1) <> "]" Then Exit Function
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "]" Then Exit Function
             ParseArrayContent = True
         End If
     End Function
@@ -132,7 +130,7 @@ Public Class CblvJsonParser
         tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
         If ParseContent(strContent, tpePoint) = False Then Exit Function
         SelectNextChar(strContent, tpePoint)
-        If strContent.Substring(tpePoint.indexLng, 1) = "," Then
+        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
             SelectNextChar(strContent, tpePoint)
             If ReadArrayValues(strContent, tpePoint) = False Then Exit Function
         End If
@@ -148,7 +146,7 @@ Public Class CblvJsonParser
         tpePoint.itemElem = Nothing
         ' Because of LCase, literals such as "True" or "NULL" are accepted. Each case leaves the
         ' index on the last character of its value.
-        Select Case LCase(strContent.Substring(tpePoint.indexLng, 1))
+        Select Case LCase(Mid(strContent, tpePoint.indexLng + 1, 1))
             Case "{"
                 tpePoint.contextElem.setAttribute("type", "object")
                 If ParseObjectContent(strContent, tpePoint) = False Then Exit Function
@@ -159,17 +157,17 @@ Public Class CblvJsonParser
                 tpePoint.contextElem.setAttribute("type", "string")
                 tpePoint.contextElem.text = ReadStringContent(strContent, tpePoint)
             Case "t"
-                If LCase(strContent.Substring(tpePoint.indexLng, 4)) <> "true" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 4)) <> "true" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "boolean")
                 tpePoint.contextElem.text = "true"
                 tpePoint.indexLng += 3
             Case "f"
-                If LCase(strContent.Substring(tpePoint.indexLng, 5)) <> "false" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 5)) <> "false" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "boolean")
                 tpePoint.contextElem.text = "false"
                 tpePoint.indexLng += 4
             Case "n"
-                If LCase(strContent.Substring(tpePoint.indexLng, 4)) <> "null" Then Exit Function
+                If LCase(Mid(strContent, tpePoint.indexLng + 1, 4)) <> "null" Then Exit Function
                 tpePoint.contextElem.setAttribute("type", "null")
                 tpePoint.contextElem.text = "null"
                 tpePoint.indexLng += 3
@@ -199,13 +197,13 @@ Public Class CblvJsonParser
         Dim lngIndexStart As Long = tpePoint.indexLng
         Dim hasEscape As Boolean = False
         ReadStringContent = ""
-        If strContent.Substring(tpePoint.indexLng, 1) <> """" Then Exit Function
+        If Mid(strContent, tpePoint.indexLng + 1, 1) <> """" Then Exit Function
         ' Backslash toggles hasEscape, so a quote after an odd number of backslashes stays in the
         ' string. Escapes are not decoded: "a\"b" returns a\"b. The index ends on the closing
         ' quote.
         Do While tpePoint.lengthLng > tpePoint.indexLng
             tpePoint.indexLng += 1
-            Dim chrSelected As String = strContent.Substring(tpePoint.indexLng, 1)
+            Dim chrSelected As String = Mid(strContent, tpePoint.indexLng + 1, 1)
             If chrSelected = """" Then
                 If hasEscape = True Then
                     hasEscape = False
@@ -228,12 +226,13 @@ Public Class CblvJsonParser
         ReadNumbersContent = ""
         Do While tpePoint.lengthLng > tpePoint.indexLng
             Dim chrSelected As String = strContent.Substring(tpePoint.indexLng, 1)
-            ' A sign is accepted only as the first character and a decimal point only once. Any
-            ' other character ends the number.
-            If chrSelected = "0" Or chrSelected = "1" Or chrSelected = "2" Or chrSelected = "3" Or chrSelected = "4" Or chrSelected = "5" Or chrSelected = "6" Or chrSelected = "7" Or chrSelected = "8" Or chrSelected = "9" Then
+            ' A sign is accepted only as the first character or after an exponent's e, and a
+            ' decimal point only once. Any other character ends the number. A misplaced e fails
+            ' the conversion below.
+            If chrSelected = "0" Or chrSelected = "1" Or chrSelected = "2" Or chrSelected = "3" Or chrSelected = "4" Or chrSelected = "5" Or chrSelected = "6" Or chrSelected = "7" Or chrSelected = "8" Or chrSelected = "9" Or chrSelected = "e" Then
 
             ElseIf chrSelected = "-" Or chrSelected = "+" Then
-                If lngIndexStart < tpePoint.indexLng Then
+                If lngIndexStart < tpePoint.indexLng AndAlso strContent.Substring(tpePoint.indexLng - 1, 1) <> "e" Then
                     Exit Do
                 End If
             ElseIf chrSelected = "." Then

@@ -427,6 +427,7 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         sqlSel = sqlSel & " ORDER BY pdk ASC"
         objReqNL = mobjClientHPr.GetFxnSqlQryResultNdLst(sqlSel, sFdtName, True, True)
 
+        If objReqNL Is Nothing Then Exit Function
         If objReqNL.length = 0 Then
             ObvetroLog(": 0", True)
             ObvetroLoadAType = True
@@ -460,12 +461,13 @@ L1:     lblInfo.Text = rpLang("frmFxnClient", 1,  3, 1, False, "", False) & Err.
         ' The same stylesheet runs twice: first on the production documents, then on the local
         ' server's answer tagged ph-4-request. The second result is what gets saved.
         objTrDoc = rpU.ApplyTemplate(objRes.documentElement, rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & rpSettings.System_Renamed.SfTemps & "\obvetro-inputs.xsl", "", False, "", "", 0, "", False, Nothing)
-        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", False, False, False, Nothing, False, "")
+        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", True, True, False, Nothing, False, "")
+        If objAddRes Is Nothing Then Exit Function
         objAddRes = objRes.documentElement.appendChild(objAddRes)
         objAddRes.setAttribute("type", "ph-4-request")
 
         objTrDoc = rpU.ApplyTemplate(objAddRes, rpSettings.AppSettings.BasicReplicFoldersSystem & "\" & rpSettings.System_Renamed.SfTemps & "\obvetro-inputs.xsl", "", False, "", "", 0, "", False, Nothing)
-        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", False, False, False, Nothing, False, "")
+        objAddRes = mobjClient.GetXMLFromServer(objTrDoc.documentElement, "", True, True, False, Nothing, False, "")
 
         If objAddRes Is Nothing Then
             MsgBox("General save error.")
@@ -664,6 +666,7 @@ L0:
 
         fzLst = mobjClient.GetFxnSqlQryResultNdLst(sqlSel, "statistics", True, True)
 
+        If fzLst Is Nothing Then Exit Function
         If fzLst.length > 0 Then
 
             objRes.documentElement.appendChild(fzLst(0).parentNode.cloneNode(true))
@@ -759,7 +762,12 @@ L0:
         flEl.setAttribute("changed", "true")
         flEl.text = lNewKey
 
-        mobjClient.GetXMLFromServer(objReq.documentElement, "", False, False, False, Nothing, False, "")
+        reqEl = mobjClient.GetXMLFromServer(objReq.documentElement, "", False, False, False, Nothing, False, "")
+
+        If reqEl.selectNodes("/response/save-result[@type='error']").length > 0 Then
+            MsgBox("Save error:  " & reqEl.selectSingleNode("/response/save-result[@type='error']").xml)
+            Exit Function
+        End If
 
         ObvetroWriteFinR = True
 
