@@ -561,23 +561,6 @@ Public Class CreateVersionTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' With "finish on its own" the DAD and pages steps each run their job while their page is built, as the step
-    ''' before moves on; after the wizard's run both steps read done.
-    ''' </summary>
-    <Fact>
-    Public Sub StepsThatFinishOnTheirOwnWhileTheirPageIsBuiltReadDone()
-        Dim strApp As String = NewShopApp(blnConfirmClose:=True)
-        RpTransfer.rpSettings.AppSettings.Changed = False
-        Assert.True(RpTransfer.rpSettings.OpenClientApp(strApp & "\shop.xcf"))
-        AddRoleInRolesWindow()
-        Dim objWizard As New CStepsCreateVersion
-        RunCreateVersionWizard(objWizard)
-        Assert.True(File.Exists(strApp & "/versions/ver01-01-01/roles/R0000001/menus.xml"))
-        Dim aobjSteps() As _CStepCLASS = DirectCast(GetType(CStepsCreateVersion).GetField("mobjMainSteps", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objWizard), _CStepCLASS())
-        Assert.Equal({"done", "done"}, {aobjSteps(1).Status, aobjSteps(2).Status})
-    End Sub
-
     <Fact>
     Public Sub InstallThatFailsAtTheEndOfTheWizardsRunShowsItsErrorAndLeavesTheVersionOpen()
         Dim strApp As String = NewShopApp(blnConfirmClose:=True)
@@ -590,6 +573,9 @@ Public Class CreateVersionTests
         RpTransfer.rpSettings.AppSettings.Save()
         Dim objWizard As _CStepsCLASS = New CStepsCreateVersion
         RunCreateVersionWizard(objWizard)
+        ' the DAD and pages steps, run on their own while their pages were built, read done
+        Dim aobjSteps() As _CStepCLASS = DirectCast(GetType(CStepsCreateVersion).GetField("mobjMainSteps", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objWizard), _CStepCLASS())
+        Assert.Equal({"done", "done"}, {aobjSteps(1).Status, aobjSteps(2).Status})
         Assert.Equal({"error 500"}, mlstShown.Where(Function(m) m.StartsWith("error")).Select(Function(m) Left(m, 9)))
         Assert.False(RpTransfer.rpFrmLdr.Wizard.Visible)
         ' the next run stops at each page instead of repeating the install on its own
