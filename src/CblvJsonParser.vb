@@ -88,28 +88,29 @@ Public Class CblvJsonParser
         End If
     End Function
     Private Function ReadObjectProperties(ByRef strContent As String, ByRef tpePoint As ParsePoit) As Boolean
-        Dim strPropertyName As String = ReadStringContent(strContent, tpePoint)
+        Dim strPropertyName As String
         Dim strQname As String
         ReadObjectProperties = False
-        ' An empty key "" is rejected here, the same as a key without a quote.
-        If strPropertyName = "" Then Exit Function
-        strQname = rpU.ConvertToQName(strPropertyName, True, True, False, True, 0, True)
-        If strQname = "" Then Exit Function
-        tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, strQname, False, Nothing, "", False)
-        ' The element name may differ from the JSON key, so the key as written is kept in
-        ' orig-name.
-        If strPropertyName <> strQname Then tpePoint.itemElem.setAttribute("orig-name", strPropertyName)
-        SelectNextChar(strContent, tpePoint)
-        If Mid(strContent, tpePoint.indexLng + 1, 1) <> ":" Then Exit Function
-        SelectNextChar(strContent, tpePoint)
-        If ParseContent(strContent, tpePoint) = False Then Exit Function
-        SelectNextChar(strContent, tpePoint)
-        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
+        ' Reads one property a round and goes on while a comma follows, so the depth stays the
+        ' same however many properties there are.
+        Do
+            strPropertyName = ReadStringContent(strContent, tpePoint)
+            ' An empty key "" is rejected here, the same as a key without a quote.
+            If strPropertyName = "" Then Exit Function
+            strQname = rpU.ConvertToQName(strPropertyName, True, True, False, True, 0, True)
+            If strQname = "" Then Exit Function
+            tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, strQname, False, Nothing, "", False)
+            ' The element name may differ from the JSON key, so the key as written is kept in
+            ' orig-name.
+            If strPropertyName <> strQname Then tpePoint.itemElem.setAttribute("orig-name", strPropertyName)
             SelectNextChar(strContent, tpePoint)
-            ' Each further property adds a recursion level, so depth grows with the number of
-            ' properties.
-            If ReadObjectProperties(strContent, tpePoint) = False Then Exit Function
-        End If
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> ":" Then Exit Function
+            SelectNextChar(strContent, tpePoint)
+            If ParseContent(strContent, tpePoint) = False Then Exit Function
+            SelectNextChar(strContent, tpePoint)
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "," Then Exit Do
+            SelectNextChar(strContent, tpePoint)
+        Loop
         ReadObjectProperties = True
     End Function
     Private Function ParseArrayContent(ByRef strContent As String, ByRef tpePoint As ParsePoit) As Boolean
@@ -127,13 +128,13 @@ Public Class CblvJsonParser
     End Function
     Private Function ReadArrayValues(ByRef strContent As String, ByRef tpePoint As ParsePoit) As Boolean
         ReadArrayValues = False
-        tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
-        If ParseContent(strContent, tpePoint) = False Then Exit Function
-        SelectNextChar(strContent, tpePoint)
-        If Mid(strContent, tpePoint.indexLng + 1, 1) = "," Then
+        Do
+            tpePoint.itemElem = rpU.InsertElm(tpePoint.contextElem, "jsn:element", False, Nothing, rpData.NsActJson, False)
+            If ParseContent(strContent, tpePoint) = False Then Exit Function
             SelectNextChar(strContent, tpePoint)
-            If ReadArrayValues(strContent, tpePoint) = False Then Exit Function
-        End If
+            If Mid(strContent, tpePoint.indexLng + 1, 1) <> "," Then Exit Do
+            SelectNextChar(strContent, tpePoint)
+        Loop
         ReadArrayValues = True
     End Function
     Private Function ParseContent(ByRef strContent As String, ByRef tpePoint As ParsePoit) As Boolean

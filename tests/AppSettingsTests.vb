@@ -290,6 +290,12 @@ Public Class AppSettingsTests
         Assert.True(objXsd.LoadDom(strApp & "/app-types/parcel/load.xsd"))
         RpTransfer.SetXsdDomProperties(objXsd.DOM)
         Assert.Equal(2, objXsd.SelectNodes("//xsd:element[(@name='weight' or @name='volume') and @type='xsd:decimal']").length)
+        ' a long list and an object with many properties are read whole
+        Dim objParser As New CblvJsonParser
+        Dim objLong As MSXML2.DOMDocument60 = objParser.ParseContent("[ " & String.Join(", ", Enumerable.Repeat("7", 100000)) & " ]", "tally")
+        Assert.Equal(100000, objLong.selectNodes("/jsn:wrapper/jsn:root/jsn:element").length)
+        objLong = objParser.ParseContent("{ " & String.Join(", ", Enumerable.Range(1, 100000).Select(Function(i) """k" & i & """: " & i)) & " }", "load")
+        Assert.Equal(100000, objLong.selectNodes("/jsn:wrapper/jsn:root/*").length)
     End Sub
 
     <Fact>
